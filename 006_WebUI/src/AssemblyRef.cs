@@ -1,0 +1,30 @@
+using System;
+
+/// <summary>
+/// These names embed the full version and key string, so they must change whenever the design
+/// assembly's version changes.
+/// </summary>
+internal class AssemblyRef
+{
+	private const string AssemblyVersionString = "Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
+
+	public const string DesignAssembly = "Pelvalio.WebUI.Design.v8.1" + ", " + AssemblyVersionString;
+
+	public const string PanelDesigner = "Pelvalio.WebUI.Design.WebPanelDesigner" + ", " + DesignAssembly;
+
+	/// <summary>
+	/// This holds two resource base names separated by a semicolon.
+	/// </summary>
+	public const string BaseResourceName = "Infragistics.WebUI.Shared.strings;Infragistics.WebUI.Shared.ButtonStrings";
+
+	public const string ButtonStyleEditor = "Infragistics.WebUI.Design.StyleEditor" + ", " + DesignAssembly;
+
+	public const string ButtonBaseResourceName = "Infragistics.WebUI.Shared.ButtonStrings";
+
+	public const string ProgressIndicatorImageName = "ig_progressIndicator.gif";
+	public const string ProgressIndicatorImageResource = "Infragistics.WebUI.Shared.img." + ProgressIndicatorImageName;
+	
+	internal const string ResBackImage = "Infragistics.WebUI.Shared.img.formElementBG.gif";
+	internal const string ResBackRightImage = "Infragistics.WebUI.Shared.img.formElementBGRight.gif";
+
+}
