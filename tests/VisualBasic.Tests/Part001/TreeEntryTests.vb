@@ -1,0 +1,62 @@
+Imports QuadaNor.Utils
+
+Namespace Part001
+
+    Public Class TreeEntryTests
+
+        <Fact>
+        Public Sub FolderTreeAsXml()
+            Dim root As String = Path.Combine(Path.GetTempPath(), "q-te-" & Guid.NewGuid().ToString("N"))
+            Try
+                Directory.CreateDirectory(root & "/docs")
+                System.IO.File.WriteAllText(root & "/docs/r.txt", "")
+
+                Assert.Equal("<TE ID=""FD_" & root & """ Title=""" & Path.GetFileName(root) & """ >" &
+                             "<TE ID=""FD_" & root & "/docs"" Title=""docs"" ></TE></TE>",
+                             TreeEntry.GetFoldersAsXML(root).ToString())
+                Assert.Equal("<Root ID=""FD_" & root & """ Title=""" & Path.GetFileName(root) & """ >" &
+                             "<TE ID=""FD_" & root & "/docs"" Title=""docs"" >" &
+                             "<TE ID=""FL_" & root & "/docs/r.txt"" Title=""r.txt"" ></TE></TE></Root>",
+                             TreeEntry.GetFoldersAndFilesAsXML(root, "Root").ToString())
+                Assert.Null(TreeEntry.GetFoldersAsXML(""))
+            Finally
+                Directory.Delete(root, True)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub EditsOfTreeXml()
+            Dim xml As String = "<TE ID=""1"" Title=""Root"" ><TE ID=""2"" Title=""Leaf"" /></TE>"
+
+            TreeEntry.AddFolderEntry(xml, "3", "Sub", "2")
+            Assert.Equal("<TE ID=""1"" Title=""Root"" ><TE ID=""2"" Title=""Leaf"" > <TE ID=""3"" Title=""Sub"" ></TE></TE></TE>", xml)
+
+            TreeEntry.AddFolderEntry(xml, "4", "Last", "1")
+            Assert.Equal("<TE ID=""1"" Title=""Root"" ><TE ID=""2"" Title=""Leaf"" > <TE ID=""3"" Title=""Sub"" ></TE></TE><TE ID=""4"" Title=""Last"" ></TE></TE>", xml)
+
+            Dim unchanged As String = xml
+            TreeEntry.AddFolderEntry(xml, "5", "Lost", "9")
+            Assert.Equal(unchanged, xml)
+
+            TreeEntry.RenameEntry(xml, "3", "Renamed")
+            Assert.Contains("<TE ID=""3"" Title=""Renamed""></TE>", xml)
+
+            TreeEntry.RemoveLeafEntry(xml, "3")
+            Assert.Equal("<TE ID=""1"" Title=""Root"" ><TE ID=""2"" Title=""Leaf"" > </TE><TE ID=""4"" Title=""Last"" ></TE></TE>", xml)
+
+            Dim typed As String = "<TE ID=""W_7"" Title=""Web"" ></TE>"
+            TreeEntry.AddEntry(typed, "N_8", "Page", "7")
+            Assert.Equal("<TE ID=""W_7"" Title=""Web"" ><TE ID=""N_8"" Title=""Page"" ></TE></TE>", typed)
+        End Sub
+
+        <Fact>
+        Public Sub QuotesAndMinimum()
+            Assert.Equal("it''s ''a''", QuadaNor.Utils.Utils.Fix_Quote("it's 'a'"))
+            Assert.Equal("''", QuadaNor.Utils.Utils.Fix_Quote("'"))
+            Assert.Equal(2, QuadaNor.Utils.Utils.Min(5, 2, 2))
+            Assert.Equal(Integer.MaxValue, QuadaNor.Utils.Utils.Min(Integer.MaxValue, Integer.MaxValue, Integer.MaxValue))
+        End Sub
+
+    End Class
+
+End Namespace
