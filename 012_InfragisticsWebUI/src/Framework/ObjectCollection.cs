@@ -333,6 +333,11 @@ namespace Infragistics.Web.UI.Framework
 			this.ViewStateJournal.AddMoveRecord(oldIndex, newIndex);
 			ReCreateIds();
 		}
+
+		internal void InternalMove(int oldIndex, int newIndex)
+		{
+			this.InternalMove(this.GetItem(oldIndex), newIndex);
+		}
 		#endregion //InternalMove
 
 		#region RemoveAt

@@ -14,7 +14,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 	{
 		internal System.Collections.ArrayList ProjectList = new System.Collections.ArrayList();
 		private XmlDocument xmlDoc;
-		private EnvDTE._DTE applicationObject;
+		private EnvDTE.DTE applicationObject;
 
 		public SaveConfigSettings()
 		{

@@ -940,12 +940,10 @@ namespace Infragistics.Web.UI.Framework.Data
 			{
 				enumerator.Reset();
 
-				// currentIndex is set only when StartRowIndex is above zero. When StartRowIndex is
-				// zero, the value left from an earlier pass stays in place and takes part in the
-				// MaximumRows check.
+				// Every pass starts counting from StartRowIndex, also when it is zero.
+				currentIndex = SelectArguments.StartRowIndex;
 				if (SelectArguments.StartRowIndex > 0)
 				{
-					currentIndex = SelectArguments.StartRowIndex;
 					int beforeCount = currentIndex;
 					// Counts down only on rows that pass the filter, so the skipped block holds
 					// StartRowIndex matching rows.
@@ -1103,9 +1101,9 @@ namespace Infragistics.Web.UI.Framework.Data
 			{
 				enmeratorSorted.Reset();
 
+				currentIndex = SelectArguments.StartRowIndex;
 				if (SelectArguments.StartRowIndex > 0)
 				{
-					currentIndex = SelectArguments.StartRowIndex;
 					int beforeCount = currentIndex;
 					// Skips the first StartRowIndex rows that pass the filter, not the first
 					// StartRowIndex raw rows. With StartRowIndex 10 and every other row passing,

@@ -168,13 +168,13 @@ namespace Infragistics.Web.UI.Framework.Data
             if (dataSource is DataTable)
                 dataSource = (object)((DataTable)dataSource).DefaultView;
             
-            // DataView implements IBindingList, so a DataTable's DefaultView is taken by this
-            // branch and never reaches the DataView test below.
-            if (dataSource is IBindingList)
-                return (DataSourceAdapter)new BindingListDataSourceAdapter(this, dataSource);
-            
+            // DataView also implements IBindingList, so it is tested first: its RowFilter and Sort
+            // are then applied by the DataView adapter.
             if (dataSource is DataView)
                 return (DataSourceAdapter)new DataViewDataSourceAdapter(this, dataSource);
+            
+            if (dataSource is IBindingList)
+                return (DataSourceAdapter)new BindingListDataSourceAdapter(this, dataSource);
             
             if (dataSource is ICollection)
                 return (DataSourceAdapter)new CollectionDataSourceAdapter(this, dataSource);

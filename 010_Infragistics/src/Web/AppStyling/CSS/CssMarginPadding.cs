@@ -82,7 +82,7 @@ namespace Infragistics.Web.AppStyling.CSS
 
 		#region Private Properties
 
-		private bool Important
+		public bool Important
 		{
 			get
 			{
@@ -94,7 +94,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool TopImportant
+		public bool TopImportant
 		{
 			get
 			{
@@ -106,7 +106,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool BottomImportant
+		public bool BottomImportant
 		{
 			get
 			{
@@ -118,7 +118,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool RightImportant
+		public bool RightImportant
 		{
 			get
 			{
@@ -130,7 +130,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool LeftImportant
+		public bool LeftImportant
 		{
 			get
 			{
@@ -162,7 +162,7 @@ namespace Infragistics.Web.AppStyling.CSS
 				{
 					pd.SetValue( this, Unit.Parse(val));
 					if( (pd = System.ComponentModel.TypeDescriptor.GetProperties( this)[prop2 + "Important"]) != null)
-						pd.SetValue( this, attribute.Value);
+						pd.SetValue( this, attribute.Important);
 				}
 			}
 			else

@@ -34,7 +34,7 @@ namespace Infragistics.Web.AppStyling.CSS
 		private bool verticalAlignImportant;
 
 		/// <summary>
-		/// Cursor is not created here, so it stays null until it is assigned.
+		/// Cursor is an enum, so it needs no object and starts as NotSet.
 		/// </summary>
 		public CssStyleObject()
 		{
@@ -184,7 +184,7 @@ namespace Infragistics.Web.AppStyling.CSS
 
 		#region Private Properties
 
-		private bool CursorImportant
+		public bool CursorImportant
 		{
 			get
 			{
@@ -196,7 +196,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool ColorImportant
+		public bool ColorImportant
 		{
 			get
 			{
@@ -208,7 +208,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool LetterSpacingImportant
+		public bool LetterSpacingImportant
 		{
 			get
 			{
@@ -220,7 +220,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool TextAlignImportant
+		public bool TextAlignImportant
 		{
 			get
 			{
@@ -232,7 +232,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool TextDecorationImportant
+		public bool TextDecorationImportant
 		{
 			get
 			{
@@ -244,7 +244,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 		}
 
-		private bool VerticalAlignImportant
+		public bool VerticalAlignImportant
 		{
 			get
 			{
@@ -301,7 +301,7 @@ namespace Infragistics.Web.AppStyling.CSS
 			}
 
 			// set named important bool if exists
-			if( (pd = System.ComponentModel.TypeDescriptor.GetProperties( this)[attribute.Value.Replace( "-", "") + "Important"]) != null)
+			if( (pd = System.ComponentModel.TypeDescriptor.GetProperties( this)[pd.Name + "Important"]) != null)
 				pd.SetValue( this, attribute.Important);
 		}
 
@@ -347,6 +347,8 @@ namespace Infragistics.Web.AppStyling.CSS
 			
 			object[] values = new object[]{ Cursor, Color, LetterSpacing, TextAlign, TextDecoration,
 												 VerticalAlign};
+			bool[] important = new bool[]{ CursorImportant, ColorImportant, LetterSpacingImportant, TextAlignImportant,
+												 TextDecorationImportant, VerticalAlignImportant};
 
 			for( int i = 0; i < values.Length; i++)
 			{
@@ -355,13 +357,13 @@ namespace Infragistics.Web.AppStyling.CSS
 				// "NotSet" marks an enum property with no value, so nothing is written for it;
 				// other names become CSS text, e.g. "Line_Through" becomes "line-through".
 				if( o is Enum && !o.ToString().Equals( "NotSet"))
-					bldr.Append( "\t" + keywords[i] + ":" + ((Enum)o).ToString().Replace( "_", "-").ToLower() + ";\r\n");
+					bldr.Append( "\t" + keywords[i] + ":" + ((Enum)o).ToString().Replace( "_", "-").ToLower() + (important[i] ? " !important" : "") + ";\r\n");
 
 				else if( o is Color && !((Color)o).IsEmpty)
-					bldr.Append( "\t" + keywords[i] + ":" + System.Drawing.ColorTranslator.ToHtml( (Color)o) + ";\r\n");
+					bldr.Append( "\t" + keywords[i] + ":" + System.Drawing.ColorTranslator.ToHtml( (Color)o) + (important[i] ? " !important" : "") + ";\r\n");
 
 				else if( o is Unit && !((Unit)o).IsEmpty)
-					bldr.Append( "\t" + keywords[i] + ":" + o.ToString() + ";\r\n");
+					bldr.Append( "\t" + keywords[i] + ":" + o.ToString() + (important[i] ? " !important" : "") + ";\r\n");
 			}
 			return bldr.ToString();
 		}

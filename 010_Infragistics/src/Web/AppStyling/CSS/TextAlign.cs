@@ -1,0 +1,14 @@
+namespace Infragistics.Web.AppStyling.CSS
+{
+	/// <summary>
+	/// Values of the CSS "text-align" property.
+	/// </summary>
+	public enum TextAlign
+	{
+		NotSet,
+		Left,
+		Right,
+		Center,
+		Justify
+	}
+}

@@ -1,0 +1,313 @@
+#region using directives
+
+using System;
+using System.Collections.Generic;
+using System.Collections.Specialized;
+using System.ComponentModel;
+using System.Web;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using Infragistics.Web.UI.Framework;
+using Infragistics.Web.UI.Framework.AppStyling;
+
+#endregion
+
+namespace Infragistics.Web.UI
+{
+	/// <summary>
+	/// A control whose work is done by a RunBot and written by a renderer.
+	/// </summary>
+	public interface IControlMain
+	{
+		RunBot RunBot { get; }
+		RendererBase Renderer { get; }
+		Control TemplateContainerControl { get; }
+	}
+}
+
+namespace Infragistics.Web.UI.Framework
+{
+	#region IControlCallback
+
+	/// <summary>
+	/// A control that answers client callbacks.
+	/// </summary>
+	public interface IControlCallback
+	{
+		void CallbackCreated(CallbackObject callbackObject);
+		void CallbackRender(CallbackObject callbackObject);
+		void RaiseCallbackEvent(string argument);
+	}
+
+	#endregion // IControlCallback
+
+	#region CallbackObject
+
+	/// <summary>
+	/// One client callback: the argument the client sent.
+	/// </summary>
+	public class CallbackObject
+	{
+		private string _argument;
+
+		public CallbackObject(string argument)
+		{
+			_argument = argument;
+		}
+
+		public string Argument
+		{
+			get { return _argument; }
+		}
+	}
+
+	#endregion // CallbackObject
+
+	#region ClientEventsBase
+
+	/// <summary>
+	/// Base of a control's client-side event handler names, kept by event id.
+	/// </summary>
+	public abstract class ClientEventsBase : ObjectBase
+	{
+		protected ClientEventsBase()
+			: base(true)
+		{
+		}
+
+		/// <summary>
+		/// Clears every handler.
+		/// </summary>
+		public virtual void Reset()
+		{
+			ClearValues();
+		}
+	}
+
+	#endregion // ClientEventsBase
+
+	#region RendererBase
+
+	/// <summary>
+	/// Writes a control's contents. The control sets the control, RunBot and StyleBot it works
+	/// with when it makes the renderer.
+	/// </summary>
+	public abstract class RendererBase
+	{
+		internal Control _control;
+		internal RunBot _runBot;
+		internal StyleBot _styleBot;
+
+		protected RendererBase()
+		{
+		}
+
+		protected Control Control
+		{
+			get { return _control; }
+		}
+
+		protected RunBot RunBot
+		{
+			get { return _runBot; }
+		}
+
+		protected StyleBot StyleBot
+		{
+			get { return _styleBot; }
+		}
+
+		protected internal abstract void RenderContents(HtmlTextWriter writer);
+	}
+
+	#endregion // RendererBase
+
+	#region RunBot
+
+	/// <summary>
+	/// Does the common work of a control: its style set settings, client events, app styling,
+	/// rendering through its renderer, and callbacks.
+	/// </summary>
+	public class RunBot : IStateManager, IProvideAppStyling
+	{
+		private const string StyleSetNameID = "ssn";
+		private const string StyleSetPathID = "ssp";
+
+		private WebControl _control;
+		private StyleBot _styleBot;
+		private ClientEventsBase _clientEvents;
+		private StateBag _state;
+		private string _imageDirectory;
+		private ParsedStyleCollection _parsedStyles;
+		private CallbackObject _callbackObject;
+
+		public RunBot(WebControl control)
+		{
+			_control = control;
+			_state = new StateBag();
+		}
+
+		public WebControl Control
+		{
+			get { return _control; }
+		}
+
+		public StyleBot StyleBot
+		{
+			get
+			{
+				if (_styleBot == null)
+					_styleBot = new StyleBot(_control, this);
+				return _styleBot;
+			}
+		}
+
+		public string StyleSetName
+		{
+			get { return (string)_state[StyleSetNameID] ?? string.Empty; }
+			set { _state[StyleSetNameID] = value; }
+		}
+
+		public string StyleSetPath
+		{
+			get { return (string)_state[StyleSetPathID] ?? string.Empty; }
+			set { _state[StyleSetPathID] = value; }
+		}
+
+		public ClientEventsBase ClientEvents
+		{
+			get { return _clientEvents; }
+			set { _clientEvents = value; }
+		}
+
+		public bool HasClientEvents
+		{
+			get { return _clientEvents != null; }
+		}
+
+		#region Life cycle
+
+		public virtual void HandleOnInit(HttpContext context)
+		{
+		}
+
+		public virtual void HandlePreRender()
+		{
+		}
+
+		public virtual void HandleSaveViewState()
+		{
+		}
+
+		public virtual void HandleRenderContents(HtmlTextWriter writer, RendererBase renderer)
+		{
+			if (renderer != null)
+				renderer.RenderContents(writer);
+		}
+
+		public virtual void RegisterScriptDescriptors()
+		{
+			IScriptControl scriptControl = _control as IScriptControl;
+			ScriptManager manager = _control.Page == null ? null : ScriptManager.GetCurrent(_control.Page);
+			if (scriptControl != null && manager != null)
+				manager.RegisterScriptDescriptors(scriptControl);
+		}
+
+		public virtual void PopulateScriptDescriptor(ScriptBehaviorDescriptor descriptor)
+		{
+		}
+
+		public virtual IEnumerable<ScriptReference> GetScriptReferences()
+		{
+			return new ScriptReference[0];
+		}
+
+		public virtual bool HandleLoadPostData(string postDataKey, NameValueCollection postCollection)
+		{
+			return false;
+		}
+
+		public virtual void HandleRaisePostDataChangedEvent()
+		{
+		}
+
+		/// <summary>
+		/// Hands the client's callback to the control as a new CallbackObject.
+		/// </summary>
+		public virtual void HandleRaiseCallbackEvent(string argument)
+		{
+			_callbackObject = new CallbackObject(argument);
+			IControlCallback callback = _control as IControlCallback;
+			if (callback != null)
+				callback.CallbackCreated(_callbackObject);
+		}
+
+		/// <summary>
+		/// Adds an attribute that only the control's client script reads.
+		/// </summary>
+		public void AddXAttribute(HtmlTextWriter writer, string name, string value)
+		{
+			if (!string.IsNullOrEmpty(value))
+				writer.AddAttribute(name, value);
+		}
+
+		#endregion // Life cycle
+
+		#region IProvideAppStyling
+
+		public virtual AppStyleInfo AppStyleInfo
+		{
+			get { return StyleInfoCatalog.GetAppStyleInfo(StyleInfoNames.Shared); }
+		}
+
+		public virtual string StylePrefix
+		{
+			get { return AppStyleInfo.CssPrefix; }
+		}
+
+		public virtual string StyleSheetFileName
+		{
+			get { return AppStyleInfo.CssFileName; }
+		}
+
+		public string ImageDirectory
+		{
+			get { return _imageDirectory; }
+			set { _imageDirectory = value; }
+		}
+
+		public ParsedStyleCollection ParsedStyles
+		{
+			get { return _parsedStyles; }
+			set { _parsedStyles = value; }
+		}
+
+		#endregion // IProvideAppStyling
+
+		#region IStateManager
+
+		bool IStateManager.IsTrackingViewState
+		{
+			get { return ((IStateManager)_state).IsTrackingViewState; }
+		}
+
+		void IStateManager.TrackViewState()
+		{
+			((IStateManager)_state).TrackViewState();
+		}
+
+		object IStateManager.SaveViewState()
+		{
+			return ((IStateManager)_state).SaveViewState();
+		}
+
+		void IStateManager.LoadViewState(object state)
+		{
+			((IStateManager)_state).LoadViewState(state);
+		}
+
+		#endregion // IStateManager
+	}
+
+	#endregion // RunBot
+}
