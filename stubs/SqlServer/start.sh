@@ -20,9 +20,9 @@ su postgres -c "'$BIN/initdb' -D '$DATA' -A trust -U postgres" >/dev/null
 su postgres -c "'$BIN/pg_ctl' -D '$DATA' -l '$DATA/log' -w -o \"-p $PGPORT -k /tmp -c listen_addresses=127.0.0.1\" start" >/dev/null
 "$BIN/psql" -q -h 127.0.0.1 -p $PGPORT -U postgres -c "CREATE DATABASE sqlstandin"
 "$BIN/psql" -q -h 127.0.0.1 -p $PGPORT -U postgres -d sqlstandin -v ON_ERROR_STOP=1 -f "$HERE/test-data.sql"
-EXE="$HERE/bin/Debug/net48/SqlServer.exe"
-[ -f "$EXE" ] || dotnet build "$HERE/SqlServer.csproj" -v q >/dev/null
-nohup mono "$EXE" >"$(dirname "$DATA")/standin.log" 2>&1 &
+# Its own build output, so that a later build of All.sln never overwrites the running program.
+dotnet build "$HERE/SqlServer.csproj" -v q -o "$(dirname "$DATA")/bin" >/dev/null
+nohup mono "$(dirname "$DATA")/bin/SqlServer.exe" >"$(dirname "$DATA")/standin.log" 2>&1 &
 echo $! >"$(dirname "$DATA")/standin.pid"
 for i in $(seq 1 100); do
 	if (exec 3<>/dev/tcp/127.0.0.1/$TDSPORT) 2>/dev/null; then
