@@ -52,7 +52,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 	/// </summary>
 	internal class CssBuilder
 	{
-		private const string ContextKey = "Infragistics.Web.UI.Framework.AppStyling.CssBuilder";
+		private static readonly object ContextKey = typeof(CssBuilder);
 		private static CssBuilder designCssBuilder;
 
 		private AppStylingManager asm;
