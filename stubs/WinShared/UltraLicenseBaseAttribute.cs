@@ -53,26 +53,14 @@ namespace Infragistics.Shared
 	}
 
 	/// <summary>
-	/// A product entry with its registry path, code, id and version.
+	/// A product entry with its registry path, code, id and version. No lookup is made here, so
+	/// those values are taken and not kept.
 	/// </summary>
 	public sealed class UltraProductInfo : UltraProductInfoBase
 	{
-		private string registryPath;
-		private string productCode;
-		private Guid productId;
-		private bool showPrompt;
-		private byte major;
-		private byte minor;
-
 		public UltraProductInfo(string productName, string registryPath, string productCode, Guid productId, bool showPrompt, ProductType productType, byte major, byte minor)
 			: base(productName, productType)
 		{
-			this.registryPath = registryPath;
-			this.productCode = productCode;
-			this.productId = productId;
-			this.showPrompt = showPrompt;
-			this.major = major;
-			this.minor = minor;
 		}
 	}
 }
