@@ -95,7 +95,7 @@ Namespace FileSystem
             If Not (DestinationFilePath Is Nothing OrElse DestinationFilePath = "") Then
                 If (Folder.Exists(DestinationFilePath) = False) Then
                     If aCreateDestinationFolderIfNotExists = False Then
-                        Throw New Exception("The specified destination folder (" & DestinationFilePath & " does not exist.")
+                        Throw New Exception("The specified destination folder (" & DestinationFilePath & ") does not exist.")
                     Else
                         Folder.Create(DestinationFilePath)
                     End If
@@ -132,13 +132,14 @@ Namespace FileSystem
             If Not (DestinationFilePath Is Nothing OrElse DestinationFilePath = "") Then
                 If (Folder.Exists(DestinationFilePath) = False) Then
                     If aCreateDestinationFolderIfNotExists = False Then
-                        Throw New Exception("The specified destination folder (" & DestinationFilePath & " does not exist.")
+                        Throw New Exception("The specified destination folder (" & DestinationFilePath & ") does not exist.")
                     Else
                         Folder.Create(DestinationFilePath)
                     End If
                 End If
             End If
 
+            If System.IO.File.Exists(aDestinationFullFileName) Then System.IO.File.Delete(aDestinationFullFileName)
             System.IO.File.Move(aSourceFullFileName, aDestinationFullFileName)
 
         End Sub

@@ -37,6 +37,11 @@ Namespace Part001
             QuadaNor.FileSystem.File.Move(copied, moved, True, False, False)
             Assert.False(QuadaNor.FileSystem.File.Exists(copied))
             Assert.Equal("héllo", QuadaNor.FileSystem.File.Read(moved))
+            QuadaNor.FileSystem.File.Create(copied, "other")
+            QuadaNor.FileSystem.File.Move(moved, copied, False, True, False)
+            Assert.False(QuadaNor.FileSystem.File.Exists(moved))
+            Assert.Equal("héllo", QuadaNor.FileSystem.File.Read(copied))
+            moved = copied
 
             QuadaNor.FileSystem.File.Delete(moved, True)
             Assert.False(QuadaNor.FileSystem.File.Exists(moved))
