@@ -46,7 +46,7 @@ namespace Infragistics.WebUI.Shared
 		/// <summary>
 		/// Returns the shared static array, so every instance reports the same product list.
 		/// </summary>
-		public override Infragistics.WebUI.Shared.UltraProductInfoBase[] LicensedWithProducts
+		public override UltraProductInfoBase[] LicensedWithProducts
 		{
 			get
 			{
