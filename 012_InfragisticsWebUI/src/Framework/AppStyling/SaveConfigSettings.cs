@@ -42,13 +42,12 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 			if (ProjectList.Count > 0)
 			{
-                // Stops at the first entry marked Active. If none is marked, activeProjectDetail
-                // ends up as the last entry, not null, so the last project found is written to.
+                // Takes the first entry marked Active. If none is marked, nothing is written.
                 for (i = 0; i < ProjectList.Count; i++)
 				{
-					activeProjectDetail = (ProjectItem) ProjectList[i];
-					if (activeProjectDetail.Active == true)
+					if (((ProjectItem) ProjectList[i]).Active == true)
 					{
+						activeProjectDetail = (ProjectItem) ProjectList[i];
                         break;
 					}
 				}
@@ -245,7 +244,6 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		private void getConfigFilePaths(string activeDocument)
 		{
 			ProjectItem item = null;
-			item = new ProjectItem(null, null, null);
 			EnvDTE.Project proj;
 			EnvDTE.ProjectItem projItem;
 
@@ -258,6 +256,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			foreach (EnvDTE.Project project in applicationObject.Solution.Projects)
 			{
 				proj = project;
+				// Each project gets its own holder, so its Active flag stays with it.
+				item = new ProjectItem(null, null, null);
 				foreach (EnvDTE.ProjectItem projectItem in proj.ProjectItems)
 				{
 					projItem = projectItem;
@@ -297,13 +297,6 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 						ProjectList.Add(item);
 					}
-				}
-
-				// A new holder is only created after a web.config was found. A project without one
-				// passes its Active flag on to the next project's entry.
-				if (item.ProjectName != null && item.ProjectName.Length > 0)
-				{
-					item = new ProjectItem(null,null,null);
 				}
 			}
 		}
