@@ -694,8 +694,7 @@ namespace Infragistics.WebUI.UltraWebNavigator
             // Reset all the properties.
             this.AfterBeginNodeEdit = "";
             // Sets "" rather than null, so every entry exists in view state. After a reset,
-            // CopyFromSerializable on another object will overwrite its handlers with "". The drag
-            // events are not touched by Reset.
+            // CopyFromSerializable on another object will overwrite its handlers with "".
             this.AfterEndNodeEdit = "";
             this.AfterNodeSelectionChange = "";
             this.AfterNodeUpdate = "";
@@ -713,6 +712,13 @@ namespace Infragistics.WebUI.UltraWebNavigator
             this.NodeCollapse = "";
             this.NodeExpand = "";
             this.DemandLoad = "";
+            this.DragStart = "";
+            this.Drag = "";
+            this.Drop = "";
+            this.DragEnd = "";
+            this.DragEnter = "";
+            this.DragLeave = "";
+            this.DragOver = "";
         }
 
         /// <summary>
@@ -723,7 +729,7 @@ namespace Infragistics.WebUI.UltraWebNavigator
         public TreeClientSideEvents CopyFrom(TreeClientSideEvents passin)
         {
             // Copies nulls as well, so unset handlers in passin clear the ones here. passin must
-            // not be null. The drag events are not copied.
+            // not be null.
             this.AfterBeginNodeEdit = passin.AfterBeginNodeEdit;
             this.AfterEndNodeEdit = passin.AfterEndNodeEdit;
             this.AfterNodeSelectionChange = passin.AfterNodeSelectionChange;
@@ -742,6 +748,13 @@ namespace Infragistics.WebUI.UltraWebNavigator
             this.NodeCollapse = passin.NodeCollapse;
             this.NodeExpand = passin.NodeExpand;
             this.DemandLoad = passin.DemandLoad;
+            this.DragStart = passin.DragStart;
+            this.Drag = passin.Drag;
+            this.Drop = passin.Drop;
+            this.DragEnd = passin.DragEnd;
+            this.DragEnter = passin.DragEnter;
+            this.DragLeave = passin.DragLeave;
+            this.DragOver = passin.DragOver;
 
             // Returns the source object, not this instance.
             return passin;
@@ -751,7 +764,7 @@ namespace Infragistics.WebUI.UltraWebNavigator
         internal TreeClientSideEvents CopyFromSerializable(TreeClientSideEvents passin)
         {            
             // Only non-null values are taken. Null means unset and leaves the current handler; ""
-            // still overwrites it. The drag events are not copied.
+            // still overwrites it.
             if (passin.AfterBeginNodeEdit != null)
             {
                 this.AfterBeginNodeEdit = passin.AfterBeginNodeEdit;
@@ -823,6 +836,34 @@ namespace Infragistics.WebUI.UltraWebNavigator
             if (passin.DemandLoad != null)
             {
                 this.DemandLoad = passin.DemandLoad;
+            }
+            if (passin.DragStart != null)
+            {
+                this.DragStart = passin.DragStart;
+            }
+            if (passin.Drag != null)
+            {
+                this.Drag = passin.Drag;
+            }
+            if (passin.Drop != null)
+            {
+                this.Drop = passin.Drop;
+            }
+            if (passin.DragEnd != null)
+            {
+                this.DragEnd = passin.DragEnd;
+            }
+            if (passin.DragEnter != null)
+            {
+                this.DragEnter = passin.DragEnter;
+            }
+            if (passin.DragLeave != null)
+            {
+                this.DragLeave = passin.DragLeave;
+            }
+            if (passin.DragOver != null)
+            {
+                this.DragOver = passin.DragOver;
             }
 
             // Returns the source object, not this instance.

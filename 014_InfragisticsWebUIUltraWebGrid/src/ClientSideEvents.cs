@@ -1591,6 +1591,24 @@ namespace Infragistics.WebUI.UltraWebGrid
 			TemplateUpdateControlsHandler = passin.TemplateUpdateControlsHandler;
 			ValueListSelChangeHandler = passin.ValueListSelChangeHandler;
 			XmlHTTPResponseHandler = passin.XmlHTTPResponseHandler;			
+			AfterXmlHttpResponseProcessed = passin.AfterXmlHttpResponseProcessed;
+			BeforeXmlHttpRequest = passin.BeforeXmlHttpRequest;
+			BeforeFilterDroppedDown = passin.BeforeFilterDroppedDown;
+			AfterFilterDroppedDown = passin.AfterFilterDroppedDown;
+			BeforeFilterPopulated = passin.BeforeFilterPopulated;
+			AfterFilterPopulated = passin.AfterFilterPopulated;
+			BeforeFilterClosed = passin.BeforeFilterClosed;
+			AfterFilterClosed = passin.AfterFilterClosed;
+			BeforeRowFilterApplied = passin.BeforeRowFilterApplied;
+			AfterRowFilterApplied = passin.AfterRowFilterApplied;
+			BeforeSortColumnHandler = passin.BeforeSortColumnHandler;
+			AfterSortColumnHandler = passin.AfterSortColumnHandler;
+			BeforeRowUpdateHandler = passin.BeforeRowUpdateHandler;
+			AfterRowUpdateHandler = passin.AfterRowUpdateHandler;
+			XmlVirtualScrollHandler = passin.XmlVirtualScrollHandler;
+			BeforeClipboardOperation = passin.BeforeClipboardOperation;
+			AfterClipboardOperation = passin.AfterClipboardOperation;
+			ClipboardError = passin.ClipboardError;
 			
 			// Returning this lets a caller chain the copy or assign the result in one expression.
 			return this;
