@@ -74,7 +74,7 @@ namespace Infragistics.WebUI.Shared
 		/// Returns the shared static array itself, so a caller that writes into it changes the list
 		/// for all instances.
 		/// </summary>
-		public override Infragistics.WebUI.Shared.UltraProductInfoBase[] LicensedWithProducts
+		public override UltraProductInfoBase[] LicensedWithProducts
 		{
 			get
 			{

@@ -591,8 +591,9 @@ namespace Infragistics.WebUI.UltraWebListbar
 
 		object IStateManager.SaveViewState()
 		{
-			// Unlike HeaderStyle, the bag is not marked dirty first, so only changes made after
-			// tracking began are saved from it. The images, however, are fully marked dirty below.
+			// Like HeaderStyle, everything is marked dirty first, so the values set before tracking
+			// began are saved too. The images are fully marked dirty below.
+			this.SetDirty();
 			object[] list = new Object[7];
 
 			if (_viewState != null)
