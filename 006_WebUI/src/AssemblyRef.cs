@@ -1,14 +1,13 @@
 using System;
 
 /// <summary>
-/// These names embed the full version and key string, so they must change whenever the design
-/// assembly's version changes.
+/// The design assembly is the classic design part (013), built as WebUI.Design.
 /// </summary>
 internal class AssemblyRef
 {
 	private const string AssemblyVersionString = "Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb";
 
-	public const string DesignAssembly = "Pelvalio.WebUI.Design.v8.1" + ", " + AssemblyVersionString;
+	public const string DesignAssembly = "WebUI.Design";
 
 	public const string PanelDesigner = "Pelvalio.WebUI.Design.WebPanelDesigner" + ", " + DesignAssembly;
 
