@@ -119,7 +119,7 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 				htmlBtn.ID = null;
 				WebFormsRootDesigner wfDesigner = (WebFormsRootDesigner)designer.GetDesigner(designer.RootComponent);
 				string newID = wfDesigner.AddControlToDocument(htmlBtn, (Control)Component, ControlLocation.Last);
-				htmlBtn = (HtmlButton)((Page)designer.RootComponent).FindControl(htmlBtn.ID);
+				htmlBtn = (HtmlButton)((Page)designer.RootComponent).FindControl(newID);
 				htmlBtn.ID = newID;
 				return htmlBtn.ID;
 			}
@@ -481,6 +481,11 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 			// parameterless overload keep returning only base HTML.
 			string htmlStr = base.GetDesignTimeHtml(regions);
 			_calledInterally = false;
+
+			// The dialog's content is the editable "TemplateArea" region: the host fills the
+			// element that carries the region's index with GetEditableDesignerRegionContent.
+			regions.Add(new EditableDesignerRegion(this, "TemplateArea"));
+			htmlStr = "<div " + DesignerRegion.DesignerRegionAttributeName + "='" + (regions.Count - 1) + "'>" + htmlStr + "</div>";
 
 			WebSpellCheckerDialog dialog = (WebSpellCheckerDialog)Component;
 

@@ -38,7 +38,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 	/// </summary>
 	public enum StyleInfoNames
 	{
-		Shared = 0
+		Shared = 0,
+		WebSpellChecker = 1
 	}
 
 	#endregion // StyleInfoNames

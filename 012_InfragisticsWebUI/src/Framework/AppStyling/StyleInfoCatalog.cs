@@ -134,12 +134,14 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			if (result != null)
 				return result;
 
-			// Entries are built lazily and cached on first request. Only index 0 has a builder, so
-			// every other index stays null.
+			// Entries are built lazily and cached on first request. Only indexes 0 and 1 have a
+			// builder, so every other index stays null.
 			switch (styleInfoIndex)
 			{
 				case 0: // Shared
 					return catalog[styleInfoIndex] = StyleInfoCatalog.CreateSharedStyleInfo();
+				case 1: // WebSpellChecker (the spell checker dialog's sheet; its classes take the "igspell_" prefix)
+					return catalog[styleInfoIndex] = new AppStyleInfo("WebSpellChecker", "ig_spell.css", "igspell_", new RoleInfo[0]);
 			}
 
 			return null;
@@ -152,8 +154,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <returns>the style info item whose name matches or null if it can't be found</returns>
 		public static AppStyleInfo GetAppStyleInfo(string styleInfoName)
 		{
-			// The scan stops at the first slot that cannot be built. Only slot 0 can be built, so
-			// in practice only "Shared" can ever be found.
+			// The scan stops at the first slot that cannot be built. Only slots 0 and 1 can be built,
+			// so in practice only "Shared" and "WebSpellChecker" can ever be found.
 			for (int i = 0; i < catalog.Length; ++i)
 			{
 				AppStyleInfo si = catalog[i];
@@ -180,7 +182,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <returns>the style info item whose file name matches or null if it can't be found</returns>
 		public static AppStyleInfo GetAppStyleInfoFromFileName(string fileName)
 		{
-			// Same early stop as the name lookup: only ig_shared.css can match. The comparison is
+			// Same early stop as the name lookup: only ig_shared.css and ig_spell.css can match. The comparison is
 			// ordinal and case-sensitive.
 			for (int i = 0; i < catalog.Length; ++i)
 			{
