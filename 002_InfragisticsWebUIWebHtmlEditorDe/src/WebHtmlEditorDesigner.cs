@@ -81,10 +81,8 @@ namespace Infragistics.WebUI.WebHtmlEditor.Design
 				// instance.
 				if (this.actionLists == null) 
 				{
-					// The handler passed in is the base OnQuickDesignClick; since that is virtual,
-					// the smart-tag quick-design item still dispatches to the PropertyBuilder
-					// override above.
-					WebHtmlEditorActionList sList = new WebHtmlEditorActionList(this.Component, new EventHandler(base.OnQuickDesignClick));
+					// The smart-tag quick-design item calls the PropertyBuilder override above.
+					WebHtmlEditorActionList sList = new WebHtmlEditorActionList(this.Component, new EventHandler(this.OnQuickDesignClick));
 					this.actionLists = new DesignerActionListCollection(new DesignerActionList[]{ sList });
 				}
 				return this.actionLists;
