@@ -20,8 +20,7 @@ namespace Infragistics.WebUI.WebSchedule {
         private WebDateChooser dateChooser;
 
         /// <summary>
-        /// With this constructor dateChooser stays null, so reading or writing CalendarMonthChanged
-        /// throws.
+        /// With this constructor there is no chooser, so CalendarMonthChanged is kept here only.
         /// </summary>
         public WebDateChooserAutoPostBack() : base() {}
 
@@ -63,14 +62,16 @@ namespace Infragistics.WebUI.WebSchedule {
             {
                 // Unset falls back to the calendar's own VisibleMonthChanged setting, so the two
                 // read the same until one is assigned here.
-                return ViewState["CalendarMonthChanged"] == null ? dateChooser.Calendar.AutoPostBack.VisibleMonthChanged : (bool)ViewState["CalendarMonthChanged"];
+                return ViewState["CalendarMonthChanged"] == null ? dateChooser != null && dateChooser.Calendar.AutoPostBack.VisibleMonthChanged : (bool)ViewState["CalendarMonthChanged"];
             }
 
             set
             {
                 // Writes both the calendar setting and this bag, keeping them in step; assigning
                 // the calendar setting directly afterwards is hidden by the stored value here.
-                ViewState["CalendarMonthChanged"] = dateChooser.Calendar.AutoPostBack.VisibleMonthChanged = value;
+                ViewState["CalendarMonthChanged"] = value;
+                if (dateChooser != null)
+                    dateChooser.Calendar.AutoPostBack.VisibleMonthChanged = value;
             }
         }
         

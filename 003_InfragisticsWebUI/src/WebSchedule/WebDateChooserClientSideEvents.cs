@@ -43,8 +43,8 @@ namespace Infragistics.WebUI.WebSchedule
         /// </summary>
         private CalendarClientSideEvents CalendarEvents
         {
-            // Goes through the public Calendar property, unlike SaveViewState and TrackViewState,
-            // which test the calendar field for null first.
+            // Goes through the public Calendar property, unlike SaveViewState, which tests the
+            // calendar field for null first.
             get { return dateChooser.Calendar.ClientSideEvents; }
         }
 
@@ -252,12 +252,14 @@ namespace Infragistics.WebUI.WebSchedule
         // returns true if there are client-side events assigned
         internal bool HasData()
         {
-            // Only the drop-down handlers and InitializeDateChooser are checked; OnBlur,
-            // InvalidDateEntered and the Calendar* handlers do not make this true.
+            // The Calendar* handlers live in the calendar's events and are not checked here.
             if (!IsDataPossible(this))
                 return false;
             return (AfterCloseUp.Length > 0
                 || AfterDropDown.Length > 0
+                || BeforeCloseUp.Length > 0
+                || OnBlur.Length > 0
+                || InvalidDateEntered.Length > 0
                 || BeforeDropDown.Length > 0
                 || EditKeyDown.Length > 0
                 || EditKeyUp.Length > 0
@@ -316,11 +318,9 @@ namespace Infragistics.WebUI.WebSchedule
             // Set the parent's state
             state[0] = base.SaveViewState();
 
-            // Ensure that the dateChooser has a calendar, that the calendar is valid,
-            // and that the calendar has data is set
+            // Ensure that the dateChooser has a calendar
             state[1] = dateChooser != null
                 && dateChooser.calendar != null
-                && dateChooser.calendar.ClientSideEvents.HasData()
                 ? ((IStateManager)CalendarEvents).SaveViewState()
                 : null;
 
@@ -339,11 +339,9 @@ namespace Infragistics.WebUI.WebSchedule
             // Call the Base Class method
             base.TrackViewState();
 
-            // Ensure that the dateChooser has a calendar, that the calendar is valid,
-            // and that the calendar has data is set
-            if ( dateChooser != null
-                && dateChooser.calendar != null 
-                && dateChooser.calendar.ClientSideEvents.HasData() )
+            // Ensure that the dateChooser is set; the calendar's events are tracked even
+            // before they hold data, so handlers set later are saved
+            if ( dateChooser != null )
                 // Call the Calendar's method
                 ((IStateManager)CalendarEvents).TrackViewState();
         }

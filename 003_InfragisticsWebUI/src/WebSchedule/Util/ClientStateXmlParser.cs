@@ -68,7 +68,7 @@ namespace Infragistics.WebUI.WebSchedule.Util
 						if ( converter != null && converter.CanConvertFrom( typeof( string ) ) )
 						{
 							// Convert the object from a string to its proper object
-							v = converter.ConvertFromString( (string)v );
+							v = converter.ConvertFromInvariantString( (string)v );
 						}
 
 						objArr.SetValue( v, arrayIndex );
@@ -95,7 +95,7 @@ namespace Infragistics.WebUI.WebSchedule.Util
 							if ( prop.PropertyType != typeof( object ) )
 							{
 								// Convert the object from a string to its proper object
-								v = prop.Converter.ConvertFromString( (string)v );
+								v = prop.Converter.ConvertFromInvariantString( (string)v );
 							}							
 
 							// determine whether this property or event is linked to an event

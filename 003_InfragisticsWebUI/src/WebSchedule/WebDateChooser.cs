@@ -1,0 +1,187 @@
+using System;
+using System.Collections.Specialized;
+using System.ComponentModel;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using Infragistics.WebUI.Shared;
+using Infragistics.WebUI.WebDropDown;
+using Infragistics.WebUI.WebSchedule.Util;
+
+namespace Infragistics.WebUI.WebSchedule
+{
+	/// <summary>
+	/// The date chooser: a date with a drop-down <see cref="WebCalendar"/> that holds it. The
+	/// calendar's value and month events are raised again by the chooser.
+	/// </summary>
+	[LicenseProvider(typeof(UltraLicenseProvider))]
+	[UltraLicense("WebDateChooser")]
+	[Designer(AssemblyRef.Designer)]
+	public class WebDateChooser : WebControl, IPostBackDataHandler
+	{
+		internal WebCalendar calendar;
+		private WebDateChooserClientSideEvents clientSideEvents;
+		private WebDateChooserAutoPostBack autoPostBack;
+		private DropButton dropButton;
+
+		/// <summary>
+		/// Initializes a new <see cref="WebDateChooser"/>
+		/// </summary>
+		public WebDateChooser()
+		{
+			LicenseManager.Validate(typeof(WebDateChooser), this);
+		}
+
+		/// <summary>
+		/// Raised when posted client state selects another date.
+		/// </summary>
+		public event ValueChangedHandler ValueChanged;
+
+		/// <summary>
+		/// Raised when posted client state shows another month in the calendar.
+		/// </summary>
+		public event VisibleMonthChangedHandler VisibleMonthChanged;
+
+		/// <summary>
+		/// The chosen date, kept as the calendar's selected date.
+		/// </summary>
+		[LinkedEvent("RaiseValueChanged")]
+		public DateTime Value
+		{
+			get { return this.Calendar.SelectedDate; }
+			set { this.Calendar.SelectedDate = value; }
+		}
+
+		/// <summary>
+		/// The calendar that drops down; a child control, so its state is kept with the page.
+		/// </summary>
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		[PersistenceMode(PersistenceMode.InnerProperty)]
+		public WebCalendar Calendar
+		{
+			get
+			{
+				if (this.calendar == null)
+				{
+					this.calendar = new WebCalendar();
+					this.calendar.ValueChanged += new ValueChangedEventHandler(this.OnCalendarValueChanged);
+					this.calendar.VisibleMonthChanged += new VisibleMonthChangedHandler(this.OnCalendarVisibleMonthChanged);
+					this.Controls.Add(this.calendar);
+				}
+				return this.calendar;
+			}
+		}
+
+		/// <summary>
+		/// The names of the client-side functions called on the chooser's and its calendar's events.
+		/// </summary>
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		[PersistenceMode(PersistenceMode.InnerProperty)]
+		public WebDateChooserClientSideEvents ClientSideEvents
+		{
+			get
+			{
+				if (this.clientSideEvents == null)
+					this.clientSideEvents = new WebDateChooserClientSideEvents(this);
+				return this.clientSideEvents;
+			}
+		}
+
+		/// <summary>
+		/// Whether a change of the value or the calendar's month posts the page back.
+		/// </summary>
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		[PersistenceMode(PersistenceMode.InnerProperty)]
+		public WebDateChooserAutoPostBack AutoPostBack
+		{
+			get
+			{
+				if (this.autoPostBack == null)
+					this.autoPostBack = new WebDateChooserAutoPostBack(this);
+				return this.autoPostBack;
+			}
+		}
+
+		/// <summary>
+		/// The images and styles of the drop-down button.
+		/// </summary>
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		[PersistenceMode(PersistenceMode.InnerProperty)]
+		public DropButton DropButton
+		{
+			get
+			{
+				if (this.dropButton == null)
+				{
+					this.dropButton = new DropButton();
+					this.dropButton.owner = this;
+				}
+				return this.dropButton;
+			}
+		}
+
+		/// <summary>
+		/// Linked to <see cref="Value"/> and the calendar's selected date in posted client state.
+		/// </summary>
+		public bool RaiseValueChanged(object value)
+		{
+			return this.Calendar.RaiseValueChanged(value);
+		}
+
+		/// <summary>
+		/// Linked to the calendar's visible month in posted client state.
+		/// </summary>
+		public bool RaiseVisibleMonthChanged(object value)
+		{
+			return this.Calendar.RaiseVisibleMonthChanged(value);
+		}
+
+		private void OnCalendarValueChanged(object sender, ValueChangedEventArgs e)
+		{
+			if (this.ValueChanged != null)
+				this.ValueChanged(this, e);
+		}
+
+		private void OnCalendarVisibleMonthChanged(object sender, VisibleMonthChangedEventArgs e)
+		{
+			if (this.VisibleMonthChanged != null)
+				this.VisibleMonthChanged(this, e);
+		}
+
+		bool IPostBackDataHandler.LoadPostData(string postDataKey, NameValueCollection postCollection)
+		{
+			WebCalendar.LoadClientState(this, postDataKey, postCollection);
+			return false;
+		}
+
+		void IPostBackDataHandler.RaisePostDataChangedEvent()
+		{
+		}
+
+		/// <summary>
+		/// The client-side events, the postback settings and the drop button keep their own
+		/// bags, saved beside the control's.
+		/// </summary>
+		protected override void TrackViewState()
+		{
+			base.TrackViewState();
+			this.ClientSideEvents.TrackViewState();
+			((IStateManager)this.AutoPostBack).TrackViewState();
+			((IStateManager)this.DropButton).TrackViewState();
+		}
+
+		protected override object SaveViewState()
+		{
+			return new object[] { base.SaveViewState(), this.ClientSideEvents.SaveViewState(),
+				((IStateManager)this.AutoPostBack).SaveViewState(), ((IStateManager)this.DropButton).SaveViewState() };
+		}
+
+		protected override void LoadViewState(object savedState)
+		{
+			object[] state = (object[])savedState;
+			base.LoadViewState(state[0]);
+			this.ClientSideEvents.LoadViewState(state[1]);
+			((IStateManager)this.AutoPostBack).LoadViewState(state[2]);
+			((IStateManager)this.DropButton).LoadViewState(state[3]);
+		}
+	}
+}
