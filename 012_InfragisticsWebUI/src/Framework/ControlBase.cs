@@ -6,11 +6,14 @@ using System.Collections.Specialized;
 using System.ComponentModel;
 using System.Web;
 using System.Web.UI;
+using System.Web.Script.Serialization;
 using System.Web.UI.WebControls;
 using Infragistics.Web.UI.Framework;
 using Infragistics.Web.UI.Framework.AppStyling;
 
 #endregion
+
+[assembly: WebResource(Infragistics.Web.UI.Framework.RunBot.ScriptName, "application/x-javascript")]
 
 namespace Infragistics.Web.UI
 {
@@ -132,6 +135,8 @@ namespace Infragistics.Web.UI.Framework
 	{
 		private const string StyleSetNameID = "ssn";
 		private const string StyleSetPathID = "ssp";
+		private const string ClientStateID = "cs";
+		internal const string ScriptName = "Infragistics.Web.UI.Scripts.ExtenderBase.js";
 
 		private WebControl _control;
 		private StyleBot _styleBot;
@@ -140,6 +145,7 @@ namespace Infragistics.Web.UI.Framework
 		private string _imageDirectory;
 		private ParsedStyleCollection _parsedStyles;
 		private CallbackObject _callbackObject;
+		private IDictionary<string, object> _clientState;
 
 		public RunBot(WebControl control)
 		{
@@ -185,24 +191,75 @@ namespace Infragistics.Web.UI.Framework
 			get { return _clientEvents != null; }
 		}
 
+		/// <summary>
+		/// Values the client script keeps for the control. They go to the client in the hidden
+		/// field ClientID + "_clientState" and come back from it on a postback.
+		/// </summary>
+		public IDictionary<string, object> ClientState
+		{
+			get
+			{
+				if (_clientState == null)
+				{
+					string saved = (string)_state[ClientStateID];
+					_clientState = string.IsNullOrEmpty(saved) ? new Dictionary<string, object>() : ReadClientState(saved);
+				}
+				return _clientState;
+			}
+		}
+
+		private static IDictionary<string, object> ReadClientState(string text)
+		{
+			IDictionary<string, object> values = new JavaScriptSerializer().DeserializeObject(text) as IDictionary<string, object>;
+			return values ?? new Dictionary<string, object>();
+		}
+
+		private string WriteClientState()
+		{
+			return new JavaScriptSerializer().Serialize(ClientState);
+		}
+
 		#region Life cycle
 
+		/// <summary>
+		/// On a request, registers the style sheet links of the control's style set; the page
+		/// header gets them at PreRender. The designer has no request.
+		/// </summary>
 		public virtual void HandleOnInit(HttpContext context)
 		{
+			if (context != null)
+				StyleBot.HandleInitializeStyles();
 		}
 
+		/// <summary>
+		/// Registers the hidden field that carries the client state.
+		/// </summary>
 		public virtual void HandlePreRender()
 		{
+			if (_control.Page != null)
+				ScriptManager.RegisterHiddenField(_control, ClientStateField, WriteClientState());
 		}
 
+		/// <summary>
+		/// Keeps the client state that goes to the client, so that the next postback can tell
+		/// whether the client changed it.
+		/// </summary>
 		public virtual void HandleSaveViewState()
 		{
+			_state[ClientStateID] = WriteClientState();
 		}
 
+		/// <summary>
+		/// Writes the renderer's contents. In the designer the output is captured so that the
+		/// style sheets can be put in front of it.
+		/// </summary>
 		public virtual void HandleRenderContents(HtmlTextWriter writer, RendererBase renderer)
 		{
+			HtmlTextWriter target = StyleBot.HandleInitRender(writer);
+			StyleBot.HandleRender(target);
 			if (renderer != null)
-				renderer.RenderContents(writer);
+				renderer.RenderContents(target);
+			StyleBot.HandlePostRender2();
 		}
 
 		public virtual void RegisterScriptDescriptors()
@@ -213,18 +270,40 @@ namespace Infragistics.Web.UI.Framework
 				manager.RegisterScriptDescriptors(scriptControl);
 		}
 
+		/// <summary>
+		/// Hands the client event handlers that are set to the client object.
+		/// </summary>
 		public virtual void PopulateScriptDescriptor(ScriptBehaviorDescriptor descriptor)
 		{
+			if (HasClientEvents && !_clientEvents.IsEmpty)
+				descriptor.AddProperty("clientEvents", _clientEvents.SaveClientState());
 		}
 
+		/// <summary>
+		/// The script of the client object ("ExtenderBase").
+		/// </summary>
 		public virtual IEnumerable<ScriptReference> GetScriptReferences()
 		{
-			return new ScriptReference[0];
+			return new ScriptReference[] { new ScriptReference(ScriptName, typeof(RunBot).Assembly.FullName) };
 		}
 
+		private string ClientStateField
+		{
+			get { return _control.ClientID + "_clientState"; }
+		}
+
+		/// <summary>
+		/// Takes the client state posted in the control's field. True when it differs from the
+		/// state that was sent to the client.
+		/// </summary>
 		public virtual bool HandleLoadPostData(string postDataKey, NameValueCollection postCollection)
 		{
-			return false;
+			string posted = postCollection[ClientStateField];
+			if (posted == null || posted == (string)_state[ClientStateID])
+				return false;
+
+			_clientState = ReadClientState(posted);
+			return true;
 		}
 
 		public virtual void HandleRaisePostDataChangedEvent()

@@ -195,10 +195,13 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		{
 			// First the "main" Css File, which should be the current style set or the specified or default one
 			string styleSheetPath = this.Control.Page.ResolveUrl(this.FullStyleSheetPath);
+			string styleSheetFileName = System.IO.Path.GetFileName(styleSheetPath);
+			// No sheet is linked when the path cannot be resolved.
+			if (styleSheetFileName.Length == 0)
+				return;
 			this.StyleRepo.AddCssLink(styleSheetPath, true);
 
 			// Next we must add the shared couterpart
-			string styleSheetFileName = System.IO.Path.GetFileName(styleSheetPath);
 			// The shared sheet is expected in the same folder as the main sheet. Replace swaps
 			// every occurrence of the file name, including any in the folder part.
 			styleSheetPath = styleSheetPath.Replace(styleSheetFileName, "ig_shared.css");
@@ -323,8 +326,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 			string styleSheetPath = FullStyleSheetPath;
 			string styleSheetFileName = System.IO.Path.GetFileName(styleSheetPath);
-			string cssPath = styleSheetPath.Replace(styleSheetFileName, "");
-			string sharedPath = styleSheetPath.Replace(styleSheetFileName, "ig_shared.css");
+			string cssPath = styleSheetFileName.Length == 0 ? styleSheetPath : styleSheetPath.Replace(styleSheetFileName, "");
+			string sharedPath = styleSheetFileName.Length == 0 ? styleSheetPath : styleSheetPath.Replace(styleSheetFileName, "ig_shared.css");
 			
 			string html = _streamWriter.ToString();
 
@@ -430,7 +433,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		{
 			get
 			{
-				return true;
+				return this.AppStylingManager.EnableAppStyling;
 			}
 		}
 

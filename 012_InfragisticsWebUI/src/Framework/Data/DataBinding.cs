@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Web.UI;
 using System.Web.UI.WebControls;
+using Infragistics.Web.UI.Framework;
 
 #endregion
 
@@ -269,6 +270,42 @@ namespace Infragistics.Web.UI.Framework.Data
 	}
 
 	#endregion // DataBindingManager
+
+	#region FlatDataBindingManager
+
+	/// <summary>
+	/// The data binding manager of a flat control: records are bound with the binding it is given
+	/// into items that the control creates and adds to its items collection.
+	/// </summary>
+	public class FlatDataBindingManager : DataBindingManager
+	{
+		private DataBinding _binding;
+
+		public FlatDataBindingManager(FlatDataBoundControl control, DataBinding binding)
+			: base(control)
+		{
+			_binding = binding;
+		}
+
+		protected override DataBinding CreateDefaultBinding()
+		{
+			return _binding;
+		}
+
+		public override IList CreateCollection(IHierarchicalDataObject parent)
+		{
+			return ((FlatDataBoundControl)Control).CreateItemsCollection(parent as CollectionUIObject);
+		}
+
+		public override IDataObject CreateWebObject(IList collection)
+		{
+			CollectionUIObject item = ((FlatDataBoundControl)Control).CreateItem();
+			((ObjectCollection)collection).InternalInsert(-1, item);
+			return item;
+		}
+	}
+
+	#endregion // FlatDataBindingManager
 
 	#region SortableRecordsList
 

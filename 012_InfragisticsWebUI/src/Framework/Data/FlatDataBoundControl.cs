@@ -78,7 +78,7 @@ namespace Infragistics.Web.UI.Framework.Data
 		[Bindable(true)]
 		[Themeable(false)]
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
-		public object DataSource
+		public override object DataSource
 		{
 			get
 			{
@@ -231,6 +231,35 @@ namespace Infragistics.Web.UI.Framework.Data
 			{
 				base.EnsureDataBound();
 			}
+		}
+
+		/// <summary>
+		/// With a data binding manager, the items are cleared and a data bot binds the records of
+		/// the data source into new ones; without one, the base selects as usual.
+		/// </summary>
+		protected override void PerformSelect()
+		{
+			DataBindingManager manager = CreateDataBindingManager(this);
+			if (manager == null)
+			{
+				base.PerformSelect();
+				return;
+			}
+
+			OnDataBinding(EventArgs.Empty);
+			RequiresDataBinding = false;
+			MarkAsDataBound();
+			ClearDataItems();
+
+			object source = (object)GetDataSource() ?? DataSource;
+			if (source is DataSourceObject)
+				new DSDataBot(this, source, manager).DataBind();
+			else if (source is IDataSource)
+				new FlatDataBot(this, source, manager).DataBind();
+			else if (source != null)
+				new EnumDataBot(this, source, manager).DataBind();
+
+			OnDataBound(EventArgs.Empty);
 		}
 		#endregion // DataSourceObject and helper methods 
 		#endregion // Overriden Data Bound control methods
