@@ -1,35 +1,23 @@
 using System;
 using System.ComponentModel;
 using Infragistics.Web.UI.Framework;
-using Infragistics.Web.UI.Framework.Data;
+using Infragistics.Web.UI.ListControls;
 using Infragistics.Win.MultiFileLicense;
 using Xunit;
 
 namespace CSharp.Tests.Part012
 {
+	/// <summary>
+	/// The tests that make image viewers in this application domain share the licence context.
+	/// </summary>
+	[CollectionDefinition("Part012 licence context")]
+	public class LicenceContextCollection
+	{
+	}
+
+	[Collection("Part012 licence context")]
 	public class LicensingTests
 	{
-		[AttributeUsage(AttributeTargets.Class)]
-		private sealed class SuiteLicenseAttribute : UltraLicenseAttributeBase
-		{
-			internal static readonly UltraProductInfoBase[] Products = new UltraProductInfoBase[]
-			{
-				new UltraProductInfo("Suite", "Vendor\\Suite\\CLR2x", "9106", new Guid("{6B1C4F3A-2D55-4E8B-9E0A-1F2C3D4E5F60}"), true, ProductType.WebFormsComponent, 8, 1),
-				new UltraProductInfo("Suite", "Vendor\\Suite\\CLR3x", "9106", new Guid("{6B1C4F3A-2D55-4E8B-9E0A-1F2C3D4E5F61}"), true, ProductType.WebFormsComponent, 8, 1),
-			};
-
-			public SuiteLicenseAttribute() : base("LicensedGrid") { }
-
-			public override UltraProductInfoBase[] LicensedWithProducts { get { return Products; } }
-		}
-
-		[LicenseProvider(typeof(UltraLicenseProvider))]
-		[SuiteLicense]
-		private class LicensedGrid : FlatDataBoundControl
-		{
-			protected override RendererBase CreateRenderer() { return null; }
-		}
-
 		private class Context : LicenseContext
 		{
 			private readonly LicenseUsageMode mode;
@@ -41,28 +29,35 @@ namespace CSharp.Tests.Part012
 		}
 
 		[Fact]
-		public void RunTimeWithoutSavedKeyGivesTheFirstProductsLicence()
+		public void RunTimeWithoutSavedKeyGivesALicenceNamingTheViewer()
 		{
-			LicensedGrid grid = new LicensedGrid();
+			WebImageViewer viewer = new WebImageViewer();
 
-			UltraLicense license = ((IUltraLicensedComponent)grid).License;
-			Assert.Same(SuiteLicenseAttribute.Products[0], license.ProductInfo);
-			Assert.Equal("LicensedGrid", license.ComponentName);
+			UltraLicense license = ((IUltraLicensedComponent)viewer).License;
+			Assert.Equal("WebImageViewer", license.ComponentName);
+			Assert.Equal(ProductType.WebFormsComponent, license.ProductInfo.Type);
 			Assert.Equal("", license.LicenseKey);
 		}
 
 		[Fact]
-		public void DesignTimeFindsNoLicenceAndNoKeyIsValid()
+		public void DesignTimeRefusesTheViewerAndNoKeyIsValid()
 		{
+			LicenseContext saved = LicenseManager.CurrentContext;
+			LicenseManager.CurrentContext = new Context(LicenseUsageMode.Designtime, null);
+			try
+			{
+				LicenseException design = Assert.Throws<LicenseException>(() => new WebImageViewer());
+				Assert.Equal("No licence information was found for this component.", design.Message);
+			}
+			finally
+			{
+				LicenseManager.CurrentContext = saved;
+			}
+
 			UltraLicenseProvider provider = new UltraLicenseProvider();
-
-			LicenseException design = Assert.Throws<LicenseException>(() =>
-				provider.GetLicense(new Context(LicenseUsageMode.Designtime, null), typeof(LicensedGrid), null, true));
-			Assert.Equal("No licence information was found for this component.", design.Message);
-			Assert.Null(provider.GetLicense(new Context(LicenseUsageMode.Designtime, null), typeof(LicensedGrid), null, false));
-
+			Assert.Null(provider.GetLicense(new Context(LicenseUsageMode.Designtime, null), typeof(WebImageViewer), null, false));
 			LicenseException run = Assert.Throws<LicenseException>(() =>
-				provider.GetLicense(new Context(LicenseUsageMode.Runtime, "{Trial}"), typeof(LicensedGrid), null, true));
+				provider.GetLicense(new Context(LicenseUsageMode.Runtime, "{Trial}"), typeof(WebImageViewer), null, true));
 			Assert.Equal("Invalid license key", run.Message);
 		}
 	}

@@ -171,8 +171,10 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		public virtual void HandlePreRender()
 		{
 			// Set before the repository call so that later style set and path lookups may cache
-			// their results.
+			// their results. A name resolved before PreRender (the links at Init) is not kept, so a
+			// style set set later in the page's life still counts.
 			this.afterPreRender = true;
+			this.styleSetName = null;
 			if (StyleRepo != null)
 				StyleRepo.OnPreRender(this.control);
 		}

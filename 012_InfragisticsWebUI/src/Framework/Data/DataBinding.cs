@@ -93,14 +93,14 @@ namespace Infragistics.Web.UI.Framework.Data
 			if (dataObject == null || dataItem == null)
 				return;
 
-			PropertyDescriptorCollection itemProperties = _itemProperties ?? TypeDescriptor.GetProperties(dataItem);
+			// An item that describes itself (a data row view, an XML node) gives descriptors of its
+			// own, which may read only that item.
+			PropertyDescriptorCollection itemProperties = _itemProperties == null || dataItem is ICustomTypeDescriptor ? TypeDescriptor.GetProperties(dataItem) : _itemProperties;
 			PropertyDescriptorCollection objectProperties = TypeDescriptor.GetProperties(dataObject);
 			foreach (KeyValuePair<string, string> field in _fields)
 			{
 				PropertyDescriptor target = objectProperties[field.Key];
 				PropertyDescriptor source = itemProperties[field.Value];
-				if (source == null)
-					source = TypeDescriptor.GetProperties(dataItem)[field.Value];
 				if (target == null || source == null)
 					throw new InvalidOperationException(string.Format("The field '{0}' cannot be bound to '{1}'.", field.Value, field.Key));
 
