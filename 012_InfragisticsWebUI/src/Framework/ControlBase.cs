@@ -52,6 +52,7 @@ namespace Infragistics.Web.UI.Framework
 	public class CallbackObject
 	{
 		private string _argument;
+		private string _response;
 
 		public CallbackObject(string argument)
 		{
@@ -61,6 +62,15 @@ namespace Infragistics.Web.UI.Framework
 		public string Argument
 		{
 			get { return _argument; }
+		}
+
+		/// <summary>
+		/// The answer that the control writes for the client in CallbackRender.
+		/// </summary>
+		public string Response
+		{
+			get { return _response; }
+			set { _response = value; }
 		}
 	}
 
@@ -319,6 +329,18 @@ namespace Infragistics.Web.UI.Framework
 			IControlCallback callback = _control as IControlCallback;
 			if (callback != null)
 				callback.CallbackCreated(_callbackObject);
+		}
+
+		/// <summary>
+		/// Lets the control write its answer to the current callback, and gives that answer.
+		/// </summary>
+		public virtual string HandleGetCallbackResult()
+		{
+			IControlCallback callback = _control as IControlCallback;
+			if (callback == null || _callbackObject == null)
+				return null;
+			callback.CallbackRender(_callbackObject);
+			return _callbackObject.Response;
 		}
 
 		/// <summary>

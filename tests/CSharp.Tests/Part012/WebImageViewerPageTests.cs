@@ -27,6 +27,10 @@ namespace CSharp.Tests.Part012
 			" iv.DataSource = new[] { new { Url = \"~/pics/a.jpg\", Name = \"A\" }, new { Url = \"b.gif\", Name = \"B\" } };" +
 			" iv.DataBind(); iv.StyleSetName = \"Blue\"; }</script>";
 
+		private const string CallbackPage = "<%@ Import Namespace=\"Infragistics.Web.UI.Framework\" %><script runat=\"server\">" +
+			"class EchoViewer : WebImageViewer { protected override void CallbackRender(CallbackObject c) { c.Response = \"echo:\" + c.Argument; } }" +
+			" void Page_Init(object s, EventArgs e) { EchoViewer ev = new EchoViewer(); ev.ID = \"ev\"; f.Controls.Add(ev); }</script>";
+
 		public sealed class App : IDisposable
 		{
 			public readonly string Dir = Path.Combine(Path.GetTempPath(), "part012-" + Guid.NewGuid().ToString("N"));
@@ -39,7 +43,8 @@ namespace CSharp.Tests.Part012
 					"items.aspx", ItemsPage + string.Format(Form, Manager + viewer),
 					"style.aspx", StylePage + string.Format(Form, Manager + "<ig:WebImageViewer ID=\"iv\" CssClass=\"frame\" runat=\"server\"/><ig:WebImageViewer ID=\"blue\" StyleSetName=\"Blue\" runat=\"server\"/>"),
 					"bound.aspx", BoundPage + string.Format(Form, Manager + viewer),
-					"bare.aspx", string.Format(Form, viewer));
+					"bare.aspx", string.Format(Form, viewer),
+					"callback.aspx", CallbackPage + string.Format(Form, Manager));
 			}
 
 			public void Dispose()
@@ -99,6 +104,13 @@ namespace CSharp.Tests.Part012
 			Assert.Contains("<input type=\"hidden\" name=\"iv_clientState\" id=\"iv_clientState\" value=\"{&quot;x&quot;:1}\" />", next);
 
 			Assert.Contains("A ScriptManager is required on the page for this control.", host.Get("bare.aspx"));
+		}
+
+		[Fact]
+		public void ClientCallbackReachesTheControlAndGivesItsAnswer()
+		{
+			string first = host.Get("callback.aspx");
+			Assert.Contains("echo:hello", host.PostBack("callback.aspx", first, "__CALLBACKID=ev&__CALLBACKPARAM=hello"));
 		}
 	}
 }

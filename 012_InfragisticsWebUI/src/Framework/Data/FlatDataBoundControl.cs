@@ -16,7 +16,7 @@ namespace Infragistics.Web.UI.Framework.Data
 	/// Base for flat data-bound controls. Rendering, styling, client events, post data and
 	/// callbacks go through the RunBot. The license is obtained in the constructor.
 	/// </summary>
-	public abstract class FlatDataBoundControl : DataBoundControl, IControlMain, IDataBoundControl, INamingContainer, IPostBackDataHandler, IScriptControl, IControlCallback, IUltraLicensedComponent
+	public abstract class FlatDataBoundControl : DataBoundControl, IControlMain, IDataBoundControl, INamingContainer, IPostBackDataHandler, IScriptControl, IControlCallback, ICallbackEventHandler, IUltraLicensedComponent
 	{
 		#region Constructor and protected member
 		public FlatDataBoundControl()
@@ -561,6 +561,15 @@ namespace Infragistics.Web.UI.Framework.Data
 		void IControlCallback.RaiseCallbackEvent(string argument)
 		{
 			RunBot.HandleRaiseCallbackEvent(argument);
+		}
+		// The page hands a client callback to the control through ICallbackEventHandler.
+		void ICallbackEventHandler.RaiseCallbackEvent(string eventArgument)
+		{
+			((IControlCallback)this).RaiseCallbackEvent(eventArgument);
+		}
+		string ICallbackEventHandler.GetCallbackResult()
+		{
+			return RunBot.HandleGetCallbackResult();
 		}
 		protected virtual void CallbackCreated(CallbackObject callbackObject)
 		{
