@@ -9,6 +9,21 @@ namespace Infragistics.WebUI.UltraWebGrid
 	/// </summary>
 	public class UltraWebGrid : WebControl
 	{
+		private UltraGridLayout displayLayout;
+
+		/// <summary>
+		/// The layout of the grid: its defaults, styles, images and pager.
+		/// </summary>
+		public UltraGridLayout DisplayLayout
+		{
+			get
+			{
+				if (this.displayLayout == null)
+					this.displayLayout = new UltraGridLayout(this);
+				return this.displayLayout;
+			}
+		}
+
 		/// <summary>
 		/// Tells the designer that hosts the grid that the grid has changed, so the change is
 		/// persisted. Outside a designer it does nothing.

@@ -8,3 +8,6 @@ using System.Runtime.CompilerServices;
 // RendererBase and write through its internal helpers.
 [assembly: InternalsVisibleTo("WebUI.WebCombo")]
 [assembly: InternalsVisibleTo("WebUI.WebDataInput")]
+
+// The tests drive the renderer's helpers through the combo's renderer.
+[assembly: InternalsVisibleTo("CSharp.Tests")]

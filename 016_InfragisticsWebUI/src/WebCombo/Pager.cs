@@ -76,7 +76,7 @@ namespace Infragistics.WebUI.WebCombo
 						base.AllowPaging = value;
 						// The designer is notified of the EnableXmlHTTP change, which was made as
 						// a side effect, so that it is written to the markup.
-						Combo.RaiseComponentChanged( System.ComponentModel.TypeDescriptor.GetProperties(this)["EnableXmlHTTP"], false, true );
+						Combo.RaiseComponentChanged( System.ComponentModel.TypeDescriptor.GetProperties(Combo)["EnableXmlHTTP"], false, true );
 					}
 					return;
 				}
@@ -86,7 +86,7 @@ namespace Infragistics.WebUI.WebCombo
 				if ( value && null != Combo && Combo.ComboTypeAhead == TypeAhead.Suggest )
 				{
 					Combo.ComboTypeAhead = TypeAhead.Extended;
-					Combo.RaiseComponentChanged( System.ComponentModel.TypeDescriptor.GetProperties(this)["ComboTypeAhead"], TypeAhead.Suggest, TypeAhead.Extended );
+					Combo.RaiseComponentChanged( System.ComponentModel.TypeDescriptor.GetProperties(Combo)["ComboTypeAhead"], TypeAhead.Suggest, TypeAhead.Extended );
 				}
 			}
 		}

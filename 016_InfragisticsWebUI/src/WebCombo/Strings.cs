@@ -1,0 +1,82 @@
+namespace Infragistics.WebUI.WebCombo
+{
+    using System;
+    using System.ComponentModel;
+    using System.Resources;
+
+    /// <summary>
+    /// Holds one lazily created ResourceManager for the string resources named by
+    /// AssemblyRef.BaseResourceName. A missing key gives the key itself.
+    /// </summary>
+    internal sealed class SR
+    {
+        private static SR loader = null;
+        private ResourceManager resources;
+
+        private SR()
+        {
+            resources = new ResourceManager(AssemblyRef.BaseResourceName, GetType().Assembly);
+        }
+
+        private static SR GetLoader()
+        {
+            if (loader == null)
+            {
+                lock (typeof(SR))
+                {
+                    if (loader == null)
+                    {
+                        loader = new SR();
+                    }
+                }
+            }
+
+            return loader;
+        }
+
+        public static string GetString(string name)
+        {
+            string res = GetLoader().resources.GetString(name);
+            return res == null ? name : res;
+        }
+    }
+
+    [AttributeUsage(AttributeTargets.All, AllowMultiple = false, Inherited = true)]
+    internal sealed class LocalizedCategoryAttribute : CategoryAttribute
+    {
+        public LocalizedCategoryAttribute(string category)
+            : base(category)
+        {
+        }
+
+        protected override string GetLocalizedString(string value)
+        {
+            return SR.GetString(value);
+        }
+    }
+
+    [AttributeUsage(AttributeTargets.All, AllowMultiple = false, Inherited = true)]
+    internal sealed class LocalizedDescriptionAttribute : DescriptionAttribute
+    {
+        private bool loaded = false;
+
+        public LocalizedDescriptionAttribute(string description)
+            : base(description)
+        {
+        }
+
+        public override string Description
+        {
+            get
+            {
+                if (!this.loaded)
+                {
+                    this.loaded = true;
+                    this.DescriptionValue = SR.GetString(base.Description);
+                }
+
+                return base.Description;
+            }
+        }
+    }
+}

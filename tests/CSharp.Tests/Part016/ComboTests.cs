@@ -1,0 +1,219 @@
+using System;
+using System.Collections.Specialized;
+using System.ComponentModel;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Text;
+using System.Text.RegularExpressions;
+using System.Web;
+using System.Web.Hosting;
+using System.Web.UI;
+using System.Web.UI.WebControls;
+using Infragistics.WebUI.WebCombo;
+using ExpandEffectType = Infragistics.WebUI.WebDropDown.ExpandEffectType;
+using Xunit;
+using Grid = Infragistics.WebUI.UltraWebGrid;
+
+namespace CSharp.Tests.Part016
+{
+	public class ComboTests
+	{
+		// The combo as the page drives it: tracking, then saving on one request and loading on the next.
+		private class PagedCombo : WebCombo
+		{
+			public void Track() { TrackViewState(); }
+			public object Save() { return SaveViewState(); }
+			public void Load(object state) { TrackViewState(); LoadViewState(state); }
+		}
+
+		private static PagedCombo Postback(PagedCombo combo)
+		{
+			PagedCombo next = new PagedCombo();
+			next.Load(combo.Save());
+			return next;
+		}
+
+		[Fact]
+		public void EveryClientSideEventSurvivesARoundTrip()
+		{
+			PropertyInfo[] names = typeof(ClientSideEvents).GetProperties().Where(p => p.PropertyType == typeof(string)).ToArray();
+			Assert.Equal(9, names.Length);
+			var events = new ClientSideEvents();
+			((IStateManager)events).TrackViewState();
+			foreach (PropertyInfo name in names)
+				name.SetValue(events, "on" + name.Name);
+
+			var loaded = new ClientSideEvents();
+			((IStateManager)loaded).LoadViewState(((IStateManager)events).SaveViewState());
+			foreach (PropertyInfo name in names)
+				Assert.Equal("on" + name.Name, name.GetValue(loaded));
+			Assert.Equal("", new ClientSideEvents().AfterCloseUp);
+		}
+
+		[Fact]
+		public void ExpandEffectsHaveTheirDefaultsAndStayWithTheComboAcrossAPostback()
+		{
+			var effects = new ExpandEffects();
+			Assert.Equal(ExpandEffectType.NotSet, effects.Type);
+			Assert.Equal(300, effects.Duration);
+			Assert.Equal(100, effects.Opacity);
+			Assert.Equal(Color.LightGray, effects.ShadowColor);
+			Assert.Equal(0, effects.ShadowWidth);
+
+			var combo = new PagedCombo();
+			combo.Track();
+			combo.ExpandEffects.Type = ExpandEffectType.Slide;
+			combo.ExpandEffects.Duration = 150;
+			combo.ExpandEffects.Opacity = 60;
+			combo.ExpandEffects.ShadowColor = Color.Navy;
+			combo.ExpandEffects.ShadowWidth = 3;
+			combo.ClientSideEvents.AfterSelectChange = "picked";
+
+			PagedCombo next = Postback(combo);
+			Assert.Equal(ExpandEffectType.Slide, next.ExpandEffects.Type);
+			Assert.Equal(150, next.ExpandEffects.Duration);
+			Assert.Equal(60, next.ExpandEffects.Opacity);
+			Assert.Equal(Color.Navy, next.ExpandEffects.ShadowColor);
+			Assert.Equal(3, next.ExpandEffects.ShadowWidth);
+			Assert.Equal("picked", next.ClientSideEvents.AfterSelectChange);
+		}
+
+		[Fact]
+		public void DropDownLayoutReadsAndWritesTheGridLayoutAndStaysAcrossAPostback()
+		{
+			var combo = new PagedCombo();
+			DropDownLayout layout = combo.DropDownLayout;
+			foreach (PropertyDescriptor property in TypeDescriptor.GetProperties(layout))
+			{
+				var defaultValue = (DefaultValueAttribute)property.Attributes[typeof(DefaultValueAttribute)];
+				if (defaultValue != null)
+					Assert.True(Equals(defaultValue.Value, property.GetValue(layout)), property.Name);
+			}
+
+			combo.Track();
+			Grid.UltraGridLayout grid = DesignerProxy.WebCombo.GetGrid(combo).DisplayLayout;
+			layout.XmlLoadOnDemandType = ComboLoadOnDemandType.Accumulative;
+			Assert.Equal(Grid.XmlLoadOnDemandType.Accumulative, grid.XmlLoadOnDemandType);
+			layout.RowSizing = Grid.AllowSizing.Free;
+			Assert.Equal(Grid.AllowSizing.Free, layout.AllowRowSizing);
+			layout.GridLines = Grid.UltraGridLines.None;
+			Assert.Equal(Grid.UltraGridLines.None, grid.GridLinesDefault);
+			layout.RowStyle.BackColor = Color.Red;
+			layout.Images.ImageDirectory = "/combo/images/";
+			Assert.Equal("/combo/images/", layout.ImageUrls.ImageDirectory);
+			layout.DropdownWidth = Unit.Pixel(400);
+
+			DropDownLayout loaded = Postback(combo).DropDownLayout;
+			Assert.Equal(ComboLoadOnDemandType.Accumulative, loaded.XmlLoadOnDemandType);
+			Assert.Equal(Grid.AllowSizing.Free, loaded.AllowRowSizing);
+			Assert.Equal(Grid.UltraGridLines.None, loaded.GridLines);
+			Assert.Equal(Color.Red, loaded.RowStyle.BackColor);
+			Assert.Equal("/combo/images/", loaded.ImageUrls.ImageDirectory);
+			Assert.Equal(Unit.Pixel(400), loaded.DropdownWidth);
+
+			loaded.XmlLoadOnDemandType = ComboLoadOnDemandType.Synchronous;
+			Assert.Equal(ComboLoadOnDemandType.Synchronous, loaded.XmlLoadOnDemandType);
+		}
+
+		[Fact]
+		public void PagingNeedsXmlHttpAndTurningItOnMakesTypeAheadExtended()
+		{
+			var combo = new WebCombo();
+			combo.DropDownLayout.Pager.AllowPaging = true;
+			Assert.False(combo.DropDownLayout.Pager.AllowPaging);
+
+			combo = new WebCombo { EnableXmlHTTP = true, ComboTypeAhead = TypeAhead.Suggest };
+			Assert.False(combo.DropDownLayout.Pager.AllowPaging);
+			combo.DropDownLayout.Pager.AllowPaging = true;
+			Assert.True(combo.DropDownLayout.Pager.AllowPaging);
+			Assert.Equal(TypeAhead.Extended, combo.ComboTypeAhead);
+		}
+
+		[Fact]
+		public void DesignerProxyGivesTheDropDownGrid()
+		{
+			var combo = new WebCombo();
+			Grid.UltraWebGrid grid = DesignerProxy.WebCombo.GetGrid(combo);
+			Assert.Same(grid.DisplayLayout.Pager, combo.DropDownLayout.Pager);
+			Assert.Same(grid, DesignerProxy.WebCombo.GetGrid(combo));
+		}
+
+		private class StyleRenderer : ComboRenderer
+		{
+			public StyleRenderer() : base(new WebCombo().rp) { }
+			public string Styles(System.Web.UI.WebControls.Style style) { return writeStyles(style, "|"); }
+			public string Margin(int level) { return writeMargin(level); }
+		}
+
+		[Fact]
+		public void RendererHelpersWriteColoursFontsAndMargins()
+		{
+			var style = new System.Web.UI.WebControls.Style { BackColor = Color.FromArgb(0x33, 0x66, 0x99), ForeColor = Color.Red, BorderStyle = BorderStyle.Dashed, Width = Unit.Pixel(80) };
+			style.Font.Name = "Arial";
+			style.Font.Underline = true;
+			style.Font.Strikeout = true;
+			var renderer = new StyleRenderer();
+			Assert.Equal(" font-family:Arial; | font-weight:normal;| text-decoration: underline line-through;| background:#336699;|"
+				+ " color:#FF0000;| border-style:dashed;| width:80px;|", renderer.Styles(style));
+			Assert.Equal(" background-Color:transparent;|", renderer.Styles(new System.Web.UI.WebControls.Style { BackColor = Color.Transparent }));
+			Assert.Equal("margin-left:6;", renderer.Margin(2));
+			renderer.Indentation = 0;
+			Assert.Equal("", renderer.Margin(2));
+		}
+
+		/// <summary>Requests and posts back the test application's page, in its own application domain.</summary>
+		public sealed class Host : MarshalByRefObject
+		{
+			public string Request(string page, string body)
+			{
+				var output = new StringWriter();
+				HttpRuntime.ProcessRequest(body == null ? new SimpleWorkerRequest(page, "", output) : new PostRequest(page, body, output));
+				return output.ToString();
+			}
+
+			private sealed class PostRequest : SimpleWorkerRequest
+			{
+				private readonly byte[] body;
+				public PostRequest(string page, string body, TextWriter output) : base(page, "", output) { this.body = Encoding.UTF8.GetBytes(body); }
+				public override string GetHttpVerbName() { return "POST"; }
+				public override byte[] GetPreloadedEntityBody() { return body; }
+				public override bool IsEntireEntityBodyIsPreloaded() { return true; }
+				public override string GetKnownRequestHeader(int index)
+				{
+					if (index == HeaderContentType)
+						return "application/x-www-form-urlencoded";
+					return index == HeaderContentLength ? body.Length.ToString() : base.GetKnownRequestHeader(index);
+				}
+			}
+		}
+
+		[Fact]
+		public void ComboOnAPageRendersItsHiddenFieldAndReadsItBackOnPostback()
+		{
+			string dir = Path.Combine(Path.GetTempPath(), "part016-" + Guid.NewGuid().ToString("N"));
+			Directory.CreateDirectory(Path.Combine(dir, "bin"));
+			foreach (Type type in new[] { typeof(Host), typeof(WebCombo), typeof(Grid.UltraWebGrid), typeof(ExpandEffectType), typeof(Infragistics.WebUI.Shared.Style),
+				typeof(Infragistics.Web.UI.Framework.UltraLicenseProvider), typeof(Infragistics.Win.MultiFileLicense.LicenseStatus) })
+				File.Copy(type.Assembly.Location, Path.Combine(dir, "bin", Path.GetFileName(type.Assembly.Location)));
+			File.WriteAllText(Path.Combine(dir, "combo.aspx"), "<%@ Page Language=\"C#\" %><%@ Register TagPrefix=\"ig\" Namespace=\"Infragistics.WebUI.WebCombo\" Assembly=\"WebUI.WebCombo\" %>"
+				+ "<form runat=\"server\"><ig:WebCombo ID=\"c1\" runat=\"server\" /></form>");
+
+			var host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), "/app", dir);
+			string first = host.Request("combo.aspx", null);
+			Assert.Contains("<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"\">", first);
+
+			var body = new StringBuilder("c1=" + HttpUtility.UrlEncode("SelectWhere\x0002Id=7"));
+			foreach (Match hidden in Regex.Matches(first, "<input type=\"hidden\" name=\"(__[A-Z]+)\" id=\"[^\"]*\" value=\"([^\"]*)\""))
+				body.Append('&').Append(hidden.Groups[1].Value).Append('=').Append(HttpUtility.UrlEncode(HttpUtility.HtmlDecode(hidden.Groups[2].Value)));
+			string second = host.Request("combo.aspx", body.ToString());
+			Directory.Delete(dir, true);
+			Assert.Contains("<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"SelectWhere\x0002Id=7\">", second);
+
+			var combo = new WebCombo { ID = "c2" };
+			((IPostBackDataHandler)combo).LoadPostData("c2", new NameValueCollection { { "c2", "SelectWhere\x0002Name = 'b'" } });
+			Assert.Equal("Name = 'b'", combo.PostedData["SelectWhere"]);
+		}
+	}
+}
