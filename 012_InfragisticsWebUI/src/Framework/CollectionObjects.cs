@@ -415,20 +415,4 @@ namespace Infragistics.Web.UI.Framework
 	}
 
 	#endregion // ContentOverflow
-
-	#region HierarchicalDataBoundControlMain
-
-	/// <summary>
-	/// A hierarchical data-bound control that creates the items of its collections.
-	/// </summary>
-	public abstract class HierarchicalDataBoundControlMain : HierarchicalDataBoundControl
-	{
-		protected HierarchicalDataBoundControlMain()
-		{
-		}
-
-		protected internal abstract HierarchicalUIObject CreateItem();
-	}
-
-	#endregion // HierarchicalDataBoundControlMain
 }

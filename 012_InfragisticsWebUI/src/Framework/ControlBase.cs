@@ -99,6 +99,28 @@ namespace Infragistics.Web.UI.Framework
 
 	#endregion // ClientEventsBase
 
+	#region ControlClientEvents
+
+	/// <summary>
+	/// The client events of a control whose client object raises only the one that every client
+	/// object raises: Initialize.
+	/// </summary>
+	public class ControlClientEvents : ClientEventsBase
+	{
+		/// <summary>
+		/// The handler called once the control's client object is set up.
+		/// </summary>
+		[DefaultValue("")]
+		[NotifyParentProperty(true)]
+		public string Initialize
+		{
+			get { return GetValue("Initialize", string.Empty); }
+			set { SetValue("Initialize", value); }
+		}
+	}
+
+	#endregion // ControlClientEvents
+
 	#region RendererBase
 
 	/// <summary>
@@ -131,6 +153,15 @@ namespace Infragistics.Web.UI.Framework
 		}
 
 		protected internal abstract void RenderContents(HtmlTextWriter writer);
+
+		/// <summary>
+		/// Adds the class attribute to the next tag, unless cssClass is empty.
+		/// </summary>
+		protected static void AddClass(HtmlTextWriter writer, string cssClass)
+		{
+			if (cssClass.Length > 0)
+				writer.AddAttribute(HtmlTextWriterAttribute.Class, cssClass);
+		}
 	}
 
 	#endregion // RendererBase
@@ -411,4 +442,27 @@ namespace Infragistics.Web.UI.Framework
 	}
 
 	#endregion // RunBot
+
+	#region StyleInfoRunBot
+
+	/// <summary>
+	/// The RunBot of a control that is styled by its own entry of the style info catalog.
+	/// </summary>
+	internal class StyleInfoRunBot : RunBot
+	{
+		private StyleInfoNames _styleInfo;
+
+		public StyleInfoRunBot(WebControl control, StyleInfoNames styleInfo)
+			: base(control)
+		{
+			_styleInfo = styleInfo;
+		}
+
+		public override AppStyleInfo AppStyleInfo
+		{
+			get { return StyleInfoCatalog.GetAppStyleInfo(_styleInfo); }
+		}
+	}
+
+	#endregion // StyleInfoRunBot
 }

@@ -129,12 +129,6 @@ namespace Infragistics.Web.UI.ListControls
 
 			writer.RenderEndTag();
 		}
-
-		private static void AddClass(HtmlTextWriter writer, string cssClass)
-		{
-			if (cssClass.Length > 0)
-				writer.AddAttribute(HtmlTextWriterAttribute.Class, cssClass);
-		}
 	}
 
 	#endregion // ImageViewerRenderer

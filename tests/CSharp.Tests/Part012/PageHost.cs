@@ -30,7 +30,7 @@ namespace CSharp.Tests.Part012
 		public static PageHost Start(string dir, params string[] pages)
 		{
 			Directory.CreateDirectory(Path.Combine(dir, "bin"));
-			foreach (Type type in new[] { typeof(PageHost), typeof(WebImageViewer), typeof(AppStylingManager), typeof(LicenseStatus) })
+			foreach (Type type in new[] { typeof(PageHost), typeof(WebImageViewer), typeof(AppStylingManager), typeof(LicenseStatus), typeof(Infragistics.Web.AppStylist.BaseControl) })
 				File.Copy(type.Assembly.Location, Path.Combine(dir, "bin", Path.GetFileName(type.Assembly.Location)));
 			File.WriteAllText(Path.Combine(dir, "web.config"), WebConfig);
 			for (int i = 0; i + 1 < pages.Length; i += 2)
@@ -47,13 +47,14 @@ namespace CSharp.Tests.Part012
 		}
 
 		/// <summary>
-		/// Posts the page back with the hidden fields of the response and the fields given.
+		/// Posts the page back with the fields given and the other hidden fields of the response.
 		/// </summary>
 		public string PostBack(string page, string response, string fields)
 		{
 			StringBuilder body = new StringBuilder(fields);
 			foreach (Match hidden in Regex.Matches(response, "<input type=\"hidden\" name=\"(__[A-Z]+)\" id=\"[^\"]*\" value=\"([^\"]*)\""))
-				body.Append('&').Append(hidden.Groups[1].Value).Append('=').Append(HttpUtility.UrlEncode(HttpUtility.HtmlDecode(hidden.Groups[2].Value)));
+				if (!fields.Contains(hidden.Groups[1].Value + "="))
+					body.Append('&').Append(hidden.Groups[1].Value).Append('=').Append(HttpUtility.UrlEncode(HttpUtility.HtmlDecode(hidden.Groups[2].Value)));
 
 			StringWriter output = new StringWriter();
 			HttpRuntime.ProcessRequest(new PostRequest(page, body.ToString(), output));

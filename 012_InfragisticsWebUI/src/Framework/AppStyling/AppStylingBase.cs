@@ -39,7 +39,10 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 	public enum StyleInfoNames
 	{
 		Shared = 0,
-		WebSpellChecker = 1
+		WebSpellChecker = 1,
+		WebDataGrid = 2,
+		WebDataTree = 3,
+		WebSlider = 4
 	}
 
 	#endregion // StyleInfoNames

@@ -1,3 +1,4 @@
+using System;
 using System.Globalization;
 
 namespace Infragistics.Web.UI.Framework.AppStyling
@@ -25,6 +26,37 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			DropDown = 15,			// Dropdown can be restyled for various things (borders mostly as the div only will show when dropped)
 			EditSelected = 16		// Edit field when in focus
 		}
+
+		// The roles of the grid, the tree and the slider. Each takes the shared role named in its
+		// comment as its base role (DataGridBaseRoles, DataTreeBaseRoles, SliderBaseRoles).
+		public enum DataGridRoles : int
+		{
+			Control = 0,			// Control: the grid's frame
+			HeaderCaption = 1,		// Header: a column's caption
+			Row = 2,				// Item
+			AltRow = 3,				// AlternateItem: every other row
+			RowSelector = 4,		// none: the cell in front of each row
+			Pager = 5,				// Footer: the row of page numbers
+			CurrentPage = 6			// SelectedState: the number of the page shown
+		}
+
+		public enum DataTreeRoles : int
+		{
+			Control = 0,			// Control
+			Node = 1				// Item: a node's text
+		}
+
+		public enum SliderRoles : int
+		{
+			Control = 0,			// Control
+			Track = 1,				// none: the bar the thumb moves along
+			Thumb = 2,				// none
+			Button = 3				// ButtonNormal: the minus and plus buttons
+		}
+
+		private static readonly int[] DataGridBaseRoles = { 0, 9, 1, 14, -1, 10, 7 };
+		private static readonly int[] DataTreeBaseRoles = { 0, 1 };
+		private static readonly int[] SliderBaseRoles = { 0, -1, -1, 2 };
 
 		// Name space for style info names -- this is the pattern that could be used to enumerate all style infos in other tools
 		public const string Shared_Control = "Control";
@@ -84,6 +116,19 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			return new AppStyleInfo("Shared", "ig_shared.css", "ig_", roleInfo);
 		}
 
+		/// <summary>
+		/// A control's entry: one role for each name of its roles enum, in the enum's order, with
+		/// the shared role of the same position in baseRoles as its base role.
+		/// </summary>
+		private static AppStyleInfo CreateStyleInfo(string name, string cssFileName, string cssPrefix, Type roles, int[] baseRoles)
+		{
+			string[] roleNames = Enum.GetNames(roles);
+			RoleInfo[] roleInfo = new RoleInfo[roleNames.Length];
+			for (int i = 0; i < roleInfo.Length; i++)
+				roleInfo[(int)Enum.Parse(roles, roleNames[i])] = new RoleInfo(roleNames[i], baseRoles[i], null, 0);
+			return new AppStyleInfo(name, cssFileName, cssPrefix, roleInfo);
+		}
+
 		private StyleInfoCatalog()
 		{
 		}
@@ -134,7 +179,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			if (result != null)
 				return result;
 
-			// Entries are built lazily and cached on first request. Only indexes 0 and 1 have a
+			// Entries are built lazily and cached on first request. Only indexes 0 to 4 have a
 			// builder, so every other index stays null.
 			switch (styleInfoIndex)
 			{
@@ -142,6 +187,12 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 					return catalog[styleInfoIndex] = StyleInfoCatalog.CreateSharedStyleInfo();
 				case 1: // WebSpellChecker (the spell checker dialog's sheet; its classes take the "igspell_" prefix)
 					return catalog[styleInfoIndex] = new AppStyleInfo("WebSpellChecker", "ig_spell.css", "igspell_", new RoleInfo[0]);
+				case 2:
+					return catalog[styleInfoIndex] = CreateStyleInfo("WebDataGrid", "ig_dataGrid.css", "igg_", typeof(DataGridRoles), DataGridBaseRoles);
+				case 3:
+					return catalog[styleInfoIndex] = CreateStyleInfo("WebDataTree", "ig_dataTree.css", "igdt_", typeof(DataTreeRoles), DataTreeBaseRoles);
+				case 4:
+					return catalog[styleInfoIndex] = CreateStyleInfo("WebSlider", "ig_slider.css", "igsli_", typeof(SliderRoles), SliderBaseRoles);
 			}
 
 			return null;
@@ -154,8 +205,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <returns>the style info item whose name matches or null if it can't be found</returns>
 		public static AppStyleInfo GetAppStyleInfo(string styleInfoName)
 		{
-			// The scan stops at the first slot that cannot be built. Only slots 0 and 1 can be built,
-			// so in practice only "Shared" and "WebSpellChecker" can ever be found.
+			// The scan stops at the first slot that cannot be built, so only the names of slots 0
+			// to 4 can ever be found.
 			for (int i = 0; i < catalog.Length; ++i)
 			{
 				AppStyleInfo si = catalog[i];
@@ -182,8 +233,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <returns>the style info item whose file name matches or null if it can't be found</returns>
 		public static AppStyleInfo GetAppStyleInfoFromFileName(string fileName)
 		{
-			// Same early stop as the name lookup: only ig_shared.css and ig_spell.css can match. The comparison is
-			// ordinal and case-sensitive.
+			// Same early stop as the name lookup. The comparison is ordinal and case-sensitive.
 			for (int i = 0; i < catalog.Length; ++i)
 			{
 				AppStyleInfo result = catalog[i];
