@@ -27,36 +27,37 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			EditSelected = 16		// Edit field when in focus
 		}
 
-		// The roles of the grid, the tree and the slider. Each takes the shared role named in its
-		// comment as its base role (DataGridBaseRoles, DataTreeBaseRoles, SliderBaseRoles).
+		// The roles of the grid, the tree and the slider, and the shared role each takes as its base
+		// role, by position (-1: none).
 		public enum DataGridRoles : int
 		{
-			Control = 0,			// Control: the grid's frame
-			HeaderCaption = 1,		// Header: a column's caption
-			Row = 2,				// Item
-			AltRow = 3,				// AlternateItem: every other row
-			RowSelector = 4,		// none: the cell in front of each row
-			Pager = 5,				// Footer: the row of page numbers
-			CurrentPage = 6			// SelectedState: the number of the page shown
+			Control = 0,			// the grid's frame
+			HeaderCaption = 1,		// a column's caption
+			Row = 2,
+			AltRow = 3,				// every other row
+			RowSelector = 4,		// the cell in front of each row
+			Pager = 5,				// the row of page numbers
+			CurrentPage = 6			// the number of the page shown
 		}
 
 		public enum DataTreeRoles : int
 		{
-			Control = 0,			// Control
-			Node = 1				// Item: a node's text
+			Control = 0,
+			Node = 1				// a node's text
 		}
 
 		public enum SliderRoles : int
 		{
-			Control = 0,			// Control
-			Track = 1,				// none: the bar the thumb moves along
-			Thumb = 2,				// none
-			Button = 3				// ButtonNormal: the minus and plus buttons
+			Control = 0,
+			Track = 1,				// the bar the thumb moves along
+			Thumb = 2,
+			Button = 3				// the minus and plus buttons
 		}
 
-		private static readonly int[] DataGridBaseRoles = { 0, 9, 1, 14, -1, 10, 7 };
-		private static readonly int[] DataTreeBaseRoles = { 0, 1 };
-		private static readonly int[] SliderBaseRoles = { 0, -1, -1, 2 };
+		private static readonly int[] DataGridBaseRoles = { (int)SharedRoles.Control, (int)SharedRoles.Header, (int)SharedRoles.Item,
+			(int)SharedRoles.AlternateItem, -1, (int)SharedRoles.Footer, (int)SharedRoles.SelectedState };
+		private static readonly int[] DataTreeBaseRoles = { (int)SharedRoles.Control, (int)SharedRoles.Item };
+		private static readonly int[] SliderBaseRoles = { (int)SharedRoles.Control, -1, -1, (int)SharedRoles.ButtonNormal };
 
 		// Name space for style info names -- this is the pattern that could be used to enumerate all style infos in other tools
 		public const string Shared_Control = "Control";
@@ -117,7 +118,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		}
 
 		/// <summary>
-		/// A control's entry: one role for each name of its roles enum, in the enum's order, with
+		/// A control's entry: a role for each name of its roles enum (whose values run from 0), with
 		/// the shared role of the same position in baseRoles as its base role.
 		/// </summary>
 		private static AppStyleInfo CreateStyleInfo(string name, string cssFileName, string cssPrefix, Type roles, int[] baseRoles)
@@ -125,7 +126,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			string[] roleNames = Enum.GetNames(roles);
 			RoleInfo[] roleInfo = new RoleInfo[roleNames.Length];
 			for (int i = 0; i < roleInfo.Length; i++)
-				roleInfo[(int)Enum.Parse(roles, roleNames[i])] = new RoleInfo(roleNames[i], baseRoles[i], null, 0);
+				roleInfo[i] = new RoleInfo(roleNames[i], baseRoles[i], null, 0);
 			return new AppStyleInfo(name, cssFileName, cssPrefix, roleInfo);
 		}
 
