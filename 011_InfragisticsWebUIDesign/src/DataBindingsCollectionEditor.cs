@@ -586,6 +586,7 @@ namespace Infragistics.Web.UI.Design
             resources.ApplyResources(this._schemaTreeView, "_schemaTreeView");
             this._schemaTreeView.HideSelection = false;
             this._schemaTreeView.Name = "_schemaTreeView";
+            this._schemaTreeView.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.treeView_AfterSelect);
             // 
             // panel2
             // 

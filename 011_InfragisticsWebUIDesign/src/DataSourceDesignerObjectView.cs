@@ -22,5 +22,16 @@ namespace Infragistics.Web.UI.Design
 		{
 		}
 		#endregion Constructor
+
+		/// <summary>
+		/// The designer view of a data source control is read through the
+		/// DesignerDataSourceViewAdapter, which takes its design-time rows.
+		/// </summary>
+		protected override DataSourceAdapter Analyze(object dataSource)
+		{
+			if (dataSource is System.Web.UI.Design.DesignerDataSourceView)
+				return new Infragistics.Web.UI.DesignerFx.DesignerDataSourceViewAdapter(this, dataSource);
+			return base.Analyze(dataSource);
+		}
 	}
 }

@@ -272,10 +272,10 @@ namespace Infragistics.Web.UI.Design
         /// <param name="control"></param>
         public static void ForceSerialization( System.Web.UI.Control control )
         {
-            // The editor types are looked up by name, so this method does nothing when they cannot
-            // be loaded in the current host.
-            Type iWebElementDesignerType = System.Type.GetType("Microsoft.Web.Design.Interop.IWebElementDesigner");
-            Type elementDesignerType = System.Type.GetType("Microsoft.Web.Design.ElementDesigner");
+            // The editor types are looked up by name among the loaded assemblies, so this method
+            // does nothing outside a host that has loaded them.
+            Type iWebElementDesignerType = FindLoadedType("Microsoft.Web.Design.Interop.IWebElementDesigner");
+            Type elementDesignerType = FindLoadedType("Microsoft.Web.Design.ElementDesigner");
 
             if ( null != iWebElementDesignerType && null != elementDesignerType )
             {
@@ -297,6 +297,21 @@ namespace Infragistics.Web.UI.Design
                         onSaveMethod.Invoke(designerObj, new object[] { } );
                 }
             }
+        }
+
+        /// <summary>
+        /// Finds a type of the designer host by its full name among the loaded assemblies, since
+        /// the host's assembly is not known here by name.
+        /// </summary>
+        private static Type FindLoadedType(string fullName)
+        {
+            foreach (Assembly assembly in AppDomain.CurrentDomain.GetAssemblies())
+            {
+                Type type = assembly.GetType(fullName);
+                if (type != null)
+                    return type;
+            }
+            return null;
         }
 
         #region DataSourceDesignerObject properties / methods
@@ -378,7 +393,9 @@ namespace Infragistics.Web.UI.Design
                     dataSource = dataSourceRecordList;
                 }
 
-                this.DataSourceDesignerObject.DataSource = dataSource;
+                // A data source control's designer view gives its sample rows through the
+                // DesignerDataSourceViewAdapter.
+                this.DataSourceDesignerObject.DataSource = (object)this.DesignerView ?? dataSource;
                 _dataSourceObjectValid = true;
             }
 

@@ -112,6 +112,7 @@ namespace Infragistics.Web.UI.DesignerFx
             if (Source == null) return;                
             
             CreateRecords(arguments);
+            Records.SelectArguments = arguments;
             // Must run after InitSchema, which sets data. It may be null when no sample data was
             // returned.
             Records.SetOriginalEnumerator(data);

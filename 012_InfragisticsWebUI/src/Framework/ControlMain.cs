@@ -59,12 +59,21 @@ namespace Infragistics.Web.UI.Framework
 		}
 
 		/// <summary>
+		/// Whether the control is drawn on a designer's surface; its site tells so where DesignMode
+		/// does not (Mono's DesignMode is always false).
+		/// </summary>
+		protected bool InDesigner
+		{
+			get { return DesignMode || (Site != null && Site.DesignMode); }
+		}
+
+		/// <summary>
 		/// In the designer, marks the element that the writer opens next as the designer region of
-		/// the given index.
+		/// the given index (the attribute is DesignerRegion.DesignerRegionAttributeName).
 		/// </summary>
 		protected void AddDesignerRegion(HtmlTextWriter writer, int region)
 		{
-			writer.AddAttribute(System.Web.UI.Design.DesignerRegion.DesignerRegionAttributeName, region.ToString(System.Globalization.CultureInfo.InvariantCulture));
+			writer.AddAttribute("_designerRegion", region.ToString(System.Globalization.CultureInfo.InvariantCulture));
 		}
 
 		public override void Dispose()

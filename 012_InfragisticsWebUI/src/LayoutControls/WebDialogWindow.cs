@@ -119,7 +119,7 @@ namespace Infragistics.Web.UI.LayoutControls
 
 		protected override void Render(HtmlTextWriter writer)
 		{
-			if (Modal && WindowState != DialogWindowState.Closed && !DesignMode)
+			if (Modal && WindowState != DialogWindowState.Closed && !InDesigner)
 			{
 				writer.AddStyleAttribute("position", "fixed");
 				writer.AddStyleAttribute("left", "0");
@@ -137,7 +137,7 @@ namespace Infragistics.Web.UI.LayoutControls
 		protected override void AddAttributesToRender(HtmlTextWriter writer)
 		{
 			base.AddAttributesToRender(writer);
-			if (DesignMode)
+			if (InDesigner)
 				return;
 
 			if (WindowState == DialogWindowState.Closed)
@@ -166,7 +166,7 @@ namespace Infragistics.Web.UI.LayoutControls
 		/// </summary>
 		protected override void RenderContents(HtmlTextWriter writer)
 		{
-			if (DesignMode && (DesignTimeMinimize || WindowState == DialogWindowState.Closed))
+			if (InDesigner && (DesignTimeMinimize || WindowState == DialogWindowState.Closed))
 			{
 				AddDesignerRegion(writer, 0);
 				writer.RenderBeginTag(HtmlTextWriterTag.Div);
@@ -183,9 +183,9 @@ namespace Infragistics.Web.UI.LayoutControls
 			RenderHeaderButton(writer, _header.CloseBox, "x", ref region);
 			writer.RenderEndTag();
 
-			if (WindowState == DialogWindowState.Minimized && !DesignMode)
+			if (WindowState == DialogWindowState.Minimized && !InDesigner)
 				writer.AddStyleAttribute(HtmlTextWriterStyle.Display, "none");
-			if (DesignMode && string.IsNullOrEmpty(_contentPane.ContentUrl))
+			if (InDesigner && string.IsNullOrEmpty(_contentPane.ContentUrl))
 				AddDesignerRegion(writer, region);
 			writer.RenderBeginTag(HtmlTextWriterTag.Div);
 			_contentPane.RenderControl(writer);
@@ -199,7 +199,7 @@ namespace Infragistics.Web.UI.LayoutControls
 		{
 			if (!button.Visible)
 				return;
-			if (DesignMode && button != _header.MaximizeBox)
+			if (InDesigner && button != _header.MaximizeBox)
 				AddDesignerRegion(writer, region++);
 			writer.RenderBeginTag(HtmlTextWriterTag.Span);
 			writer.Write(text);

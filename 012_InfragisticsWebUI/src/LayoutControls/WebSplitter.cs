@@ -93,7 +93,7 @@ namespace Infragistics.Web.UI.LayoutControls
 					writer.AddStyleAttribute("float", "left");
 				if (pane.Collapsed)
 					writer.AddStyleAttribute(HtmlTextWriterStyle.Display, "none");
-				if (DesignMode)
+				if (InDesigner)
 					AddDesignerRegion(writer, region++);
 				writer.RenderBeginTag(HtmlTextWriterTag.Div);
 				pane.RenderControl(writer);
@@ -126,7 +126,7 @@ namespace Infragistics.Web.UI.LayoutControls
 		/// </summary>
 		private void RenderCollapseButton(HtmlTextWriter writer, SplitterPane pane, ref int region)
 		{
-			if (DesignMode)
+			if (InDesigner)
 				AddDesignerRegion(writer, region++);
 			writer.RenderBeginTag(HtmlTextWriterTag.Span);
 			writer.Write(pane.Collapsed ? "+" : "-");
@@ -191,8 +191,16 @@ namespace Infragistics.Web.UI.LayoutControls
 		public SplitterPane Add()
 		{
 			SplitterPane pane = new SplitterPane();
-			InternalAdd(pane);
+			Add(pane);
 			return pane;
+		}
+
+		/// <summary>
+		/// Adds a pane at the end, as the page does with the panes of its markup.
+		/// </summary>
+		public int Add(SplitterPane pane)
+		{
+			return InternalAdd(pane);
 		}
 
 		public void Remove(SplitterPane pane)
@@ -201,11 +209,11 @@ namespace Infragistics.Web.UI.LayoutControls
 		}
 
 		/// <summary>
-		/// Adds a pane of the page's markup (the page parser and the designer add through IList).
+		/// The designer and a page parsed at run time add through IList.
 		/// </summary>
 		int IList.Add(object value)
 		{
-			return InternalAdd((SplitterPane)value);
+			return Add((SplitterPane)value);
 		}
 
 		protected internal override ICollectionObject CreateCollectionObject(string objectType)

@@ -29,7 +29,7 @@ namespace Infragistics.Web.UI.Framework.Data
 
         // Constructors
 		public DataSourceObjectView()
-            : base(null, string.Empty)
+            : base(new DataSourceObject(), string.Empty)
         {
         }
 
