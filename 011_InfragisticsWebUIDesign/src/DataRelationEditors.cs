@@ -5,9 +5,9 @@ using System.Windows.Forms;
 namespace Infragistics.Web.UI.Design
 {
 	/// <summary>
-	/// Base of the editors that add a data view or a data relation to a control whose designer
-	/// keeps them (IProvideDataRelationInfo): labelled fields, taken when the editor's form closes
-	/// with OK.
+	/// Base of the editors of the data views of a control and the relations between them, which
+	/// its designer keeps (IProvideDataRelationInfo): labelled fields, which the editors that add a
+	/// view or a relation take when the editor's form closes with OK.
 	/// </summary>
 	public abstract class DataRelationEditorBase : DesignerUserControlBase
 	{

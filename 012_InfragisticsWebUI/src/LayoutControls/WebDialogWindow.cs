@@ -121,17 +121,25 @@ namespace Infragistics.Web.UI.LayoutControls
 		{
 			if (Modal && WindowState != DialogWindowState.Closed && !InDesigner)
 			{
-				writer.AddStyleAttribute("position", "fixed");
-				writer.AddStyleAttribute("left", "0");
-				writer.AddStyleAttribute("top", "0");
-				writer.AddStyleAttribute(HtmlTextWriterStyle.Width, "100%");
-				writer.AddStyleAttribute(HtmlTextWriterStyle.Height, "100%");
+				AddPageCoverStyle(writer);
 				writer.AddStyleAttribute(HtmlTextWriterStyle.BackgroundColor, "#808080");
 				writer.AddStyleAttribute("opacity", "0.5");
 				writer.RenderBeginTag(HtmlTextWriterTag.Div);
 				writer.RenderEndTag();
 			}
 			base.Render(writer);
+		}
+
+		/// <summary>
+		/// Makes the element that the writer opens next cover the page.
+		/// </summary>
+		private static void AddPageCoverStyle(HtmlTextWriter writer)
+		{
+			writer.AddStyleAttribute("position", "fixed");
+			writer.AddStyleAttribute("left", "0");
+			writer.AddStyleAttribute("top", "0");
+			writer.AddStyleAttribute(HtmlTextWriterStyle.Width, "100%");
+			writer.AddStyleAttribute(HtmlTextWriterStyle.Height, "100%");
 		}
 
 		protected override void AddAttributesToRender(HtmlTextWriter writer)
@@ -143,13 +151,7 @@ namespace Infragistics.Web.UI.LayoutControls
 			if (WindowState == DialogWindowState.Closed)
 				writer.AddStyleAttribute(HtmlTextWriterStyle.Display, "none");
 			if (WindowState == DialogWindowState.Maximized)
-			{
-				writer.AddStyleAttribute("position", "fixed");
-				writer.AddStyleAttribute("left", "0");
-				writer.AddStyleAttribute("top", "0");
-				writer.AddStyleAttribute(HtmlTextWriterStyle.Width, "100%");
-				writer.AddStyleAttribute(HtmlTextWriterStyle.Height, "100%");
-			}
+				AddPageCoverStyle(writer);
 			else if (InitialLocation == DialogWindowPosition.Centered)
 			{
 				writer.AddStyleAttribute("position", "fixed");

@@ -46,6 +46,18 @@ namespace CSharp.Tests.Part011
 		}
 
 		[Fact]
+		public void ControlsNameTheDesignersThatTheHostMakesForThem()
+		{
+			Type[] controls = { typeof(WebSplitter), typeof(WebDialogWindow), typeof(Infragistics.Web.UI.ListControls.ListControl), typeof(Infragistics.Web.UI.ListControls.WebImageViewer) };
+			Type[] designers = { typeof(SplitterDesigner), typeof(DialogWindowDesigner), typeof(ListDesigner), typeof(ImageViewerDesigner) };
+			for (int i = 0; i < controls.Length; i++)
+			{
+				DesignerAttribute designer = (DesignerAttribute)TypeDescriptor.GetAttributes(controls[i])[typeof(DesignerAttribute)];
+				Assert.Same(designers[i], Type.GetType(designer.DesignerTypeName, true));
+			}
+		}
+
+		[Fact]
 		public void SplitterDesignTemplateNestsATwoPaneSplitterWhosePanesAndButtonsAreTheDesignerRegions()
 		{
 			Control pane = new Control();
