@@ -5,7 +5,6 @@ using System.Linq;
 using System.Text.RegularExpressions;
 using System.Web.UI;
 using System.Windows.Forms;
-using CSharp.Tests.Part012;
 using Infragistics.Web.AppStylist;
 using Infragistics.Web.UI;
 using Xunit;

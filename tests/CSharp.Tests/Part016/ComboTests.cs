@@ -5,10 +5,7 @@ using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Reflection;
-using System.Text;
-using System.Text.RegularExpressions;
 using System.Web;
-using System.Web.Hosting;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using Infragistics.WebUI.WebCombo;
@@ -163,51 +160,16 @@ namespace CSharp.Tests.Part016
 			Assert.Equal("", renderer.Margin(2));
 		}
 
-		/// <summary>Requests and posts back the test application's page, in its own application domain.</summary>
-		public sealed class Host : MarshalByRefObject
-		{
-			public string Request(string page, string body)
-			{
-				var output = new StringWriter();
-				HttpRuntime.ProcessRequest(body == null ? new SimpleWorkerRequest(page, "", output) : new PostRequest(page, body, output));
-				return output.ToString();
-			}
-
-			private sealed class PostRequest : SimpleWorkerRequest
-			{
-				private readonly byte[] body;
-				public PostRequest(string page, string body, TextWriter output) : base(page, "", output) { this.body = Encoding.UTF8.GetBytes(body); }
-				public override string GetHttpVerbName() { return "POST"; }
-				public override byte[] GetPreloadedEntityBody() { return body; }
-				public override bool IsEntireEntityBodyIsPreloaded() { return true; }
-				public override string GetKnownRequestHeader(int index)
-				{
-					if (index == HeaderContentType)
-						return "application/x-www-form-urlencoded";
-					return index == HeaderContentLength ? body.Length.ToString() : base.GetKnownRequestHeader(index);
-				}
-			}
-		}
-
 		[Fact]
 		public void ComboOnAPageRendersItsHiddenFieldAndReadsItBackOnPostback()
 		{
 			string dir = Path.Combine(Path.GetTempPath(), "part016-" + Guid.NewGuid().ToString("N"));
-			Directory.CreateDirectory(Path.Combine(dir, "bin"));
-			foreach (Type type in new[] { typeof(Host), typeof(WebCombo), typeof(Grid.UltraWebGrid), typeof(ExpandEffectType), typeof(Infragistics.WebUI.Shared.Style),
-				typeof(Infragistics.Web.UI.Framework.UltraLicenseProvider), typeof(Infragistics.Win.MultiFileLicense.LicenseStatus) })
-				File.Copy(type.Assembly.Location, Path.Combine(dir, "bin", Path.GetFileName(type.Assembly.Location)));
-			File.WriteAllText(Path.Combine(dir, "combo.aspx"), "<%@ Page Language=\"C#\" %><%@ Register TagPrefix=\"ig\" Namespace=\"Infragistics.WebUI.WebCombo\" Assembly=\"WebUI.WebCombo\" %>"
-				+ "<form runat=\"server\"><ig:WebCombo ID=\"c1\" runat=\"server\" /></form>");
-
-			var host = (Host)ApplicationHost.CreateApplicationHost(typeof(Host), "/app", dir);
-			string first = host.Request("combo.aspx", null);
+			PageHost host = PageHost.Start(dir, "combo.aspx", "<%@ Register TagPrefix=\"ic\" Namespace=\"Infragistics.WebUI.WebCombo\" Assembly=\"WebUI.WebCombo\" %>"
+				+ "<form runat=\"server\"><ic:WebCombo ID=\"c1\" runat=\"server\" /></form>");
+			string first = host.Get("combo.aspx");
 			Assert.Contains("<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"\">", first);
 
-			var body = new StringBuilder("c1=" + HttpUtility.UrlEncode("SelectWhere\x0002Id=7"));
-			foreach (Match hidden in Regex.Matches(first, "<input type=\"hidden\" name=\"(__[A-Z]+)\" id=\"[^\"]*\" value=\"([^\"]*)\""))
-				body.Append('&').Append(hidden.Groups[1].Value).Append('=').Append(HttpUtility.UrlEncode(HttpUtility.HtmlDecode(hidden.Groups[2].Value)));
-			string second = host.Request("combo.aspx", body.ToString());
+			string second = host.PostBack("combo.aspx", first, "c1=" + HttpUtility.UrlEncode("SelectWhere\x0002Id=7"));
 			Directory.Delete(dir, true);
 			Assert.Contains("<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"SelectWhere\x0002Id=7\">", second);
 

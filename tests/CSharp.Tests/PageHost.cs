@@ -8,10 +8,10 @@ using Infragistics.Web.UI.ListControls;
 using Infragistics.Win.MultiFileLicense;
 using Infragistics.WebUI.Shared.AppStyling;
 
-namespace CSharp.Tests.Part012
+namespace CSharp.Tests
 {
 	/// <summary>
-	/// A web application of the part's controls, run in its own application domain: pages are
+	/// A web application of the parts' controls, run in its own application domain: pages are
 	/// requested, and posted back with the hidden fields of their last response.
 	/// </summary>
 	public sealed class PageHost : MarshalByRefObject
@@ -30,7 +30,8 @@ namespace CSharp.Tests.Part012
 		public static PageHost Start(string dir, params string[] pages)
 		{
 			Directory.CreateDirectory(Path.Combine(dir, "bin"));
-			foreach (Type type in new[] { typeof(PageHost), typeof(WebImageViewer), typeof(AppStylingManager), typeof(LicenseStatus), typeof(Infragistics.Web.AppStylist.BaseControl) })
+			foreach (Type type in new[] { typeof(PageHost), typeof(WebImageViewer), typeof(AppStylingManager), typeof(LicenseStatus), typeof(Infragistics.Web.AppStylist.BaseControl),
+				typeof(Infragistics.WebUI.WebCombo.WebCombo), typeof(Infragistics.WebUI.UltraWebGrid.UltraWebGrid), typeof(Infragistics.WebUI.WebDropDown.ExpandEffectType) })
 				File.Copy(type.Assembly.Location, Path.Combine(dir, "bin", Path.GetFileName(type.Assembly.Location)));
 			File.WriteAllText(Path.Combine(dir, "web.config"), WebConfig);
 			for (int i = 0; i + 1 < pages.Length; i += 2)
