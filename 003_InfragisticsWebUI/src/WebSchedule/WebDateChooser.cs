@@ -147,6 +147,19 @@ namespace Infragistics.WebUI.WebSchedule
 				this.VisibleMonthChanged(this, e);
 		}
 
+		/// <summary>
+		/// Writes the field that carries the client state XML, posted back under the chooser's
+		/// name, before the calendar.
+		/// </summary>
+		protected override void RenderContents(HtmlTextWriter writer)
+		{
+			writer.AddAttribute(HtmlTextWriterAttribute.Type, "hidden");
+			writer.AddAttribute(HtmlTextWriterAttribute.Name, this.UniqueID);
+			writer.RenderBeginTag(HtmlTextWriterTag.Input);
+			writer.RenderEndTag();
+			base.RenderContents(writer);
+		}
+
 		bool IPostBackDataHandler.LoadPostData(string postDataKey, NameValueCollection postCollection)
 		{
 			WebCalendar.LoadClientState(this, postDataKey, postCollection);

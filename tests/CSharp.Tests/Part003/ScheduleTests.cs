@@ -106,8 +106,12 @@ namespace CSharp.Tests.Part003
 		[Fact]
 		public void PostedClientStateRaisesChangeEventsOnlyOnChange()
 		{
-			var chooser = new WebDateChooser();
+			var chooser = new WebDateChooser { ID = "dc" };
 			chooser.Value = new DateTime(2008, 3, 1);
+			// The page hands the field posted under the chooser's name to LoadPostData.
+			var html = new System.IO.StringWriter();
+			chooser.RenderControl(new HtmlTextWriter(html));
+			Assert.Contains("<input type=\"hidden\" name=\"dc\" />", html.ToString());
 			var seen = new List<string>();
 			chooser.ValueChanged += (s, e) => seen.Add("value " + e.OldValue.ToString("MM-dd") + ">" + e.Value.ToString("MM-dd") + (s == chooser && e.Calendar == chooser.Calendar));
 			chooser.VisibleMonthChanged += (s, e) => seen.Add("month " + e.OldValue.ToString("MM-dd") + ">" + e.Value.ToString("MM-dd"));
