@@ -26,7 +26,10 @@ namespace Infragistics.Win.Misc
 				if (value != null)
 				{
 					value.ApplyTo(this);
-					if (!value.BorderColor.IsEmpty)
+					// A flat button's border takes no transparent colour: a transparent border is none.
+					if (!value.BorderColor.IsEmpty && value.BorderColor.A == 0)
+						FlatAppearance.BorderSize = 0;
+					else if (!value.BorderColor.IsEmpty)
 						FlatAppearance.BorderColor = value.BorderColor;
 				}
 			}

@@ -3,6 +3,7 @@ using System.Collections;
 using System.IO;
 
 using Infragistics.Web.AppStyling.CSS;
+using Infragistics.Web.UI.Framework.AppStyling;
 
 namespace Infragistics.Web.AppStyling
 {
@@ -105,13 +106,17 @@ namespace Infragistics.Web.AppStyling
 
         /// <summary>
         /// Writes the role's CSS file, with an empty class for each of the role's class names, and
-        /// adds it to RoleStyles.
+        /// adds it to RoleStyles. The set's name takes the place of the catalog's place holder, as
+        /// the controls name their classes; the Default set adds no name.
         /// </summary>
         internal StyleFile CreateAddStyleFile( StyleInfoHelper styleInfoHelper )
         {
             Directory.CreateDirectory( this.FolderPath );
             string path = Path.Combine( this.FolderPath, styleInfoHelper.CssFileName );
-            File.WriteAllText( path, new StyleSheet( styleInfoHelper.ClassNames ).ToString() );
+            string setName = string.Equals( this.name, "Default", StringComparison.OrdinalIgnoreCase ) ? string.Empty : this.name;
+            string[] classNames = Array.ConvertAll( styleInfoHelper.ClassNames,
+                name => name.Replace( StyleInfoCatalog.SelectorStyleSetNamePlaceHolder, setName ) );
+            File.WriteAllText( path, new StyleSheet( classNames ).ToString() );
 
             StyleFile styleFile = new StyleFile( path );
             this.RoleStyles.Add( styleFile );

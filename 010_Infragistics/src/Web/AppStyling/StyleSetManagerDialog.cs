@@ -1028,9 +1028,9 @@ namespace Infragistics.Web.AppStyling
         #region ultraToolbarsManager1_ToolClick
         private void ultraToolbarsManager1_ToolClick( object sender, Infragistics.Win.UltraWinToolbars.ToolClickEventArgs e )
         {
-            // Validate runs the name box's Validating handler first. A pending rename is applied
-            // before Add or Remove, or it blocks them if it fails.
-            bool isValid = this.Validate();
+            // ValidateChildren runs the name box's Validating handler first (Mono's Validate raises
+            // none). A pending rename is applied before Add or Remove, or it blocks them if it fails.
+            bool isValid = this.ValidateChildren( ValidationConstraints.Enabled );
             if (isValid == false)
                 return;
 
@@ -1051,9 +1051,17 @@ namespace Infragistics.Web.AppStyling
         {
             bool promptedUser = false;
 
+            // With no set selected there is nothing to create or remove.
+            if (this.SelectedStyleSet == null)
+            {
+                this.DialogResult = DialogResult.OK;
+                this.Hide();
+                return;
+            }
+
             // This needs to be the ActualLocationResolved, not the ActualLocation because the ActualLocation may be an absolute url or may be relative to the web root,
             // but File.Exists and other file methods do not understand those...
-            string styleSetPath = this.ApplicationStyleLibrary.ActualLocationResolved + "\\" + this.SelectedStyleSet.Name;
+            string styleSetPath = System.IO.Path.Combine( this.ApplicationStyleLibrary.ActualLocationResolved, this.SelectedStyleSet.Name );
 
             // Enumerate control state.
             foreach (UltraListViewItem item in this.lvComponentRoles.Items)
@@ -1064,7 +1072,7 @@ namespace Infragistics.Web.AppStyling
 
                 // Example: with a resolved location of C:\site\res, a set named Blue and a CSS
                 // file name of grid.css, the path is C:\site\res\Blue\grid.css.
-                string cssFilePath = styleSetPath + "\\" + info.StyleInfoHelper.CssFileName;
+                string cssFilePath = System.IO.Path.Combine( styleSetPath, info.StyleInfoHelper.CssFileName );
 
                 // If user checked to have a css file created for this component role - Create it.
                 if (item.CheckState == CheckState.Checked)
@@ -1128,7 +1136,7 @@ namespace Infragistics.Web.AppStyling
                                     // Example: with a resolved location of C:\site\res and a set
                                     // named Blue, images are looked for under
                                     // C:\site\res\Blue\images\.
-                                    string imageFilePath = styleSetPath + "\\images\\" + imageInfo.FileName;
+                                    string imageFilePath = System.IO.Path.Combine( styleSetPath, "images", imageInfo.FileName );
 
                                     if (System.IO.File.Exists( imageFilePath ))
                                     {
@@ -1165,9 +1173,9 @@ namespace Infragistics.Web.AppStyling
                 return;
 
             Infragistics.Win.UltraWinEditors.UltraTextEditor textEditor = sender as Infragistics.Win.UltraWinEditors.UltraTextEditor;
-            // The name box is enabled only while a set is selected, so SelectedStyleSet is
-            // expected to be non-null here.
-            if (this.SelectedStyleSet.Name == textEditor.Text)
+            // Mono validates the name box also while it is disabled (on closing), when no set
+            // may be selected: then there is nothing to rename.
+            if (this.SelectedStyleSet == null || this.SelectedStyleSet.Name == textEditor.Text)
                 return;
 
             bool renamedSuccessfully = this.AppStylistSupport.RenameStyleSet( this.SelectedStyleSet, textEditor.Text );
