@@ -9,18 +9,9 @@ using Xunit;
 namespace CSharp.Tests.Part010
 {
 	/// <summary>
-	/// The dialog's message loop runs alone: Windows Forms on other test threads could stall it.
-	/// </summary>
-	[CollectionDefinition("Part010 dialog on screen", DisableParallelization = true)]
-	public class OnScreen
-	{
-	}
-
-	/// <summary>
 	/// The style set manager as its start builds it, worked on screen as a user would: tool
 	/// buttons, the name box, the role checks, OK and the confirmation.
 	/// </summary>
-	[Collection("Part010 dialog on screen")]
 	public class StyleSetManagerTests
 	{
 		static Control Find( Form dialog, string name) => dialog.Controls.Find( name, true)[0];
