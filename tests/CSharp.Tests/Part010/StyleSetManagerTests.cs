@@ -21,6 +21,18 @@ namespace CSharp.Tests.Part010
 		static void Check( Form dialog, string role, bool check) =>
 			((UltraListView)Find( dialog, "lvComponentRoles")).Items.Cast<UltraListViewItem>().Single( i => i.Key == role).CheckState = check ? CheckState.Checked : CheckState.Unchecked;
 
+		static string Checked( Form dialog) => string.Join( ",", ((UltraListView)Find( dialog, "lvComponentRoles")).Items.Cast<UltraListViewItem>()
+			.Where( i => i.CheckState == CheckState.Checked).Select( i => i.Key));
+
+		static void Select( Form dialog, string set)
+		{
+			ListBox sets = Descendants( dialog).OfType<ListBox>().Single();
+			sets.SelectedIndex = sets.Items.Cast<object>().Select( i => i.ToString()).ToList().IndexOf( set);
+		}
+
+		static System.Collections.Generic.IEnumerable<Control> Descendants( Control parent) =>
+			parent.Controls.Cast<Control>().SelectMany( c => new[] { c }.Concat( Descendants( c)));
+
 		static string Sets( string library) => string.Join( ",", Directory.GetDirectories( library).Select( Path.GetFileName).OrderBy( n => n));
 
 		/// <summary>
@@ -68,7 +80,13 @@ namespace CSharp.Tests.Part010
 				Assert.Contains( ".igg_BlueControl", css);
 				Assert.Contains( ".igg_BlueRowSelector", css);
 
-				// The next start on Blue shows the grid checked; unchecked, OK asks before deleting.
+				// The next start on Blue shows the grid checked. Each set selected shows its own
+				// roles: Harbor none, Meadow its slider alone; unchecked, OK asks and deletes there only.
+				string sliderCss = Path.Combine( library, "Meadow", "ig_slider.css");
+				Directory.CreateDirectory( Path.Combine( library, "Harbor"));
+				Directory.CreateDirectory( Path.Combine( library, "Meadow"));
+				File.WriteAllText( sliderCss, "");
+				File.Copy( sliderCss, Path.Combine( library, "Blue", "ig_slider.css"));
 				dialog = StyleSetManager.CreateDialog( library, "Blue");
 				Timer confirm = new Timer { Interval = 100 };
 				confirm.Tick += delegate
@@ -80,14 +98,24 @@ namespace CSharp.Tests.Part010
 							yes.PerformClick();
 						}
 				};
+				string onBlue = null, onHarbor = null, onMeadow = null;
 				Assert.Equal( DialogResult.OK, Show( dialog, () =>
 				{
-					Assert.Equal( CheckState.Checked, ((UltraListView)Find( dialog, "lvComponentRoles")).Items.Cast<UltraListViewItem>().Single( i => i.Key == "WebDataGrid").CheckState);
-					Check( dialog, "WebDataGrid", false);
+					onBlue = Checked( dialog);
+					Select( dialog, "Harbor");
+					onHarbor = Checked( dialog);
+					Select( dialog, "Meadow");
+					onMeadow = Checked( dialog);
+					Check( dialog, "WebSlider", false);
 					confirm.Start();
 					((Button)Find( dialog, "btnOK")).PerformClick();
 				}));
-				Assert.False( File.Exists( gridCss));
+				Assert.Equal( "WebDataGrid,WebSlider", onBlue);
+				Assert.Equal( "", onHarbor);
+				Assert.Equal( "WebSlider", onMeadow);
+				Assert.False( File.Exists( sliderCss));
+				Assert.True( File.Exists( gridCss));
+				Assert.True( File.Exists( Path.Combine( library, "Blue", "ig_slider.css")));
 			}
 			finally
 			{

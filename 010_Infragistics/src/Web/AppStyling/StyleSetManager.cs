@@ -1,5 +1,4 @@
 using System;
-using System.IO;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
 
@@ -35,8 +34,7 @@ namespace Infragistics.Web.AppStyling
         }
 
         /// <summary>
-        /// The dialog on the library, opening on the named style set. A role counts as styled when
-        /// that set holds its CSS file.
+        /// The dialog on the library, opening on the named style set.
         /// </summary>
         internal static StyleSetManagerDialog CreateDialog( string libraryPath, string styleSetName )
         {
@@ -50,9 +48,9 @@ namespace Infragistics.Web.AppStyling
 
             ISupportAppStylist[] providers = { new Infragistics.Web.AppStylist.WebDataGrid(),
                 new Infragistics.Web.AppStylist.Preview.WebDataTree(), new Infragistics.Web.AppStylist.Preview.WebSlider() };
-            library.ComponentRoles.Add( CreateRole( StyleInfoCatalog.GetAppStyleInfo( StyleInfoNames.Shared ), new string[0], appStylistSupport.SelectedStyleSet ) );
+            library.ComponentRoles.Add( CreateRole( StyleInfoCatalog.GetAppStyleInfo( StyleInfoNames.Shared ), new string[0] ) );
             foreach (ISupportAppStylist provider in providers)
-                library.ComponentRoles.Add( CreateRole( provider.StyleInfo, provider.EmbeddedBGImageNames, appStylistSupport.SelectedStyleSet ) );
+                library.ComponentRoles.Add( CreateRole( provider.StyleInfo, provider.EmbeddedBGImageNames ) );
 
             return new StyleSetManagerDialog( appStylistSupport );
         }
@@ -61,7 +59,7 @@ namespace Infragistics.Web.AppStyling
         /// A role whose classes are the style info's prefix, the style set's name (as a place
         /// holder) and each of its role names, as the controls name them on a page.
         /// </summary>
-        private static ComponentRoleInfo CreateRole( AppStyleInfo styleInfo, string[] imageNames, StyleSetSettings styleSet )
+        private static ComponentRoleInfo CreateRole( AppStyleInfo styleInfo, string[] imageNames )
         {
             RoleInfo[] roles = styleInfo.RoleInfo();
             string[] classNames = new string[roles.Length];
@@ -71,7 +69,6 @@ namespace Infragistics.Web.AppStyling
             ComponentRoleInfo role = new ComponentRoleInfo( styleInfo.StyleInfoName, new StyleInfoHelper( styleInfo.CssFileName, classNames ) );
             foreach (string imageName in imageNames)
                 role.ImageInfoList.Add( new ImageInfo( imageName ) );
-            role.Enabled = styleSet != null && File.Exists( Path.Combine( styleSet.FolderPath, styleInfo.CssFileName ) );
             return role;
         }
     }

@@ -866,8 +866,9 @@ namespace Infragistics.Web.AppStyling
                     foreach (UltraListViewItem item in this.lvComponentRoles.Items)
                     {
                         ComponentRoleInfo info = item.Tag as ComponentRoleInfo;
-                        // The check state comes from the role's own Enabled flag, not from the
-                        // selected set, so every set shows the same checks.
+                        // A role is enabled in the selected set when the set holds its CSS file,
+                        // and its check shows that.
+                        info.Enabled = System.IO.File.Exists( System.IO.Path.Combine( styleSetSettings.FolderPath, info.StyleInfoHelper.CssFileName ) );
                         if (info.Enabled)
                             item.CheckState = CheckState.Checked;
                         else
