@@ -31,7 +31,8 @@ namespace CSharp.Tests
 		{
 			Directory.CreateDirectory(Path.Combine(dir, "bin"));
 			foreach (Type type in new[] { typeof(PageHost), typeof(WebImageViewer), typeof(AppStylingManager), typeof(LicenseStatus), typeof(Infragistics.Web.AppStylist.BaseControl),
-				typeof(Infragistics.WebUI.WebCombo.WebCombo), typeof(Infragistics.WebUI.UltraWebGrid.UltraWebGrid), typeof(Infragistics.WebUI.WebDropDown.ExpandEffectType) })
+				typeof(Infragistics.WebUI.WebCombo.WebCombo), typeof(Infragistics.WebUI.UltraWebGrid.UltraWebGrid), typeof(Infragistics.WebUI.WebDropDown.ExpandEffectType),
+				typeof(Infragistics.WebUI.UltraWebListbar.UltraWebListbar) })
 				File.Copy(type.Assembly.Location, Path.Combine(dir, "bin", Path.GetFileName(type.Assembly.Location)));
 			File.WriteAllText(Path.Combine(dir, "web.config"), WebConfig);
 			for (int i = 0; i + 1 < pages.Length; i += 2)

@@ -6,7 +6,8 @@ using Infragistics.WebUI.Shared;
 namespace Infragistics.WebUI.UltraWebListbar
 {
 	/// <summary>
-	/// A group of an <see cref="UltraWebListbar"/>: a header with its text, and the items under it.
+	/// A group of an <see cref="UltraWebListbar"/>: a header with its text and style, and the items
+	/// under it.
 	/// </summary>
 	[ParseChildren(true)]
 	public class Group : WebComponentBase
@@ -16,6 +17,7 @@ namespace Infragistics.WebUI.UltraWebListbar
 		/// </summary>
 		internal Groups ownerGroups;
 		private Items items;
+		private HeaderStyle headerStyle;
 
 		/// <summary>
 		/// Gets or sets the text shown in the group's header.
@@ -57,6 +59,25 @@ namespace Infragistics.WebUI.UltraWebListbar
 		}
 
 		/// <summary>
+		/// Gets the style and images of the group's header.
+		/// </summary>
+		[PersistenceMode(PersistenceMode.InnerProperty),
+		DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		public HeaderStyle HeaderStyle
+		{
+			get
+			{
+				if (this.headerStyle == null)
+				{
+					this.headerStyle = new HeaderStyle();
+					if (this.IsTrackingViewState)
+						((IStateManager)this.headerStyle).TrackViewState();
+				}
+				return this.headerStyle;
+			}
+		}
+
+		/// <summary>
 		/// Gets the position of the group in its listbar's groups; -1 when it is in none.
 		/// </summary>
 		[Browsable(false),
@@ -83,7 +104,8 @@ namespace Infragistics.WebUI.UltraWebListbar
 		{
 			foreach (string key in this.ViewState.Keys)
 				this.ViewState.SetItemDirty(key, true);
-			return new object[] { base.SaveViewState(), this.items != null ? ((IStateManager)this.items).SaveViewState() : null };
+			return new object[] { base.SaveViewState(), this.items != null ? ((IStateManager)this.items).SaveViewState() : null,
+				this.headerStyle != null ? ((IStateManager)this.headerStyle).SaveViewState() : null };
 		}
 
 		protected override void LoadViewState(object savedState)
@@ -94,6 +116,8 @@ namespace Infragistics.WebUI.UltraWebListbar
 			base.LoadViewState(list[0]);
 			if (list[1] != null)
 				((IStateManager)this.Items).LoadViewState(list[1]);
+			if (list[2] != null)
+				((IStateManager)this.HeaderStyle).LoadViewState(list[2]);
 		}
 
 		protected override void TrackViewState()
@@ -101,6 +125,8 @@ namespace Infragistics.WebUI.UltraWebListbar
 			base.TrackViewState();
 			if (this.items != null)
 				((IStateManager)this.items).TrackViewState();
+			if (this.headerStyle != null)
+				((IStateManager)this.headerStyle).TrackViewState();
 		}
 	}
 }

@@ -98,13 +98,40 @@ namespace Infragistics.WebUI.UltraWebListbar
 			{
 				writer.AddAttribute(HtmlTextWriterAttribute.Id, this.ClientID + "_Group_" + group.Index);
 				writer.RenderBeginTag(HtmlTextWriterTag.Div);
-				writer.RenderBeginTag(HtmlTextWriterTag.Div);
-				writer.WriteEncodedText(group.Text);
-				writer.RenderEndTag();
+				this.RenderHeader(writer, group.HeaderStyle, group.Text);
 				foreach (Item item in group.Items)
 					this.RenderItem(writer, item);
 				writer.RenderEndTag();
 			}
+		}
+
+		/// <summary>
+		/// Writes a group's header as a div with the header style's class and CSS, its text, and the
+		/// images that are set: the corners at its ends, the header image before the text and the
+		/// expansion indicator after it.
+		/// </summary>
+		private void RenderHeader(HtmlTextWriter writer, HeaderStyle header, string text)
+		{
+			if (header.HasStyle())
+				header.Style.AddAttributesToRender(writer);
+			writer.RenderBeginTag(HtmlTextWriterTag.Div);
+			if (header.HasLeftCorner())
+				this.RenderImage(writer, header.LeftCornerImage);
+			if (header.HasImage())
+				this.RenderImage(writer, header.Image);
+			writer.WriteEncodedText(text);
+			if (header.HasExpansionIndicator())
+				this.RenderImage(writer, header.ExpansionIndicatorImage);
+			if (header.HasRightCorner())
+				this.RenderImage(writer, header.RightCornerImage);
+			writer.RenderEndTag();
+		}
+
+		private void RenderImage(HtmlTextWriter writer, string url)
+		{
+			writer.AddAttribute(HtmlTextWriterAttribute.Src, this.ResolveClientUrl(url));
+			writer.RenderBeginTag(HtmlTextWriterTag.Img);
+			writer.RenderEndTag();
 		}
 
 		/// <summary>
@@ -129,11 +156,7 @@ namespace Infragistics.WebUI.UltraWebListbar
 				writer.RenderBeginTag(HtmlTextWriterTag.A);
 			}
 			if (item.Image.Length > 0)
-			{
-				writer.AddAttribute(HtmlTextWriterAttribute.Src, this.ResolveClientUrl(item.Image));
-				writer.RenderBeginTag(HtmlTextWriterTag.Img);
-				writer.RenderEndTag();
-			}
+				this.RenderImage(writer, item.Image);
 			writer.WriteEncodedText(item.Text);
 			if (item.TargetUrl.Length > 0)
 				writer.RenderEndTag();

@@ -8,15 +8,16 @@ using System.Web.UI;
 using System.Web.UI.WebControls;
 using Infragistics.WebUI.Shared;
 
-// The tests read the posted data and drive the renderer's helpers, which only the combo uses.
+// The tests read the posted data.
 [assembly: InternalsVisibleTo("CSharp.Tests")]
 
 namespace Infragistics.WebUI.WebCombo
 {
 	/// <summary>
-	/// A combo whose drop-down is a grid. It renders its hidden data field through its renderer,
-	/// reads the data posted in that field back, and keeps its client-side events, expand effects
-	/// and drop-down layout, with the pager of the drop-down, across postbacks.
+	/// A combo whose drop-down is a grid. It renders its element with its style around its hidden
+	/// data field through its renderer, reads the data posted in that field back, and keeps its
+	/// client-side events, expand effects and drop-down layout, with the pager of the drop-down,
+	/// across postbacks.
 	/// </summary>
 	[
 	LicenseProvider(typeof(UltraLicenseProvider)),

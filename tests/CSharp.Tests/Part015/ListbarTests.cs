@@ -116,6 +116,28 @@ namespace CSharp.Tests.Part015
 		}
 
 		[Fact]
+		public void GroupHeadersStyledInMarkupAndInCodeRenderTheirStyleAndImagesAcrossAPostback()
+		{
+			string dir = Path.Combine(Path.GetTempPath(), "part015-" + Guid.NewGuid().ToString("N"));
+			PageHost host = PageHost.Start(dir, "listbar.aspx", "<%@ Register TagPrefix=\"il\" Namespace=\"Infragistics.WebUI.UltraWebListbar\" Assembly=\"WebUI.UltraWebListbar\" %>"
+				+ "<script runat=\"server\">void Page_Load(object s, EventArgs e) { if (IsPostBack) return;"
+				+ " var group = new Infragistics.WebUI.UltraWebListbar.Group(); group.Text = \"Notes\"; lb.Groups.Add(group); group.HeaderStyle.Style.CssClass = \"tail\";"
+				+ " group.HeaderStyle.ExpansionIndicatorImage = \"expand.gif\"; group.HeaderStyle.RightCornerImage = \"right.gif\"; }</script>"
+				+ "<form runat=\"server\"><il:UltraWebListbar ID=\"lb\" runat=\"server\"><Groups><il:Group Text=\"Mail\"><HeaderStyle Image=\"header.gif\" LeftCornerImage=\"left.gif\">"
+				+ "<Style CssClass=\"head\" BackColor=\"Navy\" /></HeaderStyle></il:Group></Groups></il:UltraWebListbar></form>");
+			string first = host.Get("listbar.aspx");
+			string second = host.PostBack("listbar.aspx", first, "");
+			Directory.Delete(dir, true);
+			foreach (string html in new[] { first, second })
+			{
+				Assert.Contains("<div class=\"head\" style=\"background-color:Navy;\">", html);
+				Assert.Contains("<img src=\"left.gif\" /><img src=\"header.gif\" />Mail", html);
+				Assert.Contains("<div class=\"tail\">", html);
+				Assert.Contains("Notes<img src=\"expand.gif\" /><img src=\"right.gif\" />", html);
+			}
+		}
+
+		[Fact]
 		public void ClientSideEventsAndAutoPostBackLiveInTheListbarsState()
 		{
 			PageListbar listbar = new PageListbar();

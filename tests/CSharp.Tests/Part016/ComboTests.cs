@@ -137,41 +137,21 @@ namespace CSharp.Tests.Part016
 			Assert.Same(grid, DesignerProxy.WebCombo.GetGrid(combo));
 		}
 
-		private class StyleRenderer : ComboRenderer
-		{
-			public StyleRenderer() : base(new WebCombo().rp) { }
-			public string Styles(System.Web.UI.WebControls.Style style) { return writeStyles(style, "|"); }
-			public string Margin(int level) { return writeMargin(level); }
-		}
-
 		[Fact]
-		public void RendererHelpersWriteColoursFontsAndMargins()
-		{
-			var style = new System.Web.UI.WebControls.Style { BackColor = Color.FromArgb(0x33, 0x66, 0x99), ForeColor = Color.Red, BorderStyle = BorderStyle.Dashed, Width = Unit.Pixel(80) };
-			style.Font.Name = "Arial";
-			style.Font.Underline = true;
-			style.Font.Strikeout = true;
-			var renderer = new StyleRenderer();
-			Assert.Equal(" font-family:Arial; | font-weight:normal;| text-decoration: underline line-through;| background:#336699;|"
-				+ " color:#FF0000;| border-style:dashed;| width:80px;|", renderer.Styles(style));
-			Assert.Equal(" background-Color:transparent;|", renderer.Styles(new System.Web.UI.WebControls.Style { BackColor = Color.Transparent }));
-			Assert.Equal("margin-left:6;", renderer.Margin(2));
-			renderer.Indentation = 0;
-			Assert.Equal("", renderer.Margin(2));
-		}
-
-		[Fact]
-		public void ComboOnAPageRendersItsHiddenFieldAndReadsItBackOnPostback()
+		public void ComboOnAPageRendersItsStyleAndHiddenFieldAndReadsItBackOnPostback()
 		{
 			string dir = Path.Combine(Path.GetTempPath(), "part016-" + Guid.NewGuid().ToString("N"));
 			PageHost host = PageHost.Start(dir, "combo.aspx", "<%@ Register TagPrefix=\"ic\" Namespace=\"Infragistics.WebUI.WebCombo\" Assembly=\"WebUI.WebCombo\" %>"
-				+ "<form runat=\"server\"><ic:WebCombo ID=\"c1\" runat=\"server\" /></form>");
+				+ "<form runat=\"server\"><ic:WebCombo ID=\"c1\" runat=\"server\" BackColor=\"#336699\" ForeColor=\"White\" BorderColor=\"Red\" BorderStyle=\"Dashed\""
+				+ " BorderWidth=\"2px\" Width=\"200px\" Height=\"24px\" Font-Names=\"Verdana\" Font-Bold=\"true\" style=\"margin:4px\" /></form>");
+			string style = "<span id=\"c1\" style=\" font-family:Verdana; \r\n font-weight:bold; \r\n background:#336699;\r\n border-color:#FF0000;\r\n color:#FFFFFF;\r\n"
+				+ " border-style:dashed;\r\n border-width:2px;\r\n width:200px;\r\n height:24px;\r\nmargin:4px\">";
 			string first = host.Get("combo.aspx");
-			Assert.Contains("<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"\">", first);
+			Assert.Contains(style + "<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"\"></span>", first);
 
 			string second = host.PostBack("combo.aspx", first, "c1=" + HttpUtility.UrlEncode("SelectWhere\x0002Id=7"));
 			Directory.Delete(dir, true);
-			Assert.Contains("<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"SelectWhere\x0002Id=7\">", second);
+			Assert.Contains(style + "<input type=\"hidden\" id=\"c1\" name=\"c1\" value=\"SelectWhere\x0002Id=7\"></span>", second);
 
 			var combo = new WebCombo { ID = "c2" };
 			((IPostBackDataHandler)combo).LoadPostData("c2", new NameValueCollection { { "c2", "SelectWhere\x0002Name = 'b'" } });
