@@ -5,7 +5,7 @@
 	{
 		if (IsPostBack)
 		{
-			posted.Text = string.Format("Date: {0:yyyy-MM-dd}; text: {1}", chooser.Value, text.Text);
+			posted.Text = Server.HtmlEncode(string.Format("Date: {0:yyyy-MM-dd}; text: {1}", chooser.Value, text.Text));
 			return;
 		}
 		var pictures = new[] { new { Url = "a.gif" }, new { Url = "b.gif" } };

@@ -18,7 +18,9 @@ namespace CSharp.Tests
 	{
 		private const string WebConfig =
 			"<configuration><configSections><section name=\"infragistics.web\" type=\"System.Configuration.SingleTagSectionHandler, System, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b77a5c561934e089\"/></configSections>" +
-			"<infragistics.web styleSetName=\"Pink\" styleSetPath=\"~/themes\" enableAppStyling=\"true\"/></configuration>";
+			"<infragistics.web styleSetName=\"Pink\" styleSetPath=\"~/themes\" enableAppStyling=\"true\"/>" +
+			// Client state is posted as XML, as the date chooser does, which request validation would refuse.
+			"<system.web><httpRuntime requestValidationMode=\"2.0\"/><pages validateRequest=\"false\"/></system.web></configuration>";
 
 		private const string Head =
 			"<%@ Page Language=\"C#\" %><%@ Register TagPrefix=\"ig\" Namespace=\"Infragistics.Web.UI.ListControls\" Assembly=\"Web.UI\" %>";
@@ -31,7 +33,7 @@ namespace CSharp.Tests
 		{
 			Directory.CreateDirectory(Path.Combine(dir, "bin"));
 			foreach (Type type in new[] { typeof(PageHost), typeof(WebImageViewer), typeof(AppStylingManager), typeof(LicenseStatus), typeof(Infragistics.Web.AppStylist.BaseControl),
-				typeof(Infragistics.WebUI.WebCombo.WebCombo), typeof(Infragistics.WebUI.UltraWebGrid.UltraWebGrid), typeof(Infragistics.WebUI.WebDropDown.ExpandEffectType) })
+				typeof(Infragistics.WebUI.WebCombo.WebCombo), typeof(Infragistics.WebUI.UltraWebGrid.UltraWebGrid), typeof(Infragistics.WebUI.WebDropDown.ExpandEffectType), typeof(Infragistics.WebUI.WebDataInput.WebTextEdit) })
 				File.Copy(type.Assembly.Location, Path.Combine(dir, "bin", Path.GetFileName(type.Assembly.Location)));
 			File.WriteAllText(Path.Combine(dir, "web.config"), WebConfig);
 			for (int i = 0; i + 1 < pages.Length; i += 2)

@@ -18,6 +18,7 @@ namespace Infragistics.WebUI.WebSchedule
 	{
 		private CalendarClientSideEvents clientSideEvents;
 		private CalendarAutoPostBack autoPostBack;
+		private DateTime? shownMonth;
 
 		/// <summary>
 		/// Initializes a new <see cref="WebCalendar"/>
@@ -119,11 +120,12 @@ namespace Infragistics.WebUI.WebSchedule
 
 		/// <summary>
 		/// Linked to <see cref="VisibleMonth"/> in posted client state: raises VisibleMonthChanged
-		/// when the month differs, and sets the month unless the handlers cancel.
+		/// when the month differs from the one shown before the state was applied, and sets the
+		/// month unless the handlers cancel.
 		/// </summary>
 		public bool RaiseVisibleMonthChanged(object value)
 		{
-			DateTime newValue = (DateTime)value, oldValue = this.VisibleMonth;
+			DateTime newValue = (DateTime)value, oldValue = this.shownMonth ?? this.VisibleMonth;
 			if (newValue.Year != oldValue.Year || newValue.Month != oldValue.Month)
 			{
 				VisibleMonthChangedEventArgs e = new VisibleMonthChangedEventArgs(this, newValue, oldValue);
@@ -150,7 +152,10 @@ namespace Infragistics.WebUI.WebSchedule
 				return;
 			XmlDocument doc = new XmlDocument();
 			doc.LoadXml(state);
+			WebCalendar calendar = control as WebCalendar ?? ((WebDateChooser)control).Calendar;
+			calendar.shownMonth = calendar.VisibleMonth;
 			ClientStateXmlParser.ProcessXmlData(control, doc.DocumentElement, control);
+			calendar.shownMonth = null;
 		}
 
 		bool IPostBackDataHandler.LoadPostData(string postDataKey, NameValueCollection postCollection)

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Specialized;
 using System.ComponentModel;
+using System.Globalization;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using Infragistics.WebUI.Shared;
@@ -148,11 +149,16 @@ namespace Infragistics.WebUI.WebSchedule
 		}
 
 		/// <summary>
-		/// Writes the field that carries the client state XML, posted back under the chooser's
-		/// name, before the calendar.
+		/// Writes the text input that shows the value as a date, then the field that carries the
+		/// client state XML, posted back under the chooser's name, before the calendar.
 		/// </summary>
 		protected override void RenderContents(HtmlTextWriter writer)
 		{
+			writer.AddAttribute(HtmlTextWriterAttribute.Type, "text");
+			writer.AddAttribute(HtmlTextWriterAttribute.Name, this.UniqueID + "_input");
+			writer.AddAttribute(HtmlTextWriterAttribute.Value, this.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture));
+			writer.RenderBeginTag(HtmlTextWriterTag.Input);
+			writer.RenderEndTag();
 			writer.AddAttribute(HtmlTextWriterAttribute.Type, "hidden");
 			writer.AddAttribute(HtmlTextWriterAttribute.Name, this.UniqueID);
 			writer.RenderBeginTag(HtmlTextWriterTag.Input);
@@ -160,8 +166,14 @@ namespace Infragistics.WebUI.WebSchedule
 			base.RenderContents(writer);
 		}
 
+		/// <summary>
+		/// A date typed in the text input becomes the value; then the client state is applied.
+		/// </summary>
 		bool IPostBackDataHandler.LoadPostData(string postDataKey, NameValueCollection postCollection)
 		{
+			DateTime typed;
+			if (DateTime.TryParse(postCollection[postDataKey + "_input"], CultureInfo.InvariantCulture, DateTimeStyles.None, out typed))
+				this.RaiseValueChanged(typed);
 			WebCalendar.LoadClientState(this, postDataKey, postCollection);
 			return false;
 		}

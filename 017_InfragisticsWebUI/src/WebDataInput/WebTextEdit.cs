@@ -101,11 +101,11 @@ namespace Infragistics.WebUI.WebDataInput
 		}
 
 		/// <summary>
-		/// The text that the INPUT shows on the client.
+		/// The text that the INPUT shows on the client; none in password mode.
 		/// </summary>
 		internal string GetClientText()
 		{
-			return this.Text;
+			return this.PasswordMode ? string.Empty : this.Text;
 		}
 
 		/// <summary>

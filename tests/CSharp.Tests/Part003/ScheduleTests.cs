@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Collections.Specialized;
+using System.IO;
 using System.Reflection;
 using System.Web.UI;
 using System.Web.UI.WebControls;
@@ -119,7 +120,7 @@ namespace CSharp.Tests.Part003
 			form["dc"] = "<WebDateChooser Value=\"2008-03-15\"><Calendar VisibleMonth=\"2008-05-01\" /></WebDateChooser>";
 
 			Assert.False(((IPostBackDataHandler)chooser).LoadPostData("dc", form));
-			Assert.Equal(new[] { "value 03-01>03-15True", "month 03-15>05-01" }, seen);
+			Assert.Equal(new[] { "value 03-01>03-15True", "month 03-01>05-01" }, seen);
 			Assert.Equal(new DateTime(2008, 3, 15), chooser.Value);
 			Assert.Equal(new DateTime(2008, 5, 1), chooser.Calendar.VisibleMonth);
 
@@ -133,6 +134,30 @@ namespace CSharp.Tests.Part003
 			form["cal"] = "<WebCalendar SelectedDate=\"2008-02-02\" />";
 			((IPostBackDataHandler)calendar).LoadPostData("cal", form);
 			Assert.Equal(new DateTime(2008, 1, 1), calendar.SelectedDate);
+		}
+
+		[Fact]
+		public void DateChooserOnAPageShowsItsDateAndTakesATypedOrPostedDateBack()
+		{
+			string dir = Path.Combine(Path.GetTempPath(), "part003-" + Guid.NewGuid().ToString("N"));
+			PageHost host = PageHost.Start(dir, "chooser.aspx", "<%@ Register TagPrefix=\"ws\" Namespace=\"Infragistics.WebUI.WebSchedule\" Assembly=\"WebUI.WebSchedule\" %>"
+				+ "<script runat=\"server\">void Page_Load(object s, EventArgs e) { if (!IsPostBack) dc.Value = new DateTime(2024, 3, 20); }"
+				+ " void Changed(object s, Infragistics.WebUI.WebSchedule.ValueChangedEventArgs e) { log.Text += e.OldValue.ToString(\"yyyy-MM-dd\") + \" to \" + e.Value.ToString(\"yyyy-MM-dd\") + \";\"; }</script>"
+				+ "<form runat=\"server\"><ws:WebDateChooser ID=\"dc\" runat=\"server\" OnValueChanged=\"Changed\" OnVisibleMonthChanged=\"Changed\" /><asp:Label ID=\"log\" runat=\"server\" EnableViewState=\"false\" /></form>");
+			string first = host.Get("chooser.aspx");
+			string typed = host.PostBack("chooser.aspx", first, "dc=&dc_input=2024-06-02");
+			string notDate = host.PostBack("chooser.aspx", typed, "dc=&dc_input=no+date");
+			string state = host.PostBack("chooser.aspx", first, "dc_input=2024-03-20&dc="
+				+ System.Web.HttpUtility.UrlEncode("<WebDateChooser Value=\"2024-06-02\"><Calendar VisibleMonth=\"2024-06-01\" /></WebDateChooser>"));
+			Directory.Delete(dir, true);
+
+			Assert.Contains("<input type=\"text\" name=\"dc_input\" value=\"2024-03-20\" /><input type=\"hidden\" name=\"dc\" />", first);
+			Assert.Contains("<input type=\"text\" name=\"dc_input\" value=\"2024-06-02\" />", typed);
+			Assert.Contains("<span id=\"log\">2024-03-20 to 2024-06-02;</span>", typed);
+			Assert.Contains("<input type=\"text\" name=\"dc_input\" value=\"2024-06-02\" />", notDate);
+			Assert.Contains("<span id=\"log\"></span>", notDate);
+			// The new date, then the month: the one shown before, not the one the new date falls in.
+			Assert.Contains("<span id=\"log\">2024-03-20 to 2024-06-02;2024-03-20 to 2024-06-01;</span>", state);
 		}
 
 		[Fact]

@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Specialized;
 using System.IO;
 using System.Web.UI;
@@ -118,12 +119,25 @@ namespace CSharp.Tests.Part017
 			edit.ToolTip = "";
 			edit.Section508Compliant = true;
 			edit.Enabled = false;
-			Assert.Equal("<input type=\"password\" value=\"a &quot;b&quot; &lt;c>\" title=\"a &quot;b&quot; &lt;c>\" id=\"edit1\" name=\"edit1\" disabled>", Render(edit));
+			Assert.Equal("<input type=\"password\" title=\"a &quot;b&quot; &lt;c>\" id=\"edit1\" name=\"edit1\" disabled>", Render(edit));
 
 			var posted = new NameValueCollection { { "edit1", "typed" } };
 			Assert.True(((IPostBackDataHandler)edit).LoadPostData("edit1", posted));
 			Assert.Equal("typed", edit.Text);
 			Assert.False(((IPostBackDataHandler)edit).LoadPostData("edit1", posted));
+		}
+
+		[Fact]
+		public void PasswordEditOnAPageKeepsThePostedPasswordOutOfThePage()
+		{
+			string dir = Path.Combine(Path.GetTempPath(), "part017-" + Guid.NewGuid().ToString("N"));
+			PageHost host = PageHost.Start(dir, "edit.aspx", "<%@ Register TagPrefix=\"di\" Namespace=\"Infragistics.WebUI.WebDataInput\" Assembly=\"WebUI.WebDataInput\" %>"
+				+ "<form runat=\"server\"><di:WebTextEdit ID=\"pw\" runat=\"server\" PasswordMode=\"true\" /></form>");
+			string next = host.PostBack("edit.aspx", host.Get("edit.aspx"), "pw=secret");
+			Directory.Delete(dir, true);
+
+			Assert.Contains("<input type=\"password\" id=\"pw\" name=\"pw\">", next);
+			Assert.DoesNotContain("secret", next);
 		}
 	}
 }
