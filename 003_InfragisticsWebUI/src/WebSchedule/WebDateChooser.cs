@@ -167,12 +167,13 @@ namespace Infragistics.WebUI.WebSchedule
 		}
 
 		/// <summary>
-		/// A date typed in the text input becomes the value; then the client state is applied.
+		/// A date typed in the text input becomes the value (the input shows no time of day, so a
+		/// value's own date left as it was changes nothing); then the client state is applied.
 		/// </summary>
 		bool IPostBackDataHandler.LoadPostData(string postDataKey, NameValueCollection postCollection)
 		{
 			DateTime typed;
-			if (DateTime.TryParse(postCollection[postDataKey + "_input"], CultureInfo.InvariantCulture, DateTimeStyles.None, out typed))
+			if (DateTime.TryParse(postCollection[postDataKey + "_input"], CultureInfo.InvariantCulture, DateTimeStyles.None, out typed) && typed != this.Value.Date)
 				this.RaiseValueChanged(typed);
 			WebCalendar.LoadClientState(this, postDataKey, postCollection);
 			return false;

@@ -141,12 +141,13 @@ namespace CSharp.Tests.Part003
 		{
 			string dir = Path.Combine(Path.GetTempPath(), "part003-" + Guid.NewGuid().ToString("N"));
 			PageHost host = PageHost.Start(dir, "chooser.aspx", "<%@ Register TagPrefix=\"ws\" Namespace=\"Infragistics.WebUI.WebSchedule\" Assembly=\"WebUI.WebSchedule\" %>"
-				+ "<script runat=\"server\">void Page_Load(object s, EventArgs e) { if (!IsPostBack) dc.Value = new DateTime(2024, 3, 20); }"
+				+ "<script runat=\"server\">void Page_Load(object s, EventArgs e) { if (!IsPostBack) dc.Value = new DateTime(2024, 3, 20, 9, 30, 0); }"
 				+ " void Changed(object s, Infragistics.WebUI.WebSchedule.ValueChangedEventArgs e) { log.Text += e.OldValue.ToString(\"yyyy-MM-dd\") + \" to \" + e.Value.ToString(\"yyyy-MM-dd\") + \";\"; }</script>"
 				+ "<form runat=\"server\"><ws:WebDateChooser ID=\"dc\" runat=\"server\" OnValueChanged=\"Changed\" OnVisibleMonthChanged=\"Changed\" /><asp:Label ID=\"log\" runat=\"server\" EnableViewState=\"false\" /></form>");
 			string first = host.Get("chooser.aspx");
 			string typed = host.PostBack("chooser.aspx", first, "dc=&dc_input=2024-06-02");
 			string notDate = host.PostBack("chooser.aspx", typed, "dc=&dc_input=no+date");
+			// The input left as it was (a date without the value's time of day) changes nothing.
 			string state = host.PostBack("chooser.aspx", first, "dc_input=2024-03-20&dc="
 				+ System.Web.HttpUtility.UrlEncode("<WebDateChooser Value=\"2024-06-02\"><Calendar VisibleMonth=\"2024-06-01\" /></WebDateChooser>"));
 			Directory.Delete(dir, true);
