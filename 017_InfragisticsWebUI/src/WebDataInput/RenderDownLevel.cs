@@ -54,12 +54,12 @@ namespace Infragistics.WebUI.WebDataInput
 
 			val = owner.ToolTip;
 
-			// For Section 508 compliance a title is always written, using the control's Text when
-			// no ToolTip is set, so the field has an accessible description.
+			// For Section 508 compliance a title is always written, using the client text when
+			// no ToolTip is set, so the field has an accessible description (none in password mode).
 			if ( val.Length > 0 || owner.Section508Compliant )
 			{
 				if ( val.Length == 0 )
-					val = owner.Text;
+					val = owner.GetClientText();
 
 				w(" title=\"");
 				w(WebTextEdit.ToElementValue(val));

@@ -119,7 +119,7 @@ namespace CSharp.Tests.Part017
 			edit.ToolTip = "";
 			edit.Section508Compliant = true;
 			edit.Enabled = false;
-			Assert.Equal("<input type=\"password\" title=\"a &quot;b&quot; &lt;c>\" id=\"edit1\" name=\"edit1\" disabled>", Render(edit));
+			Assert.Equal("<input type=\"password\" title=\"\" id=\"edit1\" name=\"edit1\" disabled>", Render(edit));
 
 			var posted = new NameValueCollection { { "edit1", "typed" } };
 			Assert.True(((IPostBackDataHandler)edit).LoadPostData("edit1", posted));
