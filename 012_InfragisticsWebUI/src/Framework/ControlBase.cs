@@ -221,10 +221,19 @@ namespace Infragistics.Web.UI.Framework
 			set { _state[StyleSetPathID] = value; }
 		}
 
+		/// <summary>
+		/// Events made on a control that already tracks its state are tracked at once, so that
+		/// those set in code are saved.
+		/// </summary>
 		public ClientEventsBase ClientEvents
 		{
 			get { return _clientEvents; }
-			set { _clientEvents = value; }
+			set
+			{
+				_clientEvents = value;
+				if (value != null && ((IStateManager)_state).IsTrackingViewState)
+					((IStateManager)value).TrackViewState();
+			}
 		}
 
 		public bool HasClientEvents
@@ -263,13 +272,14 @@ namespace Infragistics.Web.UI.Framework
 		#region Life cycle
 
 		/// <summary>
-		/// On a request, registers the style sheet links of the control's style set; the page
-		/// header gets them at PreRender. The designer has no request.
+		/// On a request, registers the style sheet links of the control's style set at the
+		/// control's PreRender, once the set is final; the page header takes them then. The
+		/// designer has no request.
 		/// </summary>
 		public virtual void HandleOnInit(HttpContext context)
 		{
 			if (context != null)
-				StyleBot.HandleInitializeStyles();
+				_control.PreRender += delegate { StyleBot.HandleInitializeStyles(); };
 		}
 
 		/// <summary>

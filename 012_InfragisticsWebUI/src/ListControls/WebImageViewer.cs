@@ -66,6 +66,12 @@ namespace Infragistics.Web.UI.ListControls
 			Items.Clear();
 		}
 
+		public override void EnsureTemplates()
+		{
+			foreach (ImageItem item in Items)
+				item.EnsureTemplate();
+		}
+
 		protected override RendererBase CreateRenderer()
 		{
 			return new ImageViewerRenderer();
@@ -100,8 +106,8 @@ namespace Infragistics.Web.UI.ListControls
 	#region ImageViewerRenderer
 
 	/// <summary>
-	/// Writes the viewer as a div with an img for each item, with the class strings of the style
-	/// set.
+	/// Writes the viewer as a div with an img for each item, followed by the item's template, with
+	/// the class strings of the style set.
 	/// </summary>
 	internal class ImageViewerRenderer : RendererBase
 	{
@@ -125,6 +131,8 @@ namespace Infragistics.Web.UI.ListControls
 				writer.AddAttribute(HtmlTextWriterAttribute.Alt, item.AltText);
 				writer.RenderBeginTag(HtmlTextWriterTag.Img);
 				writer.RenderEndTag();
+				if (item.HasTemplate)
+					item.TemplateContainer.RenderControl(writer);
 			}
 
 			writer.RenderEndTag();

@@ -22,10 +22,14 @@ namespace CSharp.Tests.Part012
 
 		private const string StylePage = "<script runat=\"server\">void Page_Load(object s, EventArgs e) { ImageItem item = new ImageItem(); item.ImageUrl = \"a.gif\"; iv.Items.Add(item); }</script>";
 
-		private const string BoundPage = "<script runat=\"server\">void Page_Load(object s, EventArgs e) { if (IsPostBack) return;" +
+		private const string BoundPage = "<%@ Register TagPrefix=\"gc\" Namespace=\"Infragistics.Web.UI.GridControls\" Assembly=\"Web.UI\" %>" +
+			"<script runat=\"server\">void Page_Load(object s, EventArgs e) { if (IsPostBack) return;" +
 			" ImageItemBinding binding = (ImageItemBinding)iv.ItemBinding; binding.ImageUrlField = \"Url\"; binding.AltTextField = \"Name\";" +
 			" iv.DataSource = new[] { new { Url = \"~/pics/a.jpg\", Name = \"A\" }, new { Url = \"b.gif\", Name = \"B\" } };" +
-			" iv.DataBind(); iv.StyleSetName = \"Blue\"; }</script>";
+			" iv.DataBind(); iv.StyleSetName = \"Blue\"; g.ClientEvents.Initialize = \"gridInit\"; }</script>";
+
+		private const string TemplatePage = "<script runat=\"server\">void Page_Load(object s, EventArgs e) { ImageItem item = new ImageItem(); item.ImageUrl = \"b.gif\";" +
+			" item.Template = new CompiledTemplateBuilder(c => c.Controls.Add(new LiteralControl(\"<i>code</i>\"))); iv.Items.Add(item); }</script>";
 
 		private const string CallbackPage = "<%@ Import Namespace=\"Infragistics.Web.UI.Framework\" %><script runat=\"server\">" +
 			"class EchoViewer : WebImageViewer { protected override void CallbackRender(CallbackObject c) { c.Response = \"echo:\" + c.Argument; } }" +
@@ -42,7 +46,9 @@ namespace CSharp.Tests.Part012
 				Host = PageHost.Start(Dir,
 					"items.aspx", ItemsPage + string.Format(Form, Manager + viewer),
 					"style.aspx", StylePage + string.Format(Form, Manager + "<ig:WebImageViewer ID=\"iv\" CssClass=\"frame\" runat=\"server\"/><ig:WebImageViewer ID=\"blue\" StyleSetName=\"Blue\" runat=\"server\"/>"),
-					"bound.aspx", BoundPage + string.Format(Form, Manager + viewer),
+					"bound.aspx", BoundPage + string.Format(Form, Manager + viewer + "<gc:WebDataGrid ID=\"g\" runat=\"server\"/>"),
+					"template.aspx", TemplatePage + string.Format(Form, Manager + "<ig:WebImageViewer ID=\"iv\" runat=\"server\"><Items>" +
+						"<ig:ImageItem ImageUrl=\"a.gif\"><Template><b>markup</b></Template></ig:ImageItem></Items></ig:WebImageViewer>"),
 					"bare.aspx", string.Format(Form, viewer),
 					"callback.aspx", CallbackPage + string.Format(Form, Manager));
 			}
@@ -92,7 +98,6 @@ namespace CSharp.Tests.Part012
 			string first = host.Get("bound.aspx");
 			string items = "pics/a.jpg|A themes/Blue/images/b.gif|B";
 			Assert.Equal(items, Images(first));
-			Assert.Contains("<div id=\"iv\" class=\"ig_BlueControl\">", first);
 			Assert.Contains("$create(ExtenderBase, {\"id\":\"iv\"}, null, null, $get(\"iv\"));", first);
 			Assert.Contains("<input type=\"hidden\" name=\"iv_clientState\" id=\"iv_clientState\" value=\"{}\" />", first);
 			string[] scripts = Regex.Matches(first, "src=\"/app/(ScriptResource.axd[^\"]*)\"").Cast<Match>().Select(m => host.Get(m.Groups[1].Value)).ToArray();
@@ -100,10 +105,24 @@ namespace CSharp.Tests.Part012
 
 			string next = host.PostBack("bound.aspx", first, "iv_clientState=" + Uri.EscapeDataString("{\"x\":1}"));
 			Assert.Equal(items, Images(next));
-			Assert.Contains("<div id=\"iv\" class=\"ig_BlueControl\">", next);
+			// The style set and the grid's client events set in code, on both requests.
+			foreach (string html in new[] { first, next })
+			{
+				Assert.Contains("<link href=\"/app/themes/Blue/ig_shared.css\" rel=\"stylesheet\" type=\"text/css\" />", html);
+				Assert.Contains("<div id=\"iv\" class=\"ig_BlueControl\">", html);
+				Assert.Contains("$create(ExtenderBase, {\"clientEvents\":{\"Initialize\":\"gridInit\"},\"id\":\"g\"}", html);
+			}
 			Assert.Contains("<input type=\"hidden\" name=\"iv_clientState\" id=\"iv_clientState\" value=\"{&quot;x&quot;:1}\" />", next);
 
 			Assert.Contains("A ScriptManager is required on the page for this control.", host.Get("bare.aspx"));
+		}
+
+		[Fact]
+		public void ItemTemplatesFromMarkupAndFromCodeAreWrittenWithTheirItems()
+		{
+			string html = Regex.Replace(host.Get("template.aspx"), "\\s*([<>])\\s*", "$1");
+			Assert.Contains("<img class=\"ig_PinkItem\" src=\"themes/Pink/images/a.gif\" alt=\"\" /><b>markup</b>" +
+				"<img class=\"ig_PinkItem\" src=\"themes/Pink/images/b.gif\" alt=\"\" /><i>code</i></div>", html);
 		}
 
 		[Fact]
