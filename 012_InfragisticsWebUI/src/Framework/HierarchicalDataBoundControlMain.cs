@@ -7,6 +7,7 @@ using System.ComponentModel;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using Infragistics.Web.UI.Framework.AppStyling;
+using Infragistics.Web.UI.Framework.Data;
 
 #endregion
 
@@ -52,6 +53,34 @@ namespace Infragistics.Web.UI.Framework
 		protected StyleBot StyleBot
 		{
 			get { return RunBot.StyleBot; }
+		}
+
+		/// <summary>
+		/// What the control's data bot binds through: the root whose items it makes and the
+		/// bindings. Without one the control binds nothing.
+		/// </summary>
+		protected virtual DataBindingManager DataBindingManager
+		{
+			get { return null; }
+		}
+
+		protected virtual void ClearDataItems()
+		{
+		}
+
+		/// <summary>
+		/// As a flat control does, clears the items and has a data bot bind the records of the data
+		/// source (a data source control or an IHierarchicalEnumerable) into new ones.
+		/// </summary>
+		protected override void PerformDataBinding()
+		{
+			base.PerformDataBinding();
+			object source = (object)GetDataSource() ?? DataSource;
+			if (DataBindingManager == null || source == null)
+				return;
+
+			ClearDataItems();
+			new HierarchicalDataBot(this, source, DataBindingManager).DataBind();
 		}
 
 		#region IControlMain

@@ -1,12 +1,17 @@
 #region using directives
 
 using System;
+using System.Collections;
 using System.ComponentModel;
 using System.Globalization;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 using Infragistics.Web.UI.Framework;
 using Infragistics.Web.UI.Framework.AppStyling;
+using Infragistics.Web.UI.Framework.Data;
+using Infragistics.Web.UI.Framework.Data.Common;
+using DataBinding = Infragistics.Web.UI.Framework.Data.DataBinding;
+using DataBindingCollection = Infragistics.Web.UI.Framework.Data.DataBindingCollection;
 
 #endregion
 
@@ -17,11 +22,12 @@ namespace Infragistics.Web.UI.NavigationControls
 	/// <summary>
 	/// Shows its nodes as nested lists: the children of an expanded node below it, indented. A
 	/// node with children has an expansion indicator that posts the page back to expand or
-	/// collapse it.
+	/// collapse it. Nodes are given in Nodes or bound from a data source through DataBindings.
 	/// </summary>
 	public class WebDataTree : HierarchicalDataBoundControlMain, IPostBackEventHandler
 	{
 		private DataTreeNodeCollection _nodes;
+		private DataTreeBindingManager _dataBindingManager;
 
 		public WebDataTree()
 		{
@@ -44,6 +50,27 @@ namespace Infragistics.Web.UI.NavigationControls
 				}
 				return _nodes;
 			}
+		}
+
+		/// <summary>
+		/// The bindings of the nodes to the data, by level and node type.
+		/// </summary>
+		[PersistenceMode(PersistenceMode.InnerProperty)]
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		public DataBindingCollection DataBindings
+		{
+			get { return DataBindingManager.DataBindings; }
+		}
+
+		/// <summary>
+		/// The deepest level of nodes bound from the data (the root nodes are level 0); -1 binds
+		/// every level.
+		/// </summary>
+		[DefaultValue(-1)]
+		public int MaxDataBindDepth
+		{
+			get { return DataBindingManager.MaxDataBindDepth; }
+			set { DataBindingManager.MaxDataBindDepth = value; }
 		}
 
 		[PersistenceMode(PersistenceMode.InnerProperty)]
@@ -85,6 +112,21 @@ namespace Infragistics.Web.UI.NavigationControls
 		protected internal override HierarchicalUIObject CreateItem()
 		{
 			return new DataTreeNode();
+		}
+
+		protected override DataBindingManager DataBindingManager
+		{
+			get
+			{
+				if (_dataBindingManager == null)
+					_dataBindingManager = new DataTreeBindingManager(this);
+				return _dataBindingManager;
+			}
+		}
+
+		protected override void ClearDataItems()
+		{
+			Nodes.Clear();
 		}
 
 		protected override RunBot CreateRunBot()
@@ -239,6 +281,70 @@ namespace Infragistics.Web.UI.NavigationControls
 	}
 
 	#endregion // DataTreeNodeCollection
+
+	#region DataTreeNodeBinding
+
+	/// <summary>
+	/// The data field whose value the text of a bound node takes; without one, a node takes the
+	/// text of its data item.
+	/// </summary>
+	public class DataTreeNodeBinding : DataBinding
+	{
+		[DefaultValue("")]
+		[NotifyParentProperty(true)]
+		public string TextField
+		{
+			get { return GetField("Text"); }
+			set { SetField("Text", value); }
+		}
+
+		protected override void BindValue(IDataObject dataObject, object dataItem)
+		{
+			base.BindValue(dataObject, dataItem);
+			if (TextField.Length == 0)
+				((DataTreeNode)dataObject).Text = dataItem.ToString();
+		}
+	}
+
+	#endregion // DataTreeNodeBinding
+
+	#region DataTreeBindingManager
+
+	/// <summary>
+	/// Binds data into a WebDataTree: the root stands for the tree, whose Nodes take the first
+	/// level, and each bound node takes its children into its own Nodes.
+	/// </summary>
+	internal class DataTreeBindingManager : DataBindingManager
+	{
+		private DataTreeNode _root = new DataTreeNode();
+
+		public DataTreeBindingManager(WebDataTree tree)
+			: base(tree)
+		{
+		}
+
+		public override IHierarchicalDataObject RootWebObject
+		{
+			get { return _root; }
+		}
+
+		protected override DataBinding CreateDefaultBinding()
+		{
+			return new DataTreeNodeBinding();
+		}
+
+		public override IList CreateCollection(IHierarchicalDataObject parent)
+		{
+			return parent == _root ? ((WebDataTree)Control).Nodes : ((DataTreeNode)parent).Nodes;
+		}
+
+		public override IDataObject CreateWebObject(IList collection)
+		{
+			return ((DataTreeNodeCollection)collection).Add();
+		}
+	}
+
+	#endregion // DataTreeBindingManager
 
 	#region DataTreeRenderer
 
