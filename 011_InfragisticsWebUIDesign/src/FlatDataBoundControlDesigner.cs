@@ -62,6 +62,15 @@ namespace Infragistics.Web.UI.Design
             }
         }
 
+        /// <summary>
+        /// A new data source drops the sample data of the old one before the preview is redrawn.
+        /// </summary>
+        protected override void OnDataSourceChanged(bool forceUpdateView)
+        {
+            InvalidateDesignerObject();
+            base.OnDataSourceChanged(forceUpdateView);
+        }
+
         #endregion // Designer Overrides
 
 
