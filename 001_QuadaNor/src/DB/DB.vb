@@ -145,11 +145,14 @@ Namespace DB
                 '///////////////////////////////////////////////////////////////////////////////////////
                 If Not (aParams Is Nothing) AndAlso (aParams.Length > 0) Then
                     For i = 0 To aParams.GetUpperBound(0)
-                        ' Name, type and direction are copied into new parameters owned by this
-                        ' command, so the caller's objects are never attached and the same array
-                        ' can be reused. Values are sent only for Input and InputOutput.
-                        oParam = oCmd.Parameters.Add(aParams(i).ParameterName, aParams(i).SqlDbType)
+                        ' Name, type, size, precision, scale and direction are copied into new
+                        ' parameters owned by this command, so the caller's objects are never
+                        ' attached and the same array can be reused. Values are sent only for Input
+                        ' and InputOutput.
+                        oParam = oCmd.Parameters.Add(aParams(i).ParameterName, aParams(i).SqlDbType, aParams(i).Size)
                         oParam.Direction = aParams(i).Direction
+                        oParam.Precision = aParams(i).Precision
+                        oParam.Scale = aParams(i).Scale
                         If (oParam.Direction = ParameterDirection.Input) Or _
                            (oParam.Direction = ParameterDirection.InputOutput) Then
                             oParam.Value = aParams(i).Value
@@ -188,7 +191,7 @@ Namespace DB
                 ' a non-zero RETURN.
                 If (RetVal = 0) Then ' Error during SP execution
                     ErrorMessage = CType(oCmd.Parameters.Item("@ErrorMessage").Value.ToString, String)
-                    ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
+                    If Not IsDBNull(oCmd.Parameters.Item("@ErrorNumber").Value) Then ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
                     Throw New Exception(ErrorMessage)
                 End If
 
@@ -288,8 +291,10 @@ Namespace DB
                 '///////////////////////////////////////////////////////////////////////////////////////
                 If Not (aParams Is Nothing) AndAlso (aParams.Length > 0) Then
                     For i = 0 To aParams.GetUpperBound(0)
-                        oParam = oCmd.Parameters.Add(aParams(i).ParameterName, aParams(i).SqlDbType)
+                        oParam = oCmd.Parameters.Add(aParams(i).ParameterName, aParams(i).SqlDbType, aParams(i).Size)
                         oParam.Direction = aParams(i).Direction
+                        oParam.Precision = aParams(i).Precision
+                        oParam.Scale = aParams(i).Scale
                         If (oParam.Direction = ParameterDirection.Input) Or _
                            (oParam.Direction = ParameterDirection.InputOutput) Then
                             oParam.Value = aParams(i).Value
@@ -318,7 +323,7 @@ Namespace DB
                 RetVal = CType(oCmd.Parameters.Item("@RetVal").Value, Integer)
                 If (RetVal = 0) Then ' Error during SP execution
                     ErrorMessage = CType(oCmd.Parameters.Item("@ErrorMessage").Value.ToString, String)
-                    ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
+                    If Not IsDBNull(oCmd.Parameters.Item("@ErrorNumber").Value) Then ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
                     Throw New Exception(ErrorMessage)
                 End If
 
@@ -385,8 +390,10 @@ Namespace DB
                 '///////////////////////////////////////////////////////////////////////////////////////
                 If Not (aParams Is Nothing) AndAlso (aParams.Length > 0) Then
                     For i = 0 To aParams.GetUpperBound(0)
-                        oParam = oCmd.Parameters.Add(aParams(i).ParameterName, aParams(i).SqlDbType)
+                        oParam = oCmd.Parameters.Add(aParams(i).ParameterName, aParams(i).SqlDbType, aParams(i).Size)
                         oParam.Direction = aParams(i).Direction
+                        oParam.Precision = aParams(i).Precision
+                        oParam.Scale = aParams(i).Scale
                         If (oParam.Direction = ParameterDirection.Input) Or _
                            (oParam.Direction = ParameterDirection.InputOutput) Then
                             oParam.Value = aParams(i).Value
@@ -410,7 +417,7 @@ Namespace DB
                 RetVal = CType(oCmd.Parameters.Item("@RetVal").Value, Integer)
                 If (RetVal = 0) Then ' Error during SP execution
                     ErrorMessage = CType(oCmd.Parameters.Item("@ErrorMessage").Value.ToString, String)
-                    ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
+                    If Not IsDBNull(oCmd.Parameters.Item("@ErrorNumber").Value) Then ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
                     Throw New Exception(ErrorMessage)
                 End If
                 ' Output and InputOutput values are written back into the caller's own parameter

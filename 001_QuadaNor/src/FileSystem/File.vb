@@ -175,6 +175,8 @@ Namespace FileSystem
                 fs = New FileStream(aFullFileName, FileMode.Create)
                 w = New StreamWriter(fs, Encoding.Unicode)
                 w.Write(aContent)
+                ' Flushed here, so a failed write (a full disk) reaches the caller.
+                w.Flush()
 
             Finally
 
@@ -207,6 +209,8 @@ Namespace FileSystem
                 fs = New FileStream(aFullFileName, FileMode.Create)
                 w = New StreamWriter(fs, aEncoding)
                 w.Write(aContent)
+                ' Flushed here, so a failed write (a full disk) reaches the caller.
+                w.Flush()
 
             Finally
 

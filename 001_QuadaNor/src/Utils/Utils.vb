@@ -138,9 +138,9 @@ Namespace Utils
             ' FD_ marks folders and FL_ marks files, so a folder and a file with the same path
             ' still get different IDs.
             sb.Append("FD_")
-            sb.Append(aFullFolderName)
+            sb.Append(XmlText(aFullFolderName))
             sb.Append(""" Title=""")
-            sb.Append(FileSystem.Folder.FolderNameFromFullFolderName(aFullFolderName))
+            sb.Append(XmlText(FileSystem.Folder.FolderNameFromFullFolderName(aFullFolderName)))
             sb.Append(""" >")
 
             ' Nested entries always use the TE tag whatever aNodeTitle is, because it is not
@@ -166,9 +166,9 @@ Namespace Utils
             For Each aFolderName In aFolders
                 aXML.Append("<" & aNodeTitle & " ID=""")
                 aXML.Append("FD_")
-                aXML.Append(aFolderName)
+                aXML.Append(XmlText(aFolderName))
                 aXML.Append(""" Title=""")
-                aXML.Append(FileSystem.Folder.FolderNameFromFullFolderName(aFolderName))
+                aXML.Append(XmlText(FileSystem.Folder.FolderNameFromFullFolderName(aFolderName)))
                 aXML.Append(""" >")
 
                 ReadFolderAsXML(aFolderName, aXML)        ' Recurse. 
@@ -189,9 +189,9 @@ Namespace Utils
 
             sb.Append("<" & aNodeTitle & " ID=""")
             sb.Append("FD_")
-            sb.Append(aFullFolderName)
+            sb.Append(XmlText(aFullFolderName))
             sb.Append(""" Title=""")
-            sb.Append(FileSystem.Folder.FolderNameFromFullFolderName(aFullFolderName))
+            sb.Append(XmlText(FileSystem.Folder.FolderNameFromFullFolderName(aFullFolderName)))
             sb.Append(""" >")
 
             ' As in GetFoldersAsXML, nested entries always use the TE tag.
@@ -220,9 +220,9 @@ Namespace Utils
             For Each aFolderName In aFolders
                 aXML.Append("<" & aNodeTitle & " ID=""")
                 aXML.Append("FD_")
-                aXML.Append(aFolderName)
+                aXML.Append(XmlText(aFolderName))
                 aXML.Append(""" Title=""")
-                aXML.Append(FileSystem.Folder.FolderNameFromFullFolderName(aFolderName))
+                aXML.Append(XmlText(FileSystem.Folder.FolderNameFromFullFolderName(aFolderName)))
                 aXML.Append(""" >")
 
                 ReadFolderAndFilesAsXML(aFolderName, aXML)        ' Recurse. 
@@ -241,9 +241,9 @@ Namespace Utils
             For Each aFileName In aFiles
                 aXML.Append("<" & aNodeTitle & " ID=""")
                 aXML.Append("FL_")
-                aXML.Append(aFileName)
+                aXML.Append(XmlText(aFileName))
                 aXML.Append(""" Title=""")
-                aXML.Append(FileSystem.Folder.FolderNameFromFullFolderName(aFileName))
+                aXML.Append(XmlText(FileSystem.Folder.FolderNameFromFullFolderName(aFileName)))
                 aXML.Append(""" >")
                 aXML.Append("</" & aNodeTitle & ">")
             Next
@@ -264,7 +264,7 @@ Namespace Utils
 
             ' The closing quote in the search text keeps ID "1" from matching "12". Only the first
             ' match in the string is used.
-            Dim aSearchStr1 As String = "<TE ID=""" & aParentID & """"
+            Dim aSearchStr1 As String = "<TE ID=""" & XmlText(aParentID) & """"
 
             ' Any exception is swallowed. aXML is only assigned as the last step of a branch, so
             ' it stays unchanged on failure, or when the parent or its end is not found.
@@ -328,8 +328,8 @@ Namespace Utils
                 ' ></TE></TE>.
                 If subStr = ">" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "> <TE ID=""" & aID & _
-                    """ Title=""" & aTitle & """ ></TE></TE" & _
+                    aXML = aXML.Substring(0, OpenTEPos) & "> <TE ID=""" & XmlText(aID) & _
+                    """ Title=""" & XmlText(aTitle) & """ ></TE></TE" & _
                     aXML.Substring(OpenTEPos + 1)
 
                     Exit Sub
@@ -340,8 +340,8 @@ Namespace Utils
                 ' last child.
                 If subStr = "/" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "<TE ID=""" & aID & _
-                    """ Title=""" & aTitle & """ ></TE>" & _
+                    aXML = aXML.Substring(0, OpenTEPos) & "<TE ID=""" & XmlText(aID) & _
+                    """ Title=""" & XmlText(aTitle) & """ ></TE>" & _
                     aXML.Substring(OpenTEPos)
 
                     Exit Sub
@@ -371,10 +371,10 @@ Namespace Utils
 
             ' The parent is looked up with the prefixes H_, W_, U_ and N_ in this order, and the
             ' first one found wins.
-            Dim aSearchStr1 As String = "<TE ID=""H_" & aParentID & """"
-            Dim aSearchStr2 As String = "<TE ID=""W_" & aParentID & """"
-            Dim aSearchStr3 As String = "<TE ID=""U_" & aParentID & """"
-            Dim aSearchStr4 As String = "<TE ID=""N_" & aParentID & """"
+            Dim aSearchStr1 As String = "<TE ID=""H_" & XmlText(aParentID) & """"
+            Dim aSearchStr2 As String = "<TE ID=""W_" & XmlText(aParentID) & """"
+            Dim aSearchStr3 As String = "<TE ID=""U_" & XmlText(aParentID) & """"
+            Dim aSearchStr4 As String = "<TE ID=""N_" & XmlText(aParentID) & """"
 
             Try
 
@@ -444,8 +444,8 @@ Namespace Utils
                 subStr = aXML.Substring(OpenTEPos + 1, 1)
                 If subStr = ">" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "> <TE ID=""" & aID & _
-                    """ Title=""" & aTitle & """ ></TE></TE" & _
+                    aXML = aXML.Substring(0, OpenTEPos) & "> <TE ID=""" & XmlText(aID) & _
+                    """ Title=""" & XmlText(aTitle) & """ ></TE></TE" & _
                     aXML.Substring(OpenTEPos + 1)
 
                     Exit Sub
@@ -454,8 +454,8 @@ Namespace Utils
 
                 If subStr = "/" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "<TE ID=""" & aID & _
-                    """ Title=""" & aTitle & """ ></TE>" & _
+                    aXML = aXML.Substring(0, OpenTEPos) & "<TE ID=""" & XmlText(aID) & _
+                    """ Title=""" & XmlText(aTitle) & """ ></TE>" & _
                     aXML.Substring(OpenTEPos)
 
                     Exit Sub
@@ -476,7 +476,7 @@ Namespace Utils
             Dim TEend1 As Integer
             Dim TEend2 As Integer
 
-            Dim aSearchStr As String = "<TE ID=""" & aID & """"
+            Dim aSearchStr As String = "<TE ID=""" & XmlText(aID) & """"
 
             Try
 
@@ -508,7 +508,7 @@ Namespace Utils
                 If TEend1 < TEend2 Then
 
                     aXML = aXML.Substring(0, TStart + 6) & """" & _
-                            aNewTitle & """ " & _
+                            XmlText(aNewTitle) & """ " & _
                             aXML.Substring(TEend1)
 
                     Exit Sub
@@ -516,7 +516,7 @@ Namespace Utils
                 End If
 
                 aXML = aXML.Substring(0, TStart + 6) & """" & _
-                            aNewTitle & """" & _
+                            XmlText(aNewTitle) & """" & _
                             aXML.Substring(TEend2)
 
             Catch ex As Exception
@@ -531,7 +531,7 @@ Namespace Utils
             Dim TEend1 As Integer
             Dim TEend2 As Integer
 
-            Dim aSearchStr As String = "<TE ID=""" & aID & """"
+            Dim aSearchStr As String = "<TE ID=""" & XmlText(aID) & """"
 
             Try
 
@@ -574,6 +574,12 @@ Namespace Utils
             End Try
 
         End Sub
+
+        ' IDs and titles are written and searched for as XML attribute text, so that an ampersand,
+        ' angle bracket or double quote in them keeps the tree well formed.
+        Private Shared Function XmlText(ByVal aText As String) As String
+            Return (aText & "").Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;")
+        End Function
 
     End Class
 

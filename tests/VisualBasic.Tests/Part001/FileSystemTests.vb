@@ -22,6 +22,9 @@ Namespace Part001
             Folder.Create(root)
             QuadaNor.FileSystem.File.Create(source, "héllo")
             Assert.Equal("héllo", QuadaNor.FileSystem.File.Read(source))
+            ' A write that fails on a full disk fails the call, in either overload.
+            Assert.Throws(Of IOException)(Sub() QuadaNor.FileSystem.File.Create("/dev/full", "héllo"))
+            Assert.Throws(Of IOException)(Sub() QuadaNor.FileSystem.File.Create("/dev/full", "héllo", Text.Encoding.UTF8))
 
             Dim folderPart As String = Nothing, namePart As String = Nothing
             QuadaNor.FileSystem.File.GetPartialNames(source, folderPart, namePart)

@@ -1,3 +1,4 @@
+Imports System.Xml.Linq
 Imports QuadaNor.Utils
 
 Namespace Part001
@@ -19,6 +20,15 @@ Namespace Part001
                              "<TE ID=""FL_" & root & "/docs/r.txt"" Title=""r.txt"" ></TE></TE></Root>",
                              TreeEntry.GetFoldersAndFilesAsXML(root, "Root").ToString())
                 Assert.Null(TreeEntry.GetFoldersAsXML(""))
+
+                ' Names with an ampersand are written as XML text, and the edits still find them.
+                Directory.CreateDirectory(root & "/docs/R&D")
+                System.IO.File.WriteAllText(root & "/docs/R&D/Q&A.txt", "")
+                Dim folders As String = TreeEntry.GetFoldersAsXML(root).ToString()
+                TreeEntry.AddFolderEntry(folders, "FD_" & root & "/docs/R&D/new", "new", "FD_" & root & "/docs/R&D")
+                Assert.Equal({Path.GetFileName(root), "docs", "R&D", "new"}, XElement.Parse(folders).DescendantsAndSelf().Select(Function(e) e.Attribute("Title").Value))
+                Assert.Equal("FL_" & root & "/docs/R&D/Q&A.txt", XElement.Parse(TreeEntry.GetFoldersAndFilesAsXML(root).ToString()).Descendants() _
+                             .Single(Function(e) e.Attribute("Title").Value = "Q&A.txt").Attribute("ID").Value)
             Finally
                 Directory.Delete(root, True)
             End Try
@@ -47,6 +57,13 @@ Namespace Part001
             Dim typed As String = "<TE ID=""W_7"" Title=""Web"" ></TE>"
             TreeEntry.AddEntry(typed, "N_8", "Page", "7")
             Assert.Equal("<TE ID=""W_7"" Title=""Web"" ><TE ID=""N_8"" Title=""Page"" ></TE></TE>", typed)
+
+            ' Titles are written as XML text.
+            Dim marked As String = "<TE ID=""H_1"" Title=""Root"" />"
+            TreeEntry.AddEntry(marked, "N_2", "Q&A ""1""", "1")
+            TreeEntry.AddFolderEntry(marked, "3", "<new>", "N_2")
+            TreeEntry.RenameEntry(marked, "H_1", "R&D")
+            Assert.Equal({"R&D", "Q&A ""1""", "<new>"}, XElement.Parse(marked).DescendantsAndSelf().Select(Function(e) e.Attribute("Title").Value))
         End Sub
 
         <Fact>
