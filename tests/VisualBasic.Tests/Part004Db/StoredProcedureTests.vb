@@ -44,6 +44,13 @@ Namespace Part004Db
             DB.CUD_SP("pdf_insert_item", Item(21, "Cap"), cnn, StandIn.ConnectionString, trs, True, False, True)
             DB.DisposeTransaction(trs)
             Assert.Null(ItemName(21))
+
+            ' A commit that fails when the scope is disposed fails the call, and the insert is not saved.
+            cnn = Nothing
+            trs = DB.StartTransaction()
+            Transaction.Current.EnlistVolatile(New RefusingCommit(), EnlistmentOptions.None)
+            Assert.Throws(Of DBException)(Sub() DB.CUD_SP("pdf_insert_item", Item(22, "Lid"), cnn, StandIn.ConnectionString, trs, True, True, True))
+            Assert.Null(ItemName(22))
         End Sub
 
         <Fact>
@@ -68,6 +75,28 @@ Namespace Part004Db
             Dim parameters As New List(Of SqlParameter) From {DB.CreateParameter("@id", SqlDbType.Int, -1, ParameterDirection.Input, id)}
             Return DB.ReadValue_Text("SELECT name FROM pdf_item WHERE id = @id", parameters, cnn, StandIn.ConnectionString, Nothing, False, False, True)
         End Function
+
+    End Class
+
+    ' A participant of the transaction that votes against its commit, as a failing resource would.
+    Friend Class RefusingCommit
+        Implements IEnlistmentNotification
+
+        Public Sub Prepare(ByVal preparing As PreparingEnlistment) Implements IEnlistmentNotification.Prepare
+            preparing.ForceRollback()
+        End Sub
+
+        Public Sub Commit(ByVal enlistment As Enlistment) Implements IEnlistmentNotification.Commit
+            enlistment.Done()
+        End Sub
+
+        Public Sub Rollback(ByVal enlistment As Enlistment) Implements IEnlistmentNotification.Rollback
+            enlistment.Done()
+        End Sub
+
+        Public Sub InDoubt(ByVal enlistment As Enlistment) Implements IEnlistmentNotification.InDoubt
+            enlistment.Done()
+        End Sub
 
     End Class
 

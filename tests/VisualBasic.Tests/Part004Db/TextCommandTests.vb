@@ -1,4 +1,5 @@
 Imports System.Data.SqlClient
+Imports System.Transactions
 Imports System.Web.Caching
 Imports PDF.DAL.MSSQL
 
@@ -32,6 +33,15 @@ Namespace Part004Db
                 cnn = Nothing
                 DB.CUD_Text("DELETE FROM pdf_item WHERE id = @id", Id(30), cnn, StandIn.ConnectionString, Nothing, False, False, True)
             End Try
+
+            ' A commit that fails when the scope is disposed fails the call, and the row is not saved.
+            Dim trs As TransactionScope = DB.StartTransaction()
+            Transaction.Current.EnlistVolatile(New RefusingCommit(), EnlistmentOptions.None)
+            cnn = Nothing
+            Assert.Throws(Of DBException)(Sub() DB.CUD_Text("INSERT INTO pdf_item SELECT @id, name, price, added, active FROM pdf_item WHERE id = 1",
+                                                            Id(31), cnn, StandIn.ConnectionString, trs, True, True, True))
+            cnn = Nothing
+            Assert.Null(DB.ReadValue_Text("SELECT name FROM pdf_item WHERE id = @id", Id(31), cnn, StandIn.ConnectionString, Nothing, False, False, True))
         End Sub
 
         <Fact>

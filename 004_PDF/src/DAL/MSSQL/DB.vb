@@ -201,7 +201,7 @@ Namespace DAL.MSSQL
                         ' Without the commit flag the scope stays open in aTrs, and the caller
                         ' must complete and dispose it or the work is rolled back.
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 ' When aCloseConnectionWhenTerminates is False, the open connection stays in aCnn
@@ -247,7 +247,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -346,7 +346,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -441,7 +441,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -532,7 +532,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -578,7 +578,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -642,7 +642,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -692,7 +692,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -741,7 +741,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
@@ -795,7 +795,7 @@ Namespace DAL.MSSQL
                 If aUseTransaction Then
                     If aCommitTransactionWhenTerminates Then
                         aTrs.Complete()
-                        DisposeTransaction(aTrs, True)
+                        DisposeTransaction(aTrs, False)
                     End If
                 End If
                 If aCloseConnectionWhenTerminates Then CloseConnection(aCnn)
