@@ -26,6 +26,12 @@ namespace CSharp.Tests.Part012
 
 			Assert.Equal(new[] { "a.jpg", "b.jpg" }, viewer.Items.Cast<ImageItem>().Select(item => item.ImageUrl));
 			Assert.Equal("2", viewer.Items[1].AltText);
+
+			// A flat bot binds data that is no data source control as it is, and no data to nothing.
+			FlatDataBindingManager manager = new FlatDataBindingManager(viewer, binding);
+			new FlatDataBot(viewer, new[] { new { Id = 3, Url = "c.jpg" } }, manager).DataBind();
+			new FlatDataBot(viewer, null, manager).DataBind();
+			Assert.Equal(new[] { "a.jpg", "b.jpg", "c.jpg" }, viewer.Items.Cast<ImageItem>().Select(item => item.ImageUrl));
 		}
 
 		private class Node : HierarchicalUIObject

@@ -87,6 +87,35 @@ namespace CSharp.Tests.Part012
 			Assert.Equal("3,5", Select(source, out total));
 		}
 
+		private static IEnumerable<object> Sold(int count)
+		{
+			foreach (Part p in Parts().GetRange(0, count))
+				yield return new { p.Id, p.Kind, Sold = p.Price > 9 };
+		}
+
+		[Fact]
+		public void EnumerableIsCountedSortedAndFilteredAgainAfterEachChange()
+		{
+			DataSourceObject source = new DataSourceObject(null, Sold(5));
+			source.Sort = "Kind, Id DESC";
+
+			int total;
+			Assert.Equal("4,2,5,3,1", Select(source, out total));
+			Assert.Equal(5, total);
+
+			// Only string and Int32 fields are parsed, so a filter on another type matches nothing.
+			source.RowFilter = "Sold=True";
+			Assert.Equal("", Select(source, out total));
+			source.RowFilter = "";
+			source.Sort = "Id";
+			Assert.Equal("1,2,3,4,5", Select(source, out total));
+
+			DataSourceObjectView view = (DataSourceObjectView)source.GetView(string.Empty);
+			((EnumerableDataSourceAdapter)view.DataAdapter).Source = Sold(2);
+			Assert.Equal("1,2", Select(source, out total));
+			Assert.Equal(2, total);
+		}
+
 		private class PartSource : DataSourceControl
 		{
 			protected override DataSourceView GetView(string viewName)
@@ -132,6 +161,10 @@ namespace CSharp.Tests.Part012
 			source.PageSize = 0;
 			source.RowFilter = "Kind=Nail";
 			Assert.Equal("4,2", Select(source, out total));
+			source.PageSize = 3;
+			source.PageIndex = 0;
+			source.RowFilter = "Kind=Tool";
+			Assert.Equal("5,3", Select(source, out total));
 		}
 	}
 }

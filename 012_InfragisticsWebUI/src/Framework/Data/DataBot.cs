@@ -224,14 +224,15 @@ namespace Infragistics.Web.UI.Framework.Data
 
 		/// <summary>
 		/// The selection fills EnumerableData through the callback before the binding starts. If
-		/// SelectArguments is null, no select runs.
+		/// SelectArguments is null, or the data is no IDataSource, no select runs.
 		/// </summary>
 		public override void DataBind()
 		{
 			_currentDataSource = this.Data as IDataSource;
 
 			SelectArguments = DataBindingManager.CreateDataSourceSelectArguments();
-			PerformDataSelection();
+			if (_currentDataSource != null)
+				PerformDataSelection();
 			CurrentBinding = DataBindingManager.GetDefaultBinding();
             if (Data != null)
 			    base.DataBind();
@@ -503,7 +504,7 @@ namespace Infragistics.Web.UI.Framework.Data
 
 		/// <summary>
 		/// Only string and Int32 fields are converted. Other types give null, and a filter on such
-		/// a field then fails its Equals test in FilterRecord.CompareTo.
+		/// a field then matches no record in FilterRecord.CompareTo.
 		/// </summary>
 		public object Parse(string str)
 		{
@@ -910,7 +911,7 @@ namespace Infragistics.Web.UI.Framework.Data
 				Triplet tri = filterTriplets[i] as Triplet; 
 				if (tri.Second.ToString() == "=")
 				{
-					if (!tri.Third.Equals(record.GetValue(tri.First as DataField)))
+					if (tri.Third == null || !tri.Third.Equals(record.GetValue(tri.First as DataField)))
 						return -1;
 				}
 				else
@@ -1040,6 +1041,9 @@ namespace Infragistics.Web.UI.Framework.Data
 			{
 				_sortExpression = value;
 				_sortedRecords = null;
+				// Each select sets the sort expression, so the sorted list is loaded again from the
+				// select's source.
+				recordsList = null;
 
 				if (!String.IsNullOrEmpty(_sortExpression))
 				{
@@ -1048,11 +1052,11 @@ namespace Infragistics.Web.UI.Framework.Data
 					_sortedRecords = new SortedRecord[specs.Length];
 					for (int i = 0; i < specs.Length; i++)
 					{
-						string spec = specs[i];
+						string spec = specs[i].Trim();
 						SortDirection direction = SortDirection.Ascending;
 
 						// The match is case-sensitive and needs one space before "DESC". Spaces
-						// around the commas stay part of the field name, so "A, B" sorts on " B".
+						// around the commas are trimmed, so "A, B" sorts on "B".
 						if (spec.EndsWith(" DESC"))
 						{
 							spec = spec.Substring(0, spec.Length - " DESC".Length);
@@ -1083,16 +1087,25 @@ namespace Infragistics.Web.UI.Framework.Data
 				// row count.
 				RecordsList = new SortableRecordsList(this);
 
-				enumerator.Reset();
+				try
+				{
+					// Some enumerators do not support Reset. These are used from their current
+					// position.
+					enumerator.Reset();
+				}
+				catch (NotSupportedException)
+				{
+				}
+
 				while (enumerator.MoveNext())
 					RecordsList.Add(new DataRecord(this, enumerator.Current));
 
 				RecordsList.Sort();
 			}
 
-			// The sorted list is built once and reused, so RecordsList.GetEnumerator must give
-			// back the same cursor on every call. If it returned a fresh enumerator, each call
-			// here would start again at the first row.
+			// The sorted list is built once a select and reused, so RecordsList.GetEnumerator must
+			// give back the same cursor on every call. If it returned a fresh enumerator, each
+			// call here would start again at the first row.
 			IEnumerator<DataRecord> enmeratorSorted = RecordsList.GetEnumerator();
 
 			// A null record means a restart from the top. Any other record must be the one

@@ -201,6 +201,10 @@ namespace Infragistics.Web.UI.Framework.Data
             {
                 filterRecord = new FilterRecord(this, OwnerView.OwnerDataSource.RowFilter);
             }
+            else
+            {
+                filterRecord = null;
+            }
 
             InitRecords(arguments);
 
@@ -303,12 +307,12 @@ namespace Infragistics.Web.UI.Framework.Data
         public virtual System.Collections.IEnumerable Source
         {
             get { return base.Source as System.Collections.IEnumerable; }
-            set { base.Source = value; }
+            set { base.Source = value; _recordCount = -1; }
         }
 
         /// <summary>
-        /// Cached after the first count. The source is enumerated only once, so later changes to it
-        /// are not reflected.
+        /// Cached after the first count, until a new source is set. The source is enumerated only
+        /// once, so later changes to it are not reflected.
         /// </summary>
         private int _recordCount = -1;
 
@@ -351,9 +355,14 @@ namespace Infragistics.Web.UI.Framework.Data
             if (_recordCount == -1)
             {
                 IEnumerator enumerator = Source.GetEnumerator();
-                // Reset may throw NotSupportedException on enumerators that do not support it, and
-                // that exception is not caught here.
-                enumerator.Reset();
+                try
+                {
+                    // Some enumerators do not support Reset. A new one starts at the first item.
+                    enumerator.Reset();
+                }
+                catch (NotSupportedException)
+                {
+                }
 
                 _recordCount = 0;
                 while (enumerator.MoveNext())
@@ -836,6 +845,7 @@ namespace Infragistics.Web.UI.Framework.Data
             {
                 return;
             }
+            Data = Source.GetHierarchicalView(string.Empty).Select();
 
             // Only an XmlDataSourceView is handled. Any other view type gives null here and throws
             // on Select.
