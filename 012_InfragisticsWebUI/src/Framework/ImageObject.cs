@@ -143,13 +143,13 @@ namespace Infragistics.Web.UI.Framework
 				if (false == this.IsDataPossible)
 					return true;
 
-				// With default AltText "[Default]", Length is not zero, so an untouched object is
-				// not empty here.
+				// Empty while each property holds its default: AltText the "[Default]" sentinel and
+				// Visible the value ResolveVisibleDefault gives.
 				return (
 					(this.ImageUrl.Length == 0) && 
 					(this.HoverImageUrl.Length == 0) && 
-					(this.AltText.Length == 0) && 
-					this.ResolveVisibleDefault()
+					(this.AltText == ImageObject.DEFAULTALTTEXT) && 
+					(this.Visible == this.ResolveVisibleDefault())
 					);
 			}
 		}

@@ -20,6 +20,7 @@ namespace CSharp.Tests.Part012
 		{
 			DisabledImageButton button = new DisabledImageButton(null, "btn", "Go");
 			button.SetupDefaultImages("n.gif", "h.gif", "p.gif", "d.gif");
+			Assert.Equal("", button.ToString());
 			button.HoverImageUrl = "over.gif";
 
 			IDictionary client = button.SaveClientState();
