@@ -180,7 +180,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
                 System.Net.WebClient wc = new System.Net.WebClient();
                 wc.Credentials = System.Net.CredentialCache.DefaultCredentials;
                 Stream file = null;
-				if (!cssStyleSheetName.StartsWith("http://")) {
+				if (!cssStyleSheetName.StartsWith("http://") && !cssStyleSheetName.StartsWith("https://")) {
 					if (!cssStyleSheetName.StartsWith("/"))
 						cssStyleSheetName = "/" + cssStyleSheetName;
 					cssStyleSheetName = "http://localhost" + cssStyleSheetName;
@@ -193,14 +193,20 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 				}
 				// An open failure returns the empty string, which the caller then ignores because
 				// it is under 5 characters.
-				if (file == null)
+				if (file == null) {
+					wc.Dispose();
 					return content;
+				}
 
 				StreamReader reader = new StreamReader( file );
-                content = reader.ReadToEnd();
-                reader.Close();
-                file.Close();
-                wc.Dispose();
+				try {
+					content = reader.ReadToEnd();
+				}
+				finally {
+					reader.Close();
+					file.Close();
+					wc.Dispose();
+				}
                 return content;
             }
             catch( Exception ex )
