@@ -45,10 +45,10 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		private string				_imgDirectory;
 
 		/// <summary>
-		/// pageControls is a static array of controls registered through RegisterPageControl.
+		/// Key of the list of controls registered through RegisterPageControl, kept in the Items of their page.
 		/// They are checked to see if they have a style set name... and if they do they are used to supply the best one for the page.
 		/// </summary>
-		private static ArrayList pageControls;
+		private static readonly object pageControlsKey = new object();
 
 		/// <summary>
 		/// Default Constructor
@@ -848,10 +848,11 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <returns></returns>
 		private IProvideAppStyling GetPageControl(Control control)
 		{
-			if (pageControls == null)
+			if (control.Page == null)
 				return null;
 
-			if (control.Page == null)
+			ArrayList pageControls = control.Page.Items[pageControlsKey] as ArrayList;
+			if (pageControls == null)
 				return null;
 
 			// Returns the first registered control on the same page; controls from other pages are
@@ -873,8 +874,10 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <param name="control"></param>
 		public void RegisterPageControl(WebControl control)
 		{
+			// The list lives and dies with the page, so no other request sees it.
+			ArrayList pageControls = control.Page.Items[pageControlsKey] as ArrayList;
 			if (pageControls == null)
-				pageControls = new ArrayList();
+				control.Page.Items[pageControlsKey] = pageControls = new ArrayList();
 
 			pageControls.Add(control);
 		}
