@@ -64,10 +64,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 			string configPath = activeProjectDetail.ConfigPath;
 
-			LoadConfig(configPath);
-			// LoadConfig leaves xmlDoc unchanged when loading fails. A null check only catches the
-			// case where nothing was ever loaded.
-			if (xmlDoc == null)
+			// A web.config that cannot be read or parsed is left as it is.
+			if (LoadConfig(configPath) == false || xmlDoc == null)
 			{
 				return;
 			}
@@ -116,8 +114,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 			try
 			{
-				// Overwrites the file in place as indented UTF-8. Write errors are swallowed, so
-				// the caller gets no sign that saving failed.
+				// Overwrites the file in place as indented UTF-8. Write errors reach the caller.
 				tw = new XmlTextWriter(configPath, System.Text.Encoding.UTF8);
 				tw.Formatting = Formatting.Indented;
 				xmlDoc.WriteTo(tw);
@@ -127,7 +124,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			}
 			catch (Exception ex)
 			{
-
+				throw;
 			}
 			finally
 			{
@@ -238,8 +235,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 		/// <summary>
 		/// Collects one ProjectItem per web.config found among the top-level items of each solution
-		/// project. Active is set when the item's first file name matches activeDocument, ignoring
-		/// case.
+		/// project. Active is set when the project contains the active document, or an item's first
+		/// file name matches activeDocument, ignoring case.
 		/// </summary>
 		private void getConfigFilePaths(string activeDocument)
 		{
@@ -258,6 +255,11 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 				proj = project;
 				// Each project gets its own holder, so its Active flag stays with it.
 				item = new ProjectItem(null, null, null);
+				// A document in a sub-folder is no top-level item: the project that contains it is marked.
+				if (applicationObject.ActiveDocument.ProjectItem != null && applicationObject.ActiveDocument.ProjectItem.ContainingProject == proj)
+				{
+					item.Active = true;
+				}
 				foreach (EnvDTE.ProjectItem projectItem in proj.ProjectItems)
 				{
 					projItem = projectItem;
