@@ -116,6 +116,29 @@ namespace CSharp.Tests.Part010
 				Assert.False( File.Exists( sliderCss));
 				Assert.True( File.Exists( gridCss));
 				Assert.True( File.Exists( Path.Combine( library, "Blue", "ig_slider.css")));
+
+				// On Blue the grid unchecked and the tree below it checked: answered No, OK keeps
+				// the grid's file and still writes the tree's.
+				dialog = StyleSetManager.CreateDialog( library, "Blue");
+				Timer refuse = new Timer { Interval = 100 };
+				refuse.Tick += delegate
+				{
+					foreach (Form box in Application.OpenForms.Cast<Form>().Where( f => f != dialog).ToArray())
+						foreach (Button no in box.Controls.OfType<Button>().Where( b => b.Text.Replace( "&", "") == "No"))
+						{
+							refuse.Stop();
+							no.PerformClick();
+						}
+				};
+				Assert.Equal( DialogResult.OK, Show( dialog, () =>
+				{
+					Check( dialog, "WebDataGrid", false);
+					Check( dialog, "WebDataTree", true);
+					refuse.Start();
+					((Button)Find( dialog, "btnOK")).PerformClick();
+				}));
+				Assert.True( File.Exists( gridCss));
+				Assert.True( File.Exists( Path.Combine( library, "Blue", "ig_dataTree.css")));
 			}
 			finally
 			{

@@ -1,5 +1,6 @@
 using System.Drawing;
 using System.IO;
+using System.Linq;
 using System.Web.UI.WebControls;
 using Infragistics.Web.AppStyling.CSS;
 using Xunit;
@@ -51,6 +52,10 @@ namespace CSharp.Tests.Part010
 			StyleSheet sheet = Load( Css);
 			Check( sheet);
 			Check( Load( sheet.ToString()));
+
+			// A sheet made from class names, two of them differing in case alone, writes each once.
+			string made = new StyleSheet( new[]{ ".igTest_Item", ".igtest_item", ".igTest_Header" }).ToString();
+			Assert.Equal( new[]{ ".igTest_Item", ".igTest_Header" }, made.Split( '\n').Where( l => l.StartsWith( ".")).Select( l => l.Trim()));
 		}
 
 		[Fact]

@@ -1051,6 +1051,7 @@ namespace Infragistics.Web.AppStyling
         private void btnOK_Click( object sender, System.EventArgs e )
         {
             bool promptedUser = false;
+            bool removeFiles = true;
 
             // With no set selected there is nothing to create or remove.
             if (this.SelectedStyleSet == null)
@@ -1088,7 +1089,7 @@ namespace Infragistics.Web.AppStyling
                 }
 
                     // Otherwise, check if we need to remove the css file
-                else if (info.Enabled)
+                else if (info.Enabled && removeFiles)
                 {
                     // If the css file does exists remove it.
                     if (System.IO.File.Exists( cssFilePath ))
@@ -1100,9 +1101,9 @@ namespace Infragistics.Web.AppStyling
                         {
                             // The question is asked once per confirmation, for the first role that
                             // has a file to remove. Cancel returns with the dialog still open, but
-                            // roles handled earlier in the loop keep their changes. No ends the
-                            // whole role loop: roles after this one are left as they were, and the
-                            // dialog still closes with OK.
+                            // roles handled earlier in the loop keep their changes. No keeps the
+                            // files of this and every later unchecked role; checked roles still
+                            // get theirs, and the dialog closes with OK.
                             System.Windows.Forms.DialogResult result = CustomMessageBox.Show(
                                 SR.GetString( "StyleSetManagerDialog_Remove_Controls_Title" ),
                                 SR.GetString( "StyleSetManagerDialog_Remove_Controls_Question" ),
@@ -1113,7 +1114,10 @@ namespace Infragistics.Web.AppStyling
                                 return;
 
                             if (result == DialogResult.No)
-                                break;
+                            {
+                                removeFiles = false;
+                                continue;
+                            }
 
                             // Don't bother the user about deleting files again.
                             promptedUser = true;

@@ -155,14 +155,15 @@ namespace Infragistics.Web.AppStyling.CSS
 
 		/// <summary>
 		/// Keys are lower-cased, while each class keeps the name as given; indices follow array
-		/// order from 0.
+		/// order from 0. A name met again in another case is kept once, as first given.
 		/// </summary>
 		public StyleSheet( string[] classNames)
 		{
 			_classes = new Hashtable();
 			int index = 0;
 			foreach( string name in classNames)
-				_classes[name.ToLower()] = new CssClass( name, index++);
+				if( !_classes.ContainsKey( name.ToLower()))
+					_classes[name.ToLower()] = new CssClass( name, index++);
 		}
 
 		#endregion
