@@ -31,14 +31,17 @@ namespace Infragistics.Web.AppStyling
 			// The full path read is HKCU\Software\...\Version8.1\Settings; any missing level makes
 			// Load return false.
 			RegistryKey	keyVersion	= keyCompany.OpenSubKey( "Version" + AssemblyVersion.MajorMinor );
+			keyCompany.Close();
 			if ( null == keyVersion ) return false;
 			RegistryKey	keySettings	= keyVersion.OpenSubKey( "Settings" );
+			keyVersion.Close();
 			if ( null == keySettings ) return false;
 
 			Object	objTemplatesPath = keySettings.GetValue( "DefaultStyleLibraryPath" );
+			Object	objUploadPath = keySettings.GetValue( "DefaultStyleSet" );
+			keySettings.Close();
 			// Both values must exist; if either is absent, neither property is changed.
 			if ( null == objTemplatesPath ) return false;
-			Object	objUploadPath = keySettings.GetValue( "DefaultStyleSet" );
 			if ( null == objUploadPath ) return false;
 
 			DefaultStyleLibraryPath = objTemplatesPath.ToString();
@@ -62,19 +65,22 @@ namespace Infragistics.Web.AppStyling
 			if ( null == keyVersion )
 			{
 				keyVersion = keyCompany.CreateSubKey( "Version" + AssemblyVersion.MajorMinor );
-				if ( null == keyVersion ) return false;
 			}
+			keyCompany.Close();
+			if ( null == keyVersion ) return false;
 
 			RegistryKey keySettings = keyVersion.OpenSubKey( "Settings", true );
 			if ( null == keySettings )
 			{
 				keySettings = keyVersion.CreateSubKey( "Settings" );
-				if ( null == keySettings ) return false;
 			}
+			keyVersion.Close();
+			if ( null == keySettings ) return false;
 
 			// Values are written even when empty, and Load then reads them back as empty strings.
 			keySettings.SetValue( "DefaultStyleLibraryPath", DefaultStyleLibraryPath );
 			keySettings.SetValue( "DefaultStyleSet", DefaultStyleSet );
+			keySettings.Close();
 
 			return true;
 		}
