@@ -24,7 +24,7 @@ namespace Infragistics.Web.UI.Design.Resources {
                 if (object.ReferenceEquals(resourceMan, null)) {
                     // The base name must match the embedded resource's manifest name exactly, or
                     // every lookup throws MissingManifestResourceException.
-                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("Infragistics.Web.UI.Resources.SplitterStrings", typeof(SplitterStrings).Assembly);
+                    global::System.Resources.ResourceManager temp = new global::System.Resources.ResourceManager("Infragistics.Web.UI.Design.Resources.SplitterStrings", typeof(SplitterStrings).Assembly);
                     resourceMan = temp;
                 }
                 return resourceMan;

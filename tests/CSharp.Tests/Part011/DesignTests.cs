@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Runtime.Serialization;
 using System.Text.RegularExpressions;
 using System.Web.UI;
@@ -98,6 +99,11 @@ namespace CSharp.Tests.Part011
 			Assert.Equal("Add Pane", new LocalizedDescriptionAttribute("LD_SplitterDesigner_AddPane").Description);
 			Assert.Equal("About...", new LocalizedDescriptionAttribute("SmartTag_About").Description);
 			Assert.Equal("", new LocalizedDescriptionAttribute("NoSuchString").Description);
+
+			// The splitter's typed table reads the splitter strings that SR finds.
+			PropertyInfo vertical = typeof(SplitterDesigner).Assembly.GetType("Infragistics.Web.UI.Design.Resources.SplitterStrings", true)
+				.GetProperty("LD_SplitterDesigner_Vertical", BindingFlags.NonPublic | BindingFlags.Static);
+			Assert.Equal("Vertical Splitter", vertical.GetValue(null));
 		}
 
 		/// <summary>A data source control's designer view that gives sample rows.</summary>
