@@ -162,7 +162,7 @@ namespace Infragistics.Web.UI.Design
                 // Clearing the selection first makes the existing or new item become the only
                 // selection.
                 _bindingList.SelectedIndex = -1;
-                bindingLVI.Selected = true;
+                _bindingList.SelectedItem = bindingLVI;
                 propertyGrid.SelectedObject = bindingLVI.Binding;
                 propertyGrid.Refresh();
             }
@@ -211,7 +211,7 @@ namespace Infragistics.Web.UI.Design
 
                 // have to use LVI not the list item
                 BindingListViewItem newLvi = _bindingList.Items[selIndex] as BindingListViewItem;
-                newLvi.Selected = true;
+                _bindingList.SelectedItem = newLvi;
             }
 
             EnableApplyButton();
@@ -332,8 +332,8 @@ namespace Infragistics.Web.UI.Design
         private class SchemaTreeNode : System.Windows.Forms.TreeNode
         {
             /// <summary>
-            /// This is set when another node with the same schema name was created earlier in the
-            /// tree walk. It tells AddDataBinding to record a depth.
+            /// This is set when another node in the tree walk has the same schema name. It tells
+            /// AddDataBinding to record a depth.
             /// </summary>
             private bool _duplicate = false;
             private System.Web.UI.Design.IDataSourceViewSchema _schema;
@@ -448,13 +448,14 @@ namespace Infragistics.Web.UI.Design
             {
                 SchemaTreeNode curNode = new SchemaTreeNode(viewSchema);
                 // The node is added before the duplicate check, so every occurrence of a name
-                // appears in the tree and only the later ones are flagged.
+                // appears in the tree; a later one flags itself and the first.
                 nodes.Add(curNode);
 
                 SchemaTreeNode dup = (SchemaTreeNode)duplicates[viewSchema.Name];
                 if (dup != null)
                 {
                     curNode.Duplicate = true;
+                    dup.Duplicate = true;
                 }
                 else
                     duplicates.Add(viewSchema.Name, curNode);

@@ -74,9 +74,8 @@ namespace Infragistics.Web.UI.Design
 
         IEnumerator IEnumerable.GetEnumerator()
 		{
-			// Returns null rather than an empty enumerator when there is no view or adapter yet,
-			// so callers that use foreach on the interface must handle null.
-			return dataSourceObjectView != null && dataSourceObjectView.DataAdapter != null ? dataSourceObjectView.DataAdapter.Records.GetEnumerator() : null;
+			// Returns an empty enumerator when there is no view or adapter yet.
+			return dataSourceObjectView != null && dataSourceObjectView.DataAdapter != null ? dataSourceObjectView.DataAdapter.Records.GetEnumerator() : new object[0].GetEnumerator();
 		}
 
         #endregion //IEnumerable Members

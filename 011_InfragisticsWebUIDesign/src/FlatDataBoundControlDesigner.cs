@@ -198,6 +198,7 @@ namespace Infragistics.Web.UI.Design
                 dr = uiService.ShowDialog(designerForm);
             else
                 dr = designerForm.ShowDialog();
+            designerForm.Dispose();
 
             return (dr == DialogResult.OK);
         }

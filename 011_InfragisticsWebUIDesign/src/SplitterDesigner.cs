@@ -576,20 +576,18 @@ namespace Infragistics.Web.UI.Design
             // If we don't have any content or if we can't get a valid designer host, there's nothing to do
             // 
             IDesignerHost host = (IDesignerHost)Component.Site.GetService(typeof(IDesignerHost));
-            // Empty content is ignored, so clearing a pane in the editor leaves its old template
-            // in place.
-            if (host == null || content == null || content.Length == 0)
+            if (host == null || content == null)
             {
                 return;
             }
 
-            // Try to parse template out of the tag
+            // Try to parse template out of the tag; empty content clears the pane's template
             // 
-            ITemplate template = ControlParser.ParseTemplate(host, content);
+            ITemplate template = content.Length == 0 ? null : ControlParser.ParseTemplate(host, content);
 
             // Position the appropriate pane template based on the region name
             // 
-            if (template != null)
+            if (template != null || content.Length == 0)
             {
                 // This is the case where the user is editing the 
                 // contents of one of the splitter panes. We need to take 
