@@ -104,9 +104,11 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 		{
 			IDesignerHost designer = GetService(typeof(IDesignerHost)) as IDesignerHost;
 
-			// Assembly.Load throws rather than returning null if the assembly can't be found. The
-			// version string decides which insertion path is used.
-			System.Reflection.Assembly aVisualStudio = System.Reflection.Assembly.Load("Microsoft.VisualStudio.Web");
+			// An assembly that can't be loaded leaves aVisualStudio null, so the host's path below
+			// is taken. The version string decides which insertion path is used.
+			System.Reflection.Assembly aVisualStudio = null;
+			try { aVisualStudio = System.Reflection.Assembly.Load("Microsoft.VisualStudio.Web"); }
+			catch (IOException) { }
 			// If the ASP.Net version is 3.5
 			if (aVisualStudio != null && aVisualStudio.FullName.Contains("9.0"))
 			{
@@ -407,11 +409,10 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 						{
 							int endDivPos = templateText.IndexOf(">", documentTextPanelPos);
 							if (endDivPos != -1)
+							{
 								templateText = templateText.Insert(endDivPos + 1, badWordStyleHTML);
-
-							// This runs even when no '>' was found after the marker. In that case
-							// endDivPos is -1 and Insert throws.
-							templateText = templateText.Insert(endDivPos, " contenteditable='false'");
+								templateText = templateText.Insert(endDivPos, " contenteditable='false'");
+							}
 						}
 
 
@@ -448,6 +449,10 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 						// next "</div>", which removes the preview span added on read. Any other
 						// content placed directly in that element is discarded as well.
 						templateText = templateText.Remove(endDivPos + 1, startDivPos - endDivPos - 1);
+						// The attribute that the read put before that '>' is taken off again.
+						string readOnly = " contenteditable='false'";
+						if (endDivPos >= readOnly.Length && string.CompareOrdinal(templateText, endDivPos - readOnly.Length, readOnly, 0, readOnly.Length) == 0)
+							templateText = templateText.Remove(endDivPos - readOnly.Length, readOnly.Length);
 					}
 
 					ITemplate parsedTemplate = ControlParser.ParseTemplate(host, templateText);
@@ -550,8 +555,6 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 						ControlPersister.PersistControl(writer, dialog.Controls[controlCounter], host);
 					}
 
-					dialog.Controls.Clear();
-
 					string sc = inner.ToString();
 
 					int innerHtmlPos = 0;
@@ -569,6 +572,7 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 					}
 
 					dialog.Template = ControlParser.ParseTemplate(host, sc);
+					dialog.Controls.Clear();
 
 
 
