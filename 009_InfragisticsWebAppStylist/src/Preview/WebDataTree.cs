@@ -90,8 +90,8 @@ namespace Infragistics.Web.AppStylist.Preview
 				// NOTE: ideally populated from file?
 				Triplet[] data = new Triplet[]
 				{
-					new Triplet("Plus", "igdt_Minus.gif", "Expansion Indicator"),
-					new Triplet("Minus", "igdt_Plus.gif", "Expansion Indicator"),
+					new Triplet("Plus", "igdt_Plus.gif", "Expansion Indicator"),
+					new Triplet("Minus", "igdt_Minus.gif", "Expansion Indicator"),
 					new Triplet("Blank", "igdt_Blank.gif", "Expansion Indicator"),
 					new Triplet("Closed", "igdt_folder.gif", "Folder"),
 					new Triplet("Open", "igdt_folder_open.gif", "Folder"),
@@ -102,7 +102,7 @@ namespace Infragistics.Web.AppStylist.Preview
 					new Triplet("Plus", "igdt_SinglePlus.gif", "Single Connector"),
 					new Triplet("Empty", "igdt_First.gif", "First Connector"),
 					new Triplet("Minus", "igdt_FirstMinus.gif", "First Connector"),
-					new Triplet("Focus", "igdt_FirstPlus.gif", "First Connector"),
+					new Triplet("Plus", "igdt_FirstPlus.gif", "First Connector"),
 					new Triplet("Minus", "igdt_MiddleMinus.gif", "Middle Connectors"),
 					new Triplet("Plus", "igdt_MiddlePlus.gif", "Middle Connectors"),
 					new Triplet("Minus", "igdt_LastMinus.gif", "Last Connectors"),

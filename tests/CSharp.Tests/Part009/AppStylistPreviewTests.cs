@@ -164,6 +164,10 @@ namespace CSharp.Tests.Part009
 				foreach (Triplet image in p.DefaultImageInfo)
 					Assert.Contains(p.DefaultImageEmbeddedDir + image.Second, resources);
 			}
+
+			// Each of the tree's plus and minus images is filed under its own role.
+			Assert.All(providers[1].DefaultImageInfo.Where(t => Regex.IsMatch((string)t.Second, "(Plus|Minus)\\.gif$")),
+				t => Assert.EndsWith(t.First + ".gif", (string)t.Second));
 		}
 	}
 }
