@@ -135,8 +135,11 @@ namespace Infragistics.WebUI.UltraWebListbar
 					this.edSvc.DropDownControl (list);
 
 					
-					// The result is whatever entry is highlighted when the drop-down closes.
-					value = list.SelectedItem;
+					// The result is whatever entry is highlighted when the drop-down closes; with
+					// none highlighted the value stays as it was.
+					if (list.SelectedItem != null)
+						value = list.SelectedItem;
+					list.Dispose();
 				}
 			}
 			return value;

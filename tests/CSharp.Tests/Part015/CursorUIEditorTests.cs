@@ -39,6 +39,10 @@ namespace CSharp.Tests.Part015
 
 			Assert.Equal(System.Drawing.Design.UITypeEditorEditStyle.DropDown, editor.GetEditStyle(service));
 			Assert.Equal("crosshair", editor.EditValue(service, service, "auto"));
+
+			// Dismissed with no entry picked, the drop-down leaves the cursor as it was.
+			PickingService dismissing = new PickingService(null);
+			Assert.Equal("hand", editor.EditValue(dismissing, dismissing, "hand"));
 		}
 	}
 }
