@@ -259,10 +259,10 @@ namespace Infragistics.WebUI.WebCombo
 			// A null image yields "", never a path.
 			if (image==null) return "";
 			
-			// A slash at index 0 means a root-relative path, which is returned unchanged, as are
-			// paths starting with "./" or "../".
+			// A root-relative path or a full URL is returned unchanged, as are paths starting
+			// with "./" or "../".
 			int bindex=image.LastIndexOf("/"); // see if it's already a relative or absolute URL path
-			if (bindex==0 || image.StartsWith("./") || image.StartsWith("../"))
+			if (image.StartsWith("/") || image.IndexOf(":") != -1 || image.StartsWith("./") || image.StartsWith("../"))
 				return  image;
 			
 				// handle the image passed without specified any path

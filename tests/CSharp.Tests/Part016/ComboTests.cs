@@ -156,6 +156,11 @@ namespace CSharp.Tests.Part016
 			var combo = new WebCombo { ID = "c2" };
 			((IPostBackDataHandler)combo).LoadPostData("c2", new NameValueCollection { { "c2", "SelectWhere\x0002Name = 'b'" } });
 			Assert.Equal("Name = 'b'", combo.PostedData["SelectWhere"]);
+
+			// With an image directory set, an image rooted at the site or given as a full URL keeps its path.
+			combo.DropDownLayout.Images.ImageDirectory = "/combo/images/";
+			string[] images = { "/shared/images/a.gif", "http://cdn.example/b.gif" };
+			Assert.Equal(images, images.Select(new ComboRenderer(combo.rp).resolveImage));
 		}
 	}
 }
