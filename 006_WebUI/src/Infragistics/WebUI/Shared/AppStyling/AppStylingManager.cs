@@ -24,7 +24,7 @@ namespace Infragistics.WebUI.Shared.AppStyling
 
 		/// <summary>
 		/// Outside a web request, such as in a designer, one shared instance is built by reflection
-		/// from the design assembly and initialized once. During a request, the instance comes from
+		/// from the design assembly (the plain manager without it) and initialized once. During a request, the instance comes from
 		/// WebAgent instead.
 		/// </summary>
 		public static AppStylingManager Settings
@@ -36,10 +36,11 @@ namespace Infragistics.WebUI.Shared.AppStyling
 					if (DesignTimeAppStylingManager == null)
 					{
 						Assembly designerAssembly = Assembly.LoadWithPartialName(AssemblyRef.DesignAssembly);
-						Type appStylingManagerType = designerAssembly.GetType("Infragistics.WebUI.Shared.AppStyling.AppStylingManagerDesign");
+						Type appStylingManagerType = designerAssembly == null ? null : designerAssembly.GetType("Infragistics.WebUI.Shared.AppStyling.AppStylingManagerDesign");
 						// The design type must expose a constructor taking a WebControl, and it is
-						// invoked with null.
-						DesignTimeAppStylingManager = appStylingManagerType.GetConstructor(new Type[] { typeof(WebControl) }).Invoke(new object[] { null }) as AppStylingManager;
+						// invoked with null. Without the design assembly the plain manager is used,
+						// as during a request.
+						DesignTimeAppStylingManager = appStylingManagerType == null ? new AppStylingManager(null) : appStylingManagerType.GetConstructor(new Type[] { typeof(WebControl) }).Invoke(new object[] { null }) as AppStylingManager;
 						DesignTimeAppStylingManager.EnsureInitialized(null);
 					}
 					return DesignTimeAppStylingManager;
