@@ -57,7 +57,7 @@ namespace Infragistics.WebUI.WebDataInput
 			
 			// Formatting happens only when arguments are given, so a resource containing braces is
 			// returned as is when there are none.
-			if( args != null && args.Length > 0 ) 
+			if( res != null && args != null && args.Length > 0 ) 
 				res = string.Format( res, args );
 
 			return res;
