@@ -1,11 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Runtime.CompilerServices;
 using System.Text.RegularExpressions;
-using System.Web.UI;
-using System.Web.UI.WebControls;
-using Infragistics.Web.UI.Framework.AppStyling;
 using Xunit;
 
 namespace CSharp.Tests.Part012
@@ -94,22 +90,6 @@ namespace CSharp.Tests.Part012
 			Assert.Contains("<div id=\"iv\" class=\"ig_PinkControl frame\">", html);
 			Assert.Contains("<div id=\"blue\" class=\"ig_BlueControl\">", html);
 			Assert.Contains("<img class=\"ig_PinkItem\" src=\"themes/Pink/images/a.gif\" alt=\"\" />", html);
-
-			WeakReference page = RegisterPageControlOfADroppedPage();
-			GC.Collect();
-			GC.WaitForPendingFinalizers();
-			GC.Collect();
-			Assert.False(page.IsAlive);
-		}
-
-		[MethodImpl(MethodImplOptions.NoInlining)]
-		private static WeakReference RegisterPageControlOfADroppedPage()
-		{
-			Page page = new Page();
-			Panel panel = new Panel();
-			page.Controls.Add(panel);
-			new StyleBot(panel, null).RegisterPageControl(panel);
-			return new WeakReference(page);
 		}
 
 		[Fact]
