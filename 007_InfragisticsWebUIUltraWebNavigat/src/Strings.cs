@@ -17,9 +17,8 @@ namespace Infragistics.WebUI.UltraWebNavigator
 
         private SR()
         {
-            string frameworksDirectory = "Infragistics.WebUI.UltraWebNavigator.Strings";
             // Resources are looked up in the assembly that defines SR.
-            resources = new ResourceManager(frameworksDirectory, GetType().Assembly);
+            resources = new ResourceManager("Infragistics.WebUI.UltraWebNavigator.Strings", GetType().Assembly);
         }
 
         private static SR GetLoader()
