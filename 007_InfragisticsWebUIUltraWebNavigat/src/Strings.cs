@@ -61,7 +61,7 @@ namespace Infragistics.WebUI.UltraWebNavigator
         {
             SR sys = GetLoader();
             if (sys == null)
-                return (string)null;
+                return null;
 
             // Returns null when the key is absent for the culture and its fallbacks.
             string res = sys.resources.GetString(name, culture);
