@@ -44,7 +44,7 @@ namespace Infragistics.WebUI.UltraWebGrid
 		{
 			SR sys = GetLoader();
 			if (sys == null)
-				return (string)null;
+				return null;
 
 			// A missing resource shows its key.
 			string res = sys.resources.GetString(name, culture);
