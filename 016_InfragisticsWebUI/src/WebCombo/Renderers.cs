@@ -261,7 +261,7 @@ namespace Infragistics.WebUI.WebCombo
 			
 			// A root-relative path or a full URL is returned unchanged, as are paths starting
 			// with "./" or "../".
-			int bindex=image.LastIndexOf("/"); // see if it's already a relative or absolute URL path
+			int lastSlash=image.LastIndexOf("/"); // see if it's already a relative or absolute URL path
 			if (image.StartsWith("/") || image.IndexOf(":") != -1 || image.StartsWith("./") || image.StartsWith("../"))
 				return  image;
 			
@@ -270,10 +270,10 @@ namespace Infragistics.WebUI.WebCombo
 			{
 				// When an image directory is set, any path part is removed and only the file name
 				// is kept, so "img/a.gif" becomes the directory plus "a.gif".
-				if (bindex!=-1) image=image.Substring(bindex+1,image.Length-bindex-1);
+				if (lastSlash!=-1) image=image.Substring(lastSlash+1,image.Length-lastSlash-1);
                 return Infragistics.WebUI.Shared.Util.ClientScript.ResolveImageDirectory(rp.ImageDirectory , rp.combo) + image;
 			}
-			else if (bindex==-1)
+			else if (lastSlash==-1)
                 return Infragistics.WebUI.Shared.Util.ClientScript.ResolveImageDirectory("", rp.combo) + image;
 			else return  image;
 		}
