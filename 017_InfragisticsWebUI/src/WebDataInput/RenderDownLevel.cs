@@ -77,7 +77,7 @@ namespace Infragistics.WebUI.WebDataInput
 			if ( owner.ReadOnly )
 				w(" readonly");
 
-			if ( ! owner.Enabled0 )
+			if ( ! owner.EnabledWithParents )
 				w(" disabled");
 
 			// A TabIndex of 0 is left out so the browser keeps its default tab order.

@@ -95,7 +95,7 @@ namespace Infragistics.WebUI.WebDataInput
 		/// <summary>
 		/// Whether the control and its parents are enabled.
 		/// </summary>
-		internal bool Enabled0
+		internal bool EnabledWithParents
 		{
 			get { return this.IsEnabled; }
 		}
