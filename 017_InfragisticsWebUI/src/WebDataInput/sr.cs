@@ -22,8 +22,8 @@ namespace Infragistics.WebUI.WebDataInput
             // test stops two threads that both passed the outer test from each creating a loader.
             if (loader == null) 
 			{
-				System.Type type1 = typeof(SR);
-				System.Threading.Monitor.Enter((object) type1);
+				System.Type lockType = typeof(SR);
+				System.Threading.Monitor.Enter(lockType);
 				try 
 				{
 					if (loader == null) 
@@ -33,7 +33,7 @@ namespace Infragistics.WebUI.WebDataInput
 				}
 				finally 
 				{
-					System.Threading.Monitor.Exit((object) type1);
+					System.Threading.Monitor.Exit(lockType);
 				}
 			}
 			return loader;
