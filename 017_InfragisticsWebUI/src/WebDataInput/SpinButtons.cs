@@ -541,9 +541,7 @@ namespace Infragistics.WebUI.WebDataInput
 		{
 			// Only the display mode is shown, so two instances with different images give the same
 			// text.
-			string result = this.Display.ToString();
-
-			return result;
+			return this.Display.ToString();
 		}
 
 		/// <summary>
