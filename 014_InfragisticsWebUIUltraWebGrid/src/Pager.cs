@@ -15,7 +15,7 @@ namespace Infragistics.WebUI.UltraWebGrid
 		/// <summary>
 		/// The layout that the pager pages.
 		/// </summary>
-		protected UltraGridLayout Lo { get; set; }
+		protected UltraGridLayout Layout { get; set; }
 
 		/// <summary>
 		/// Whether the rows are shown a page at a time.

@@ -35,7 +35,7 @@ namespace Infragistics.WebUI.WebCombo
 					// Hooking the pager to the combo's grid layout lets the base pager work
 					// against that layout. Setting Combo to null leaves the previous layout in
 					// place.
-					this.Lo = combo.rp.grid.DisplayLayout;
+					this.Layout = combo.rp.grid.DisplayLayout;
 				}
 			}
 		}
