@@ -18,10 +18,10 @@ namespace Infragistics.Web.UI.Design
 
                 while (parent != null)
                 {
-                    DesignerFormBase tabStrip = parent as DesignerFormBase;
+                    DesignerFormBase form = parent as DesignerFormBase;
 
-                    if (tabStrip != null)
-                        return tabStrip;
+                    if (form != null)
+                        return form;
 
                     parent = parent.Parent;
                 }
