@@ -81,13 +81,13 @@ namespace Infragistics.Web.UI.Design
         {
             // The treeNodes argument is not used; every binding goes into the binding list
             // whatever collection is passed.
-            BindingListViewItem binding;
+            BindingListViewItem item;
 
             // load bindings
-            foreach (Infragistics.Web.UI.Framework.Data.DataBinding tab in dataBindings)
+            foreach (Infragistics.Web.UI.Framework.Data.DataBinding dataBinding in dataBindings)
             {
-                binding = new BindingListViewItem(tab);
-                _bindingList.Items.Add(binding);
+                item = new BindingListViewItem(dataBinding);
+                _bindingList.Items.Add(item);
             }
         }
         #endregion protected void LoadItems(...)
