@@ -260,19 +260,17 @@ namespace Infragistics.Web.UI.Design
         /// <returns>HTML markup representing the content of the control at design-time.</returns>
         public override string GetDesignTimeHtml()
         {
-            ControlMain ll = this.Component as ControlMain;
+            ControlMain control = this.Component as ControlMain;
 
-            if (ll != null)
+            if (control != null)
             {
                 // Templates are cleared and then rebuilt, so the design-time HTML reflects the
                 // current template content rather than an earlier one.
-                ll.ClearTemplates();
-                ll.EnsureTemplates();
+                control.ClearTemplates();
+                control.EnsureTemplates();
             }
 
-            string content = base.GetDesignTimeHtml();
-
-            return content;
+            return base.GetDesignTimeHtml();
         }
 
         /// <summary>
