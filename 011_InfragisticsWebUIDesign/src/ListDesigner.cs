@@ -56,8 +56,8 @@ namespace Infragistics.Web.UI.Design
             // schema exists; otherwise the item binding is left untouched.
             if (this.DataSourceID.Length > 0 && schema != null)
             {
-                DataBinding ib = ((Infragistics.Web.UI.ListControls.ListControl)this.Component).ItemBinding;
-                ((System.Web.UI.IDataSourceViewSchemaAccessor)ib).DataSourceViewSchema = schema;
+                DataBinding itemBinding = ((Infragistics.Web.UI.ListControls.ListControl)this.Component).ItemBinding;
+                ((System.Web.UI.IDataSourceViewSchemaAccessor)itemBinding).DataSourceViewSchema = schema;
             }
 
             // Always reports success, so the transaction is committed even when no schema was
