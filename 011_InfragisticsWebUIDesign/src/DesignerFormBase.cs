@@ -172,10 +172,10 @@ namespace Infragistics.Web.UI.Design
         {
             // Apply pushes the changes to the designer while the dialog stays open. OK itself
             // makes no ApplyChanges call.
-            IDesignerBase base_ = _designer as IDesignerBase;
+            IDesignerBase designerBase = _designer as IDesignerBase;
 
-            if (base_ != null)
-                base_.ApplyChanges();
+            if (designerBase != null)
+                designerBase.ApplyChanges();
 
             Apply.Enabled = false;
         }
