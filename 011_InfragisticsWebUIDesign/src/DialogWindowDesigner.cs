@@ -170,17 +170,17 @@ namespace Infragistics.Web.UI.Design
             {
                 get
                 {
-                    // These properties assume that the component is a WebDialogWindow whose Header
-                    // is a LayoutHeader; if it is not, the cast fails.
+                    // These properties assume that the component is a WebDialogWindow; if it is
+                    // not, win is null and reading its Header fails.
                     WebDialogWindow win = Component as WebDialogWindow;
-                    object closeboxObj = ((LayoutHeader)win.Header).CloseBox;
+                    object closeboxObj = win.Header.CloseBox;
                     PropertyDescriptor pdCloseBox = TypeDescriptor.GetProperties(closeboxObj)["Visible"];
                     return (bool)pdCloseBox.GetValue(closeboxObj);
                 }
                 set
                 {
                     WebDialogWindow win = Component as WebDialogWindow;
-                    object closeboxObj = ((LayoutHeader)win.Header).CloseBox;
+                    object closeboxObj = win.Header.CloseBox;
                     PropertyDescriptor pdCloseBox = TypeDescriptor.GetProperties(closeboxObj)["Visible"];
                     pdCloseBox.SetValue(closeboxObj, value);
                     ForceSerialization();
@@ -192,14 +192,14 @@ namespace Infragistics.Web.UI.Design
                 get
                 {
                     WebDialogWindow win = Component as WebDialogWindow;
-                    object maxboxObj = ((LayoutHeader)win.Header).MaximizeBox;
+                    object maxboxObj = win.Header.MaximizeBox;
                     PropertyDescriptor pdMaxBox = TypeDescriptor.GetProperties(maxboxObj)["Visible"];
                     return (bool)pdMaxBox.GetValue(maxboxObj);
                 }
                 set
                 {
                     WebDialogWindow win = Component as WebDialogWindow;
-                    object maxboxObj = ((LayoutHeader)win.Header).MaximizeBox;
+                    object maxboxObj = win.Header.MaximizeBox;
                     PropertyDescriptor pdMaxBox = TypeDescriptor.GetProperties(maxboxObj)["Visible"];
                     pdMaxBox.SetValue(maxboxObj, value);
                     ForceSerialization();
@@ -211,14 +211,14 @@ namespace Infragistics.Web.UI.Design
                 get
                 {
                     WebDialogWindow win = Component as WebDialogWindow;
-                    object minboxObj = ((LayoutHeader)win.Header).MinimizeBox;
+                    object minboxObj = win.Header.MinimizeBox;
                     PropertyDescriptor pdMinBox = TypeDescriptor.GetProperties(minboxObj)["Visible"];
                     return (bool)pdMinBox.GetValue(minboxObj);
                 }
                 set
                 {
                     WebDialogWindow win = Component as WebDialogWindow;
-                    object minboxObj = ((LayoutHeader)win.Header).MinimizeBox;
+                    object minboxObj = win.Header.MinimizeBox;
                     PropertyDescriptor pdMinBox = TypeDescriptor.GetProperties(minboxObj)["Visible"];
                     pdMinBox.SetValue(minboxObj, value);
                     ForceSerialization();
@@ -406,12 +406,12 @@ namespace Infragistics.Web.UI.Design
             }
             else
             {
-                if (((LayoutHeader)_dialogWindow.Header).MinimizeBox.Visible)
+                if (_dialogWindow.Header.MinimizeBox.Visible)
                 {
                     regions.Add(new DesignerRegion(this, "MinButton", false));
                 }
 
-                if (((LayoutHeader)_dialogWindow.Header).CloseBox.Visible)
+                if (_dialogWindow.Header.CloseBox.Visible)
                 {
                     regions.Add(new DesignerRegion(this, "CloseButton", false));
                 }
