@@ -93,7 +93,7 @@ namespace Infragistics.Web.UI.Design
         string IProvideCollectionInfo.GetItemText(Object item)
         {
             // Display text uses the pane's collection index, so pane 0 shows as "Pane 0".
-            return "Pane " + ((CollectionControlObject)(SplitterPane)item).Index;
+            return "Pane " + ((SplitterPane)item).Index;
         }
 
 		object IProvideCollectionInfo.AddItem( IList items )
@@ -106,7 +106,7 @@ namespace Infragistics.Web.UI.Design
 
             // Adds through the collection passed in, not _splitter.Panes; the cast throws if items
             // is not a SplitterPaneCollection.
-            SplitterPane pane = (SplitterPane)((SplitterPaneCollection)items).Add();
+            SplitterPane pane = ((SplitterPaneCollection)items).Add();
 
 			UpdateDesignTimeHtml();
 
@@ -661,7 +661,7 @@ namespace Infragistics.Web.UI.Design
 
             // AccessKey is set to a different value and then restored, leaving the property
             // unchanged while still raising two property changes on the splitter.
-            string accessKey        = ((WebControl)_splitter).AccessKey;
+            string accessKey        = _splitter.AccessKey;
             string newAccessKey     = accessKey.Length == 0 ? "x" : "";
             PropertyDescriptor pd   = TypeDescriptor.GetProperties(_splitter)["AccessKey"];
 
