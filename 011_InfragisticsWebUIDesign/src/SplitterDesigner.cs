@@ -102,8 +102,6 @@ namespace Infragistics.Web.UI.Design
             // captured in Initialize.
             _splitter = this.Component as WebSplitter;
 
-            int count = _splitter.Panes.Count;
-
             // Adds through the collection passed in, not _splitter.Panes; the cast throws if items
             // is not a SplitterPaneCollection.
             SplitterPane pane = ((SplitterPaneCollection)items).Add();
@@ -135,8 +133,6 @@ namespace Infragistics.Web.UI.Design
         IList IProvideCollectionInfo.GetRootItems()
         {
             _splitter = this.Component as WebSplitter;
-
-            int count = _splitter.Panes.Count;
 
 			return _splitter.Panes;
         }
@@ -388,7 +384,6 @@ namespace Infragistics.Web.UI.Design
 
                 // Change its orientation 
                 // 
-                Orientation currentOrient = _designer._splitter.Orientation;
                 _designer._splitter.Orientation = Orientation.Horizontal;
 
                 // Refresh the design surface.
@@ -419,7 +414,6 @@ namespace Infragistics.Web.UI.Design
 
                 // Change its orientation 
                 // 
-                Orientation currentOrient = _designer._splitter.Orientation;
                 _designer._splitter.Orientation = Orientation.Vertical;
                 // Unlike OnHorizontalClick, the change is announced before the surface is
                 // refreshed.
