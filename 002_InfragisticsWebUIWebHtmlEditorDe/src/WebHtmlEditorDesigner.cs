@@ -21,8 +21,8 @@ namespace Infragistics.WebUI.WebHtmlEditor.Design
 
 		protected override void OnQuickDesignClick(object o, EventArgs e)
 		{
-			PropertyBuilder pb = new PropertyBuilder();
-			pb.EditComponent(base.Component);
+			PropertyBuilder builder = new PropertyBuilder();
+			builder.EditComponent(base.Component);
 		}
 
 		public override string GetDesignTimeHtml() 
@@ -31,8 +31,8 @@ namespace Infragistics.WebUI.WebHtmlEditor.Design
 
 			if(this.Component is WebHtmlEditor)
 			{
-				WebHtmlEditor editor1 = (WebHtmlEditor)this.Component;
-				foreach(BaseToolbarItem o in editor1.Toolbar.Items)
+				WebHtmlEditor editor = (WebHtmlEditor)this.Component;
+				foreach(BaseToolbarItem item in editor.Toolbar.Items)
 				{
 			
 				}
@@ -82,8 +82,8 @@ namespace Infragistics.WebUI.WebHtmlEditor.Design
 				if (this.actionLists == null) 
 				{
 					// The smart-tag quick-design item calls the PropertyBuilder override above.
-					WebHtmlEditorActionList sList = new WebHtmlEditorActionList(this.Component, new EventHandler(this.OnQuickDesignClick));
-					this.actionLists = new DesignerActionListCollection(new DesignerActionList[]{ sList });
+					WebHtmlEditorActionList actionList = new WebHtmlEditorActionList(this.Component, new EventHandler(this.OnQuickDesignClick));
+					this.actionLists = new DesignerActionListCollection(new DesignerActionList[]{ actionList });
 				}
 				return this.actionLists;
 			}
