@@ -37,7 +37,7 @@ namespace Infragistics.WebUI.Design
 			document.Load(item.PhysicalPath);
 			XmlNode assemblies = document.DocumentElement;
 			foreach (string name in new string[] { "system.web", "compilation", "assemblies" })
-				assemblies = (XmlNode)assemblies[name] ?? assemblies.AppendChild(document.CreateElement(name));
+				assemblies = assemblies[name] ?? assemblies.AppendChild(document.CreateElement(name));
 
 			string shared = typeof(DefaultableBoolean).Assembly.FullName;
 			if (assemblies.SelectSingleNode("add[@assembly='" + shared + "']") != null)
