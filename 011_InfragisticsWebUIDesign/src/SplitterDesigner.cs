@@ -93,7 +93,7 @@ namespace Infragistics.Web.UI.Design
         string IProvideCollectionInfo.GetItemText(Object item)
         {
             // Display text uses the pane's collection index, so pane 0 shows as "Pane 0".
-            return "Pane " + ((CollectionControlObject)(SplitterPane)item).Index;
+            return "Pane " + ((SplitterPane)item).Index;
         }
 
 		object IProvideCollectionInfo.AddItem( IList items )
@@ -102,11 +102,9 @@ namespace Infragistics.Web.UI.Design
             // captured in Initialize.
             _splitter = this.Component as WebSplitter;
 
-            int count = _splitter.Panes.Count;
-
             // Adds through the collection passed in, not _splitter.Panes; the cast throws if items
             // is not a SplitterPaneCollection.
-            SplitterPane pane = (SplitterPane)((SplitterPaneCollection)items).Add();
+            SplitterPane pane = ((SplitterPaneCollection)items).Add();
 
 			UpdateDesignTimeHtml();
 
@@ -135,8 +133,6 @@ namespace Infragistics.Web.UI.Design
         IList IProvideCollectionInfo.GetRootItems()
         {
             _splitter = this.Component as WebSplitter;
-
-            int count = _splitter.Panes.Count;
 
 			return _splitter.Panes;
         }
@@ -388,7 +384,6 @@ namespace Infragistics.Web.UI.Design
 
                 // Change its orientation 
                 // 
-                Orientation currentOrient = _designer._splitter.Orientation;
                 _designer._splitter.Orientation = Orientation.Horizontal;
 
                 // Refresh the design surface.
@@ -419,7 +414,6 @@ namespace Infragistics.Web.UI.Design
 
                 // Change its orientation 
                 // 
-                Orientation currentOrient = _designer._splitter.Orientation;
                 _designer._splitter.Orientation = Orientation.Vertical;
                 // Unlike OnHorizontalClick, the change is announced before the surface is
                 // refreshed.
@@ -661,7 +655,7 @@ namespace Infragistics.Web.UI.Design
 
             // AccessKey is set to a different value and then restored, leaving the property
             // unchanged while still raising two property changes on the splitter.
-            string accessKey        = ((WebControl)_splitter).AccessKey;
+            string accessKey        = _splitter.AccessKey;
             string newAccessKey     = accessKey.Length == 0 ? "x" : "";
             PropertyDescriptor pd   = TypeDescriptor.GetProperties(_splitter)["AccessKey"];
 
