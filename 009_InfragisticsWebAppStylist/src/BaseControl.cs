@@ -10,67 +10,67 @@ namespace Infragistics.Web.AppStylist
 	/// </summary>
 	public class BaseControl
 	{
-		#region _control field #region _control field
+		#region _control field
 		/// <summary>
 		/// Set by SetupControl. CategoryName, StyleInfo and ShortcutScriptFilePath throw
 		/// NullReferenceException while it is still null.
 		/// </summary>
 		private WebControl _control;
-		#endregion #endregion
+		#endregion
 
-		#region SetupControl #region SetupControl
+		#region SetupControl
 		internal void SetupControl(WebControl control)
 		{
 			_control = control;
 		}
-		#endregion #endregion
+		#endregion
 
-		#region CategoryName #region CategoryName
+		#region CategoryName
 		public string CategoryName
 		{
 			// The simple runtime type name, e.g. "WebDataGrid" for the grid provider.
 			get { return _control.GetType().Name; }
 		}
-		#endregion #endregion
+		#endregion
 		
-		#region StyleInfo #region StyleInfo
+		#region StyleInfo
 		public AppStyleInfo StyleInfo
 		{
 			// _control must implement IControlMain and its RunBot must implement
 			// IProvideAppStyling, or the casts throw InvalidCastException.
 			get { return ((IProvideAppStyling)((IControlMain)_control).RunBot).AppStyleInfo; }
 		}
-		#endregion #endregion
+		#endregion
 		
-		#region EmbeddedCssFileDir #region EmbeddedCssFileDir
+		#region EmbeddedCssFileDir
 		public string EmbeddedCssFileDir
 		{
 			// The resource prefixes end in a dot so a file name can be appended directly.
 			get { return "Infragistics.Web.AppStylist.Preview.CSS."; }
 		}
-		#endregion #endregion
+		#endregion
 
-		#region ShortcutScriptFilePath #region ShortcutScriptFilePath
+		#region ShortcutScriptFilePath
 		public string ShortcutScriptFilePath
 		{
 			// For the grid this gives
 			// "Infragistics.Web.AppStylist.Preview.Startup_Scripts.WebDataGrid.js".
 			get { return "Infragistics.Web.AppStylist.Preview.Startup_Scripts." + CategoryName + ".js"; }
 		}
-		#endregion #endregion
+		#endregion
 
-		#region EmbeddedBGImagesDir #region EmbeddedBGImagesDir
+		#region EmbeddedBGImagesDir
 		public string EmbeddedBGImagesDir
 		{
 			get { return "Infragistics.Web.AppStylist.Preview.CSS.Images."; }
 		}
-		#endregion #endregion
+		#endregion
 		
-		#region DefaultImageEmbeddedDir #region DefaultImageEmbeddedDir
+		#region DefaultImageEmbeddedDir
 		public string DefaultImageEmbeddedDir
 		{
 			get { return "Infragistics.Web.AppStylist.Preview.Default_Images."; }
 		}
-		#endregion #endregion
+		#endregion
 	}
 }

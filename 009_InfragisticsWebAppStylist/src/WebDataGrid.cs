@@ -71,7 +71,7 @@ namespace Infragistics.Web.AppStylist
 			return table;
 		}
 	
-		#region ISupportAppStylist Members #region ISupportAppStylist Members
+		#region ISupportAppStylist Members
 		Infragistics.Web.UI.Framework.AppStyling.AppStyleInfo Infragistics.Web.UI.ISupportAppStylist.StyleInfo
 		{
 			get { return StyleInfo; }
@@ -193,6 +193,6 @@ namespace Infragistics.Web.AppStylist
 			get { return canvasOptions; }
 		}
 		
-		#endregion #endregion
+		#endregion
 	}
 }

@@ -21,7 +21,7 @@ namespace Infragistics.Web.AppStylist
 			SetupStyles();
 		}
 
-		#region Properties #region Properties
+		#region Properties
 		/// <summary>
 		/// Both properties read the checkbox live; each is true until unchecked, since the designer
 		/// code starts them checked.
@@ -34,16 +34,16 @@ namespace Infragistics.Web.AppStylist
 		{
 			get { return sorting.Checked; }
 		}
-		#endregion #endregion
+		#endregion
 
-		#region Events #region Events
+		#region Events
 		public event EventHandler ValueChanged;
 		protected virtual void OnValueChanged()
 		{
 			if (ValueChanged != null)
 					ValueChanged(this, EventArgs.Empty);
 		}
-		#endregion #endregion
+		#endregion
 
 		/// <summary>
 		/// Both checkboxes' CheckedChanged events route here, so listeners get this panel as
@@ -54,7 +54,7 @@ namespace Infragistics.Web.AppStylist
 			OnValueChanged();
 		}
 
-		#region SetupStyles #region SetupStyles
+		#region SetupStyles
 		private void SetupStyles()
 		{
 			this.BackColor = Color.White;
@@ -69,7 +69,7 @@ namespace Infragistics.Web.AppStylist
 			sorting.BackColor = Color.Transparent;
 			sorting.Font = font;
 		}
-		#endregion #endregion
+		#endregion
 
 		/// <summary>
 		/// Clean up any resources being used.
@@ -84,7 +84,7 @@ namespace Infragistics.Web.AppStylist
 			base.Dispose( disposing );
 		}
 
-		#region Component Designer generated code #region Component Designer generated code
+		#region Component Designer generated code
 		/// <summary>
 		/// Required method for Designer support - do not modify
 		/// the contents of this method with the code editor.
@@ -132,7 +132,7 @@ namespace Infragistics.Web.AppStylist
 			this.ResumeLayout(false);
 			this.PerformLayout();
 		}
-		#endregion #endregion
+		#endregion
 		
 		private System.ComponentModel.IContainer components;
 		private CheckBox pager;

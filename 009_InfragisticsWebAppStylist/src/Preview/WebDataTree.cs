@@ -28,7 +28,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			SetupControl(tree);
 		}
 	
-		#region ISupportAppStylist Members #region ISupportAppStylist Members
+		#region ISupportAppStylist Members
 		AppStyleInfo Infragistics.Web.UI.ISupportAppStylist.StyleInfo
 		{
 			get { return StyleInfo; }
@@ -139,7 +139,7 @@ namespace Infragistics.Web.AppStylist.Preview
 		{
 			get { return null; }
 		}
-		#endregion #endregion
+		#endregion
 
 		/// <summary>
 		/// Builds 2 roots with 3 children each and one leaf per child, 2 + 6 + 6 = 14 nodes. Roots

@@ -26,7 +26,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			SetupControl(slider);
 		}
 	
-		#region ISupportAppStylist Members #region ISupportAppStylist Members
+		#region ISupportAppStylist Members
 		AppStyleInfo Infragistics.Web.UI.ISupportAppStylist.StyleInfo
 		{
 			get { return StyleInfo; }
@@ -178,6 +178,6 @@ namespace Infragistics.Web.AppStylist.Preview
 		{
 			get { return null; }
 		}
-		#endregion #endregion
+		#endregion
 	}
 }
