@@ -84,8 +84,8 @@ namespace Infragistics.Web.AppStylist
 		void Infragistics.Web.UI.ISupportAppStylist.AddControlsToFormForRender(HtmlForm form)
 		{
 			// setup scriptmanager and add to form
-			ScriptManager m1 = new ScriptManager();
-			form.Controls.Add(m1);
+			ScriptManager scriptManager = new ScriptManager();
+			form.Controls.Add(scriptManager);
 			
 			Infragistics.Web.UI.GridControls.WebDataGrid grid = new Infragistics.Web.UI.GridControls.WebDataGrid();
 			// The ID and the client init function name are plain strings, so client script that

@@ -40,8 +40,8 @@ namespace Infragistics.Web.AppStylist.Preview
 		void Infragistics.Web.UI.ISupportAppStylist.AddControlsToFormForRender(HtmlForm form)
 		{
 			// setup scriptmanager and add to form
-			ScriptManager m1 = new ScriptManager();
-			form.Controls.Add(m1);
+			ScriptManager scriptManager = new ScriptManager();
+			form.Controls.Add(scriptManager);
 			
 			Infragistics.Web.UI.NavigationControls.WebDataTree tree = new Infragistics.Web.UI.NavigationControls.WebDataTree();
 			tree.ClientEvents.Initialize = "WebDataTree1_Init";

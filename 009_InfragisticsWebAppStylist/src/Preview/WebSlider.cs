@@ -39,8 +39,8 @@ namespace Infragistics.Web.AppStylist.Preview
 		void Infragistics.Web.UI.ISupportAppStylist.AddControlsToFormForRender(HtmlForm form)
 		{
 			// setup scriptmanager and add to form
-			ScriptManager m1 = new ScriptManager();
-			form.Controls.Add(m1);
+			ScriptManager scriptManager = new ScriptManager();
+			form.Controls.Add(scriptManager);
 			
 			// setup horizontal slider
 			Infragistics.Web.UI.WebControls.WebSlider hSlider = new Infragistics.Web.UI.WebControls.WebSlider();
