@@ -153,12 +153,11 @@ namespace Infragistics.Web.AppStylist
 			get 
 			{ 
 				// NOTE: ideally populated from file?
-				Triplet[] data = new Triplet[]
+				return new Triplet[]
 				{
 					new Triplet("Asc", "igg_sortAsc.gif", "Sorting"),
      				new Triplet("Desc", "igg_sortDesc.gif", "Sorting")
      			};
-     			return data;
      		}
      	}
 	

@@ -88,7 +88,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			get 
 			{ 
 				// NOTE: ideally populated from file?
-				Triplet[] data = new Triplet[]
+				return new Triplet[]
 				{
 					new Triplet("Plus", "igdt_Plus.gif", "Expansion Indicator"),
 					new Triplet("Minus", "igdt_Minus.gif", "Expansion Indicator"),
@@ -108,7 +108,6 @@ namespace Infragistics.Web.AppStylist.Preview
 					new Triplet("Minus", "igdt_LastMinus.gif", "Last Connectors"),
 					new Triplet("Plus", "igdt_LastPlus.gif", "Last Connectors")
      			};
-     			return data;
      		}
      	}
 	

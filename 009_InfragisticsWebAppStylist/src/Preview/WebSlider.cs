@@ -115,7 +115,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			get 
 			{ 
 				// NOTE: ideally populated from file?
-				Triplet[] data = new Triplet[]
+				return new Triplet[]
 				{
 					new Triplet("Button", "igsli_MinusH.gif", "Minus Horizontal"),
      				new Triplet("Hover", "igsli_MinusHoverH.gif", "Minus Horizontal"),
@@ -147,7 +147,6 @@ namespace Infragistics.Web.AppStylist.Preview
      				new Triplet("Pressed", "igsli_ThumbPressV.gif", "Thumb Vertical"),
      				new Triplet("Focus", "igsli_ThumbFocusV.gif", "Thumb Vertical")
      			};
-     			return data;
      		}
      	}
 	
