@@ -37,15 +37,15 @@ namespace Infragistics.Web.AppStyling
 			keyVersion.Close();
 			if ( null == keySettings ) return false;
 
-			Object	objTemplatesPath = keySettings.GetValue( "DefaultStyleLibraryPath" );
-			Object	objUploadPath = keySettings.GetValue( "DefaultStyleSet" );
+			Object	objStyleLibraryPath = keySettings.GetValue( "DefaultStyleLibraryPath" );
+			Object	objStyleSet = keySettings.GetValue( "DefaultStyleSet" );
 			keySettings.Close();
 			// Both values must exist; if either is absent, neither property is changed.
-			if ( null == objTemplatesPath ) return false;
-			if ( null == objUploadPath ) return false;
+			if ( null == objStyleLibraryPath ) return false;
+			if ( null == objStyleSet ) return false;
 
-			DefaultStyleLibraryPath = objTemplatesPath.ToString();
-			DefaultStyleSet = objUploadPath.ToString();
+			DefaultStyleLibraryPath = objStyleLibraryPath.ToString();
+			DefaultStyleSet = objStyleSet.ToString();
 
 			return true;
 		}
