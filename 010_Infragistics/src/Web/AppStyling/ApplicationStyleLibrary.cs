@@ -115,7 +115,7 @@ namespace Infragistics.Web.AppStyling
             string path = Path.Combine( this.FolderPath, styleInfoHelper.CssFileName );
             string setName = string.Equals( this.name, "Default", StringComparison.OrdinalIgnoreCase ) ? string.Empty : this.name;
             string[] classNames = Array.ConvertAll( styleInfoHelper.ClassNames,
-                name => name.Replace( StyleInfoCatalog.SelectorStyleSetNamePlaceHolder, setName ) );
+                className => className.Replace( StyleInfoCatalog.SelectorStyleSetNamePlaceHolder, setName ) );
             File.WriteAllText( path, new StyleSheet( classNames ).ToString() );
 
             StyleFile styleFile = new StyleFile( path );
