@@ -80,7 +80,7 @@ namespace Infragistics.Web.AppStyling.CSS
 
 		#endregion
 
-		#region Private Properties
+		#region Important Flags
 
 		public bool Important
 		{

@@ -182,7 +182,7 @@ namespace Infragistics.Web.AppStyling.CSS
 
 		#endregion
 
-		#region Private Properties
+		#region Important Flags
 
 		public bool CursorImportant
 		{
