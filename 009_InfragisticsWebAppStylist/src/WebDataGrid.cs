@@ -71,7 +71,7 @@ namespace Infragistics.Web.AppStylist
 			return table;
 		}
 	
-		#region ISupportAppStylist Members #region ISupportAppStylist Members
+		#region ISupportAppStylist Members
 		Infragistics.Web.UI.Framework.AppStyling.AppStyleInfo Infragistics.Web.UI.ISupportAppStylist.StyleInfo
 		{
 			get { return StyleInfo; }
@@ -84,8 +84,8 @@ namespace Infragistics.Web.AppStylist
 		void Infragistics.Web.UI.ISupportAppStylist.AddControlsToFormForRender(HtmlForm form)
 		{
 			// setup scriptmanager and add to form
-			ScriptManager m1 = new ScriptManager();
-			form.Controls.Add(m1);
+			ScriptManager scriptManager = new ScriptManager();
+			form.Controls.Add(scriptManager);
 			
 			Infragistics.Web.UI.GridControls.WebDataGrid grid = new Infragistics.Web.UI.GridControls.WebDataGrid();
 			// The ID and the client init function name are plain strings, so client script that
@@ -153,12 +153,11 @@ namespace Infragistics.Web.AppStylist
 			get 
 			{ 
 				// NOTE: ideally populated from file?
-				Triplet[] data = new Triplet[]
+				return new Triplet[]
 				{
 					new Triplet("Asc", "igg_sortAsc.gif", "Sorting"),
      				new Triplet("Desc", "igg_sortDesc.gif", "Sorting")
      			};
-     			return data;
      		}
      	}
 	
@@ -193,6 +192,6 @@ namespace Infragistics.Web.AppStylist
 			get { return canvasOptions; }
 		}
 		
-		#endregion #endregion
+		#endregion
 	}
 }

@@ -28,7 +28,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			SetupControl(tree);
 		}
 	
-		#region ISupportAppStylist Members #region ISupportAppStylist Members
+		#region ISupportAppStylist Members
 		AppStyleInfo Infragistics.Web.UI.ISupportAppStylist.StyleInfo
 		{
 			get { return StyleInfo; }
@@ -40,8 +40,8 @@ namespace Infragistics.Web.AppStylist.Preview
 		void Infragistics.Web.UI.ISupportAppStylist.AddControlsToFormForRender(HtmlForm form)
 		{
 			// setup scriptmanager and add to form
-			ScriptManager m1 = new ScriptManager();
-			form.Controls.Add(m1);
+			ScriptManager scriptManager = new ScriptManager();
+			form.Controls.Add(scriptManager);
 			
 			Infragistics.Web.UI.NavigationControls.WebDataTree tree = new Infragistics.Web.UI.NavigationControls.WebDataTree();
 			tree.ClientEvents.Initialize = "WebDataTree1_Init";
@@ -88,7 +88,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			get 
 			{ 
 				// NOTE: ideally populated from file?
-				Triplet[] data = new Triplet[]
+				return new Triplet[]
 				{
 					new Triplet("Plus", "igdt_Plus.gif", "Expansion Indicator"),
 					new Triplet("Minus", "igdt_Minus.gif", "Expansion Indicator"),
@@ -108,7 +108,6 @@ namespace Infragistics.Web.AppStylist.Preview
 					new Triplet("Minus", "igdt_LastMinus.gif", "Last Connectors"),
 					new Triplet("Plus", "igdt_LastPlus.gif", "Last Connectors")
      			};
-     			return data;
      		}
      	}
 	
@@ -139,7 +138,7 @@ namespace Infragistics.Web.AppStylist.Preview
 		{
 			get { return null; }
 		}
-		#endregion #endregion
+		#endregion
 
 		/// <summary>
 		/// Builds 2 roots with 3 children each and one leaf per child, 2 + 6 + 6 = 14 nodes. Roots

@@ -26,7 +26,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			SetupControl(slider);
 		}
 	
-		#region ISupportAppStylist Members #region ISupportAppStylist Members
+		#region ISupportAppStylist Members
 		AppStyleInfo Infragistics.Web.UI.ISupportAppStylist.StyleInfo
 		{
 			get { return StyleInfo; }
@@ -39,8 +39,8 @@ namespace Infragistics.Web.AppStylist.Preview
 		void Infragistics.Web.UI.ISupportAppStylist.AddControlsToFormForRender(HtmlForm form)
 		{
 			// setup scriptmanager and add to form
-			ScriptManager m1 = new ScriptManager();
-			form.Controls.Add(m1);
+			ScriptManager scriptManager = new ScriptManager();
+			form.Controls.Add(scriptManager);
 			
 			// setup horizontal slider
 			Infragistics.Web.UI.WebControls.WebSlider hSlider = new Infragistics.Web.UI.WebControls.WebSlider();
@@ -115,7 +115,7 @@ namespace Infragistics.Web.AppStylist.Preview
 			get 
 			{ 
 				// NOTE: ideally populated from file?
-				Triplet[] data = new Triplet[]
+				return new Triplet[]
 				{
 					new Triplet("Button", "igsli_MinusH.gif", "Minus Horizontal"),
      				new Triplet("Hover", "igsli_MinusHoverH.gif", "Minus Horizontal"),
@@ -147,7 +147,6 @@ namespace Infragistics.Web.AppStylist.Preview
      				new Triplet("Pressed", "igsli_ThumbPressV.gif", "Thumb Vertical"),
      				new Triplet("Focus", "igsli_ThumbFocusV.gif", "Thumb Vertical")
      			};
-     			return data;
      		}
      	}
 	
@@ -178,6 +177,6 @@ namespace Infragistics.Web.AppStylist.Preview
 		{
 			get { return null; }
 		}
-		#endregion #endregion
+		#endregion
 	}
 }
