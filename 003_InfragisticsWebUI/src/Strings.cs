@@ -2,7 +2,6 @@ namespace Infragistics.WebUI.Design
 {
     using System;
     using System.ComponentModel;
-    using System.Globalization;
     using System.Resources;
 
     /// <summary>
@@ -39,10 +38,10 @@ namespace Infragistics.WebUI.Design
         {
             SR sys = GetLoader();
             if (sys == null)
-                return (string)null;
+                return null;
 
             // A missing resource shows its key.
-            string res = sys.resources.GetString(name, (CultureInfo)null);
+            string res = sys.resources.GetString(name, null);
             return res == null ? name : res;
         }
     }
