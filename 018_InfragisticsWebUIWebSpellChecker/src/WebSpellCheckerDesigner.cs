@@ -66,7 +66,7 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 			// preview rather than on every redraw.
 			if (!checkedWebConfig)
 			{
-				WebConfig wc = new WebConfig(((Control)_webSpellChecker).Site, _webSpellChecker, "web.config");
+				WebConfig wc = new WebConfig(_webSpellChecker.Site, _webSpellChecker, "web.config");
 				wc.EnsureSharedInWebConfig();
 				checkedWebConfig = true;
 			}
@@ -79,7 +79,7 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 			string htmlDesigner = "<table cellpadding='0' cellspacing='0' style='{0}'><tr><td width='46'><img src='{1}' width='46' height='44'></td><td background='{2}'><div style='margin-left: 5px; margin-right: 5px; vertical-align: middle; line-height: 39px; font-family: Verdana, Arial, Helvetica, sans-serif; font-size: 10px; color: #000000;'>{4}</div></td><td><img src='{3}' width='4' ></td></tr></table>";
 
 			StringBuilder sb = new StringBuilder("margin:10px;");
-			CssStyleCollection css = ((WebControl)_webSpellChecker).Attributes.CssStyle;
+			CssStyleCollection css = _webSpellChecker.Attributes.CssStyle;
 			// The control's inline CSS is appended after the default margin, so a margin set by
 			// the user takes precedence in the preview table.
 			if ( css != null && css.Count > 0 )
@@ -89,9 +89,9 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 			}
 
 
-			imgLeft = ((Control)_webSpellChecker).Page.ClientScript.GetWebResourceUrl(typeof(WebSpellCheckerDesigner), "Infragistics.WebUI.WebSpellChecker.Design.Images.WSP_designerLeft.jpg");
-			bgImg = ((Control)_webSpellChecker).Page.ClientScript.GetWebResourceUrl(typeof(WebSpellCheckerDesigner), "Infragistics.WebUI.WebSpellChecker.Design.Images.WSP_designer_bg.jpg");
-			imgRight = ((Control)_webSpellChecker).Page.ClientScript.GetWebResourceUrl(typeof(WebSpellCheckerDesigner), "Infragistics.WebUI.WebSpellChecker.Design.Images.WSP_designerRight.jpg");
+			imgLeft = _webSpellChecker.Page.ClientScript.GetWebResourceUrl(typeof(WebSpellCheckerDesigner), "Infragistics.WebUI.WebSpellChecker.Design.Images.WSP_designerLeft.jpg");
+			bgImg = _webSpellChecker.Page.ClientScript.GetWebResourceUrl(typeof(WebSpellCheckerDesigner), "Infragistics.WebUI.WebSpellChecker.Design.Images.WSP_designer_bg.jpg");
+			imgRight = _webSpellChecker.Page.ClientScript.GetWebResourceUrl(typeof(WebSpellCheckerDesigner), "Infragistics.WebUI.WebSpellChecker.Design.Images.WSP_designerRight.jpg");
 
 			// Placeholder {4} is the component's site name, so the preview shows the control's ID
 			// as its label.
