@@ -102,7 +102,7 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 		#region AddButtonToDesigner
 		internal string AddButtonToDesigner()
 		{
-			IDesignerHost designer = GetService(typeof(IDesignerHost)) as IDesignerHost;
+			IDesignerHost host = GetService(typeof(IDesignerHost)) as IDesignerHost;
 
 			// An assembly that can't be loaded leaves aVisualStudio null, so the host's path below
 			// is taken. The version string decides which insertion path is used.
@@ -119,25 +119,25 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 				// The ID is cleared before insertion so the designer assigns a unique one.
 				// AddControlToDocument returns that new ID.
 				htmlBtn.ID = null;
-				WebFormsRootDesigner wfDesigner = (WebFormsRootDesigner)designer.GetDesigner(designer.RootComponent);
+				WebFormsRootDesigner wfDesigner = (WebFormsRootDesigner)host.GetDesigner(host.RootComponent);
 				string newID = wfDesigner.AddControlToDocument(htmlBtn, (Control)Component, ControlLocation.Last);
-				htmlBtn = (HtmlButton)((Page)designer.RootComponent).FindControl(newID);
+				htmlBtn = (HtmlButton)((Page)host.RootComponent).FindControl(newID);
 				htmlBtn.ID = newID;
 				return htmlBtn.ID;
 			}
 
 			// On other versions the button is created through the host so it gets a site and an ID
 			// before it is added to the document.
-			HtmlButton button = (HtmlButton)designer.CreateComponent( typeof( System.Web.UI.HtmlControls.HtmlButton ) );
+			HtmlButton button = (HtmlButton)host.CreateComponent( typeof( System.Web.UI.HtmlControls.HtmlButton ) );
 
 			button.Attributes.Add("runat", "server");
 			button.InnerHtml = "Check Spelling";
 			button.Attributes.Remove("innerhtml");
 
-			WebFormsRootDesigner rootDesigner = (WebFormsRootDesigner)designer.GetDesigner(designer.RootComponent);
+			WebFormsRootDesigner rootDesigner = (WebFormsRootDesigner)host.GetDesigner(host.RootComponent);
 			rootDesigner.AddControlToDocument(button, (Control)Component, ControlLocation.Last);
 
-			button = (HtmlButton)((Page)designer.RootComponent).FindControl(button.ID);
+			button = (HtmlButton)((Page)host.RootComponent).FindControl(button.ID);
 
 			// Fix the problem that the HTML is not updated
 			UpdateDesignTimeHtml();
