@@ -629,8 +629,7 @@ namespace Infragistics.WebUI.WebSpellChecker.Design
 
 			public override DesignerActionItemCollection GetSortedActionItems()
 			{
-				DesignerActionItemCollection items = base.GetSortedActionItems();
-				return items;
+				return base.GetSortedActionItems();
 			}
 		}
 		#endregion
