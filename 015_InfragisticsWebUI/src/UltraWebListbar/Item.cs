@@ -368,7 +368,7 @@ namespace Infragistics.WebUI.UltraWebListbar
 			get
 			{							
 				// Needs ownerItems. It works only after the item has been added to a collection.
-				return "Item_" + ownerItems.index(this);					
+				return "Item_" + ownerItems.GroupAndItemIndex(this);					
 			}			
 		}
 

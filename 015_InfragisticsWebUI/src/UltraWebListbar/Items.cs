@@ -15,7 +15,7 @@ namespace Infragistics.WebUI.UltraWebListbar
 		/// <summary>
 		/// The group's position and the item's position, which make the item's ID unique in the listbar.
 		/// </summary>
-		internal string index(Item item)
+		internal string GroupAndItemIndex(Item item)
 		{
 			return this.ownerGroup.Index + "_" + this.IndexOf(item);
 		}
