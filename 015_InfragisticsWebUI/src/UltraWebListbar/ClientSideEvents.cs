@@ -518,13 +518,11 @@ namespace Infragistics.WebUI.UltraWebListbar
 		/// <returns>Returns an Object that represents the changes to the server control's view state.</returns>
 		object IStateManager.SaveViewState()
 		{
-			object stateBag = null;
 			// No bag means no handler was ever touched, or Reset dropped the bag. Null tells the
 			// owner there is nothing to store.
 			if (this._viewState != null)
 			{
-				stateBag = ((IStateManager) this._viewState).SaveViewState();
-				return stateBag;
+				return ((IStateManager) this._viewState).SaveViewState();
 			}
 
 			return null;
