@@ -143,20 +143,20 @@ namespace Infragistics.WebUI.UltraWebListbar
 		object IStateManager.SaveViewState()
 		{									
 			// create the state array
-			object[] objArray = ((ArrayList)OnSaveViewState(new ArrayList())).ToArray();
+			object[] states = ((ArrayList)OnSaveViewState(new ArrayList())).ToArray();
 			// Counts the non-null slots. When all three are null the whole state is returned as
 			// null, so the parent stores a null slot instead of an empty array.
-			int numNonNull = objArray.Length;
-			for(int i=0;i<objArray.Length;i++)
+			int numNonNull = states.Length;
+			for(int i=0;i<states.Length;i++)
 			{
-				if(objArray[i] == null)numNonNull--;
+				if(states[i] == null)numNonNull--;
 			}
 			if(numNonNull == 0)
 			{
 				return null;
 			}
 						
-			return objArray;
+			return states;
 		}
 
 		void IStateManager.TrackViewState()
@@ -219,10 +219,10 @@ namespace Infragistics.WebUI.UltraWebListbar
 				viewState = ((IStateManager)this.ViewState).SaveViewState();
 			stateList.Add(viewState);
 
-			object image = null;
+			object defaultImage = null;
 			if( this._defaultImage != null)
-				image = ((IStateManager)this._defaultImage).SaveViewState();
-			stateList.Add(image);
+				defaultImage = ((IStateManager)this._defaultImage).SaveViewState();
+			stateList.Add(defaultImage);
 
 			object selectedImage = null;
 			if( this._selectedImage != null)
