@@ -269,10 +269,10 @@ namespace Infragistics.WebUI.UltraWebListbar
 		{
 			get
 			{
-				object t = this.ViewState[AccessKeyID];
+				object objAccessKey = this.ViewState[AccessKeyID];
 				// Any stored value that is not a string reads back as empty.
-				if (t is string)
-					return (string)t;
+				if (objAccessKey is string)
+					return (string)objAccessKey;
 				else
 					return string.Empty;
 			}
