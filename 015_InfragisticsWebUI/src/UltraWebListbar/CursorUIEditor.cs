@@ -38,11 +38,11 @@ namespace Infragistics.WebUI.UltraWebListbar
 		/// </summary>
 		private ListBox CreateListBox( ITypeDescriptorContext context, object value ) 
 		{
-			CursorEditorListBox cBox = new CursorEditorListBox( this );
+			CursorEditorListBox listBox = new CursorEditorListBox( this );
 			
-			cBox.Click += new EventHandler(this.OnListClick);
-			FillValues( cBox, context, (string)value );
-			return cBox;
+			listBox.Click += new EventHandler(this.OnListClick);
+			FillValues( listBox, context, (string)value );
+			return listBox;
 		}
 
 
