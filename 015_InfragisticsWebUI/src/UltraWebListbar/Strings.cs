@@ -55,7 +55,7 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             SR sys = GetLoader();
             if (sys == null)
-                return (string)null;
+                return null;
 
             string res = sys.resources.GetString(name, culture);
 
