@@ -269,10 +269,10 @@ namespace Infragistics.WebUI.UltraWebListbar
 		{
 			get
 			{
-				object t = this.ViewState[AccessKeyID];
+				object objAccessKey = this.ViewState[AccessKeyID];
 				// Any stored value that is not a string reads back as empty.
-				if (t is string)
-					return (string)t;
+				if (objAccessKey is string)
+					return (string)objAccessKey;
 				else
 					return string.Empty;
 			}
@@ -368,7 +368,7 @@ namespace Infragistics.WebUI.UltraWebListbar
 			get
 			{							
 				// Needs ownerItems. It works only after the item has been added to a collection.
-				return "Item_" + ownerItems.index(this);					
+				return "Item_" + ownerItems.GroupAndItemIndex(this);					
 			}			
 		}
 
