@@ -190,7 +190,7 @@ Namespace DB
                 ' RETURN 0, returns 0 and is reported as failed, so success must be signalled with
                 ' a non-zero RETURN.
                 If (RetVal = 0) Then ' Error during SP execution
-                    ErrorMessage = CType(oCmd.Parameters.Item("@ErrorMessage").Value.ToString, String)
+                    ErrorMessage = oCmd.Parameters.Item("@ErrorMessage").Value.ToString
                     If Not IsDBNull(oCmd.Parameters.Item("@ErrorNumber").Value) Then ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
                     Throw New Exception(ErrorMessage)
                 End If
@@ -322,7 +322,7 @@ Namespace DB
                 oDataAdapter.Fill(oDS)
                 RetVal = CType(oCmd.Parameters.Item("@RetVal").Value, Integer)
                 If (RetVal = 0) Then ' Error during SP execution
-                    ErrorMessage = CType(oCmd.Parameters.Item("@ErrorMessage").Value.ToString, String)
+                    ErrorMessage = oCmd.Parameters.Item("@ErrorMessage").Value.ToString
                     If Not IsDBNull(oCmd.Parameters.Item("@ErrorNumber").Value) Then ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
                     Throw New Exception(ErrorMessage)
                 End If
@@ -416,7 +416,7 @@ Namespace DB
                 oCmd.ExecuteNonQuery()
                 RetVal = CType(oCmd.Parameters.Item("@RetVal").Value, Integer)
                 If (RetVal = 0) Then ' Error during SP execution
-                    ErrorMessage = CType(oCmd.Parameters.Item("@ErrorMessage").Value.ToString, String)
+                    ErrorMessage = oCmd.Parameters.Item("@ErrorMessage").Value.ToString
                     If Not IsDBNull(oCmd.Parameters.Item("@ErrorNumber").Value) Then ErrorNumber = CType(oCmd.Parameters.Item("@ErrorNumber").Value, Integer)
                     Throw New Exception(ErrorMessage)
                 End If

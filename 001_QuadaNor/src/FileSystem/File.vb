@@ -238,7 +238,7 @@ Namespace FileSystem
                 ' The reader detects the encoding from a byte order mark and otherwise assumes
                 ' UTF-8, so files written by Create read back as written.
                 myReader = New StreamReader(aFullFileName)
-                Return myReader.ReadToEnd.ToString()
+                Return myReader.ReadToEnd()
 
             Finally
                 If Not (myReader Is Nothing) Then myReader.Close()
