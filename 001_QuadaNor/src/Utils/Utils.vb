@@ -256,8 +256,8 @@ Namespace Utils
             Dim TEend1 As Integer
             Dim TEend2 As Integer
             Dim TEstart2 As Integer
-            Dim OpenTEPos As Integer
-            Dim CloseTEPos As Integer
+            Dim TokenPos As Integer
+            Dim OpenTECount As Integer
             Dim CloseTECount As Integer
 
             Dim subStr As String
@@ -282,14 +282,14 @@ Namespace Utils
 
                 ' search the end of the parent TE-Tag
 
-                CloseTEPos = 1
+                OpenTECount = 1
                 CloseTECount = 0
                 TEstart = TEstart + 2
                 ' Counts entries opened against entries closed, starting at 1 for the parent
-                ' itself. The loop stops on the token that closes the parent, and OpenTEPos is
+                ' itself. The loop stops on the token that closes the parent, and TokenPos is
                 ' left at that token. Moving two past each match keeps the same token from being
                 ' found again.
-                While CloseTEPos <> CloseTECount
+                While OpenTECount <> CloseTECount
                     TEend1 = aXML.IndexOf("/>", TEstart)
                     TEend2 = aXML.IndexOf("</TE>", TEstart)
                     TEstart2 = aXML.IndexOf("<TE ID", TEstart)
@@ -306,31 +306,31 @@ Namespace Utils
 
                     ' "/>", "</TE>" and "<TE ID" can never start at the same index, so the minimum
                     ' identifies exactly one token.
-                    OpenTEPos = Utils.Min(TEend1, TEend2, TEstart2)
+                    TokenPos = Utils.Min(TEend1, TEend2, TEstart2)
 
-                    If OpenTEPos = Integer.MaxValue Then
+                    If TokenPos = Integer.MaxValue Then
                         Exit Sub
                     End If
 
-                    If OpenTEPos = TEend1 Or OpenTEPos = TEend2 Then
+                    If TokenPos = TEend1 Or TokenPos = TEend2 Then
                         CloseTECount = CloseTECount + 1
                     Else
-                        CloseTEPos = CloseTEPos + 1
+                        OpenTECount = OpenTECount + 1
                     End If
-                    TEstart = OpenTEPos + 2
+                    TEstart = TokenPos + 2
                 End While
 
                 'check whether the tag ends with a simple end sign > or />
 
-                subStr = aXML.Substring(OpenTEPos + 1, 1)
-                ' At OpenTEPos+1 a "/>" shows ">" and a "</TE>" shows "/". A self-closing parent
+                subStr = aXML.Substring(TokenPos + 1, 1)
+                ' At TokenPos+1 a "/>" shows ">" and a "</TE>" shows "/". A self-closing parent
                 ' <TE ID="7" Title="A" /> becomes <TE ID="7" Title="A" > <TE ID="9" Title="B"
                 ' ></TE></TE>.
                 If subStr = ">" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "> <TE ID=""" & XmlText(aID) & _
+                    aXML = aXML.Substring(0, TokenPos) & "> <TE ID=""" & XmlText(aID) & _
                     """ Title=""" & XmlText(aTitle) & """ ></TE></TE" & _
-                    aXML.Substring(OpenTEPos + 1)
+                    aXML.Substring(TokenPos + 1)
 
                     Exit Sub
 
@@ -340,9 +340,9 @@ Namespace Utils
                 ' last child.
                 If subStr = "/" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "<TE ID=""" & XmlText(aID) & _
+                    aXML = aXML.Substring(0, TokenPos) & "<TE ID=""" & XmlText(aID) & _
                     """ Title=""" & XmlText(aTitle) & """ ></TE>" & _
-                    aXML.Substring(OpenTEPos)
+                    aXML.Substring(TokenPos)
 
                     Exit Sub
 
@@ -362,8 +362,8 @@ Namespace Utils
             Dim TEend1 As Integer
             Dim TEend2 As Integer
             Dim TEstart2 As Integer
-            Dim OpenTEPos As Integer
-            Dim CloseTEPos As Integer
+            Dim TokenPos As Integer
+            Dim OpenTECount As Integer
             Dim CloseTECount As Integer
 
             Dim subStr As String
@@ -405,12 +405,12 @@ Namespace Utils
 
                 ' search the end of the parent TE-Tag
 
-                CloseTEPos = 1
+                OpenTECount = 1
                 CloseTECount = 0
                 searchPos = searchPos + 2
-                ' This is the same open and close count as in AddFolderEntry, and OpenTEPos ends
+                ' This is the same open and close count as in AddFolderEntry, and TokenPos ends
                 ' on the parent's closing token.
-                While CloseTEPos <> CloseTECount
+                While OpenTECount <> CloseTECount
                     TEend1 = aXML.IndexOf("/>", searchPos)
                     TEend2 = aXML.IndexOf("</TE>", searchPos)
                     TEstart2 = aXML.IndexOf("<TE ID", searchPos)
@@ -425,28 +425,28 @@ Namespace Utils
                         TEstart2 = Integer.MaxValue
                     End If
 
-                    OpenTEPos = Utils.Min(TEend1, TEend2, TEstart2)
+                    TokenPos = Utils.Min(TEend1, TEend2, TEstart2)
 
-                    If OpenTEPos = Integer.MaxValue Then
+                    If TokenPos = Integer.MaxValue Then
                         Exit Sub
                     End If
 
-                    If OpenTEPos = TEend1 Or OpenTEPos = TEend2 Then
+                    If TokenPos = TEend1 Or TokenPos = TEend2 Then
                         CloseTECount = CloseTECount + 1
                     Else
-                        CloseTEPos = CloseTEPos + 1
+                        OpenTECount = OpenTECount + 1
                     End If
-                    searchPos = OpenTEPos + 2
+                    searchPos = TokenPos + 2
                 End While
 
                 'check whether the tag ends with a simple end sign > or />
 
-                subStr = aXML.Substring(OpenTEPos + 1, 1)
+                subStr = aXML.Substring(TokenPos + 1, 1)
                 If subStr = ">" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "> <TE ID=""" & XmlText(aID) & _
+                    aXML = aXML.Substring(0, TokenPos) & "> <TE ID=""" & XmlText(aID) & _
                     """ Title=""" & XmlText(aTitle) & """ ></TE></TE" & _
-                    aXML.Substring(OpenTEPos + 1)
+                    aXML.Substring(TokenPos + 1)
 
                     Exit Sub
 
@@ -454,9 +454,9 @@ Namespace Utils
 
                 If subStr = "/" Then
 
-                    aXML = aXML.Substring(0, OpenTEPos) & "<TE ID=""" & XmlText(aID) & _
+                    aXML = aXML.Substring(0, TokenPos) & "<TE ID=""" & XmlText(aID) & _
                     """ Title=""" & XmlText(aTitle) & """ ></TE>" & _
-                    aXML.Substring(OpenTEPos)
+                    aXML.Substring(TokenPos)
 
                     Exit Sub
 
