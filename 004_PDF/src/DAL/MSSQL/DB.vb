@@ -24,7 +24,7 @@ Namespace DAL.MSSQL
             Try
                 l_Cnn.Open()
             Catch ex As Exception
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
             Return l_Cnn
         End Function
@@ -40,7 +40,7 @@ Namespace DAL.MSSQL
                 aCnn.Dispose()
             Catch ex As Exception
                 If Not aSuppressException Then
-                    Throw New DBException(32000, ex.Message, False)
+                    Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
                 End If
             End Try
         End Sub
@@ -54,7 +54,7 @@ Namespace DAL.MSSQL
             Try
                 Return New TransactionScope
             Catch ex As Exception
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -69,7 +69,7 @@ Namespace DAL.MSSQL
                 aTrs.Dispose()
             Catch ex As Exception
                 If Not aSuppressException Then
-                    Throw New DBException(32000, ex.Message, False)
+                    Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
                 End If
             End Try
         End Sub
@@ -162,7 +162,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
             ' Scope and connection are released before the outputs are read. Output parameters
             ' were filled when execution completed, so they stay readable after the close.
@@ -210,7 +210,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Sub
 
@@ -254,7 +254,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Sub
 
@@ -312,7 +312,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -354,7 +354,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -407,7 +407,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -449,7 +449,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -503,7 +503,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
             If l_RetVal <= 0 Then 'Business Logic Error Handlings
                 DisposeTransaction(aTrs, True)
@@ -540,7 +540,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -586,7 +586,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -650,7 +650,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -700,7 +700,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -749,7 +749,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -803,7 +803,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
