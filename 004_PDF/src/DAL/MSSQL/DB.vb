@@ -178,17 +178,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
@@ -326,17 +326,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
@@ -421,17 +421,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
@@ -512,17 +512,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
