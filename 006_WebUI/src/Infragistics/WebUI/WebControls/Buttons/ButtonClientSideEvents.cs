@@ -36,12 +36,12 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["A"];
+                object handler = this.ViewState["A"];
                 // Anything other than a string under this key is treated as unassigned. The getter
                 // never returns null.
-                if (obj2 is string)
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -58,10 +58,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["F"];
-                if (obj2 is string)
+                object handler = this.ViewState["F"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -76,10 +76,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["B"];
-                if (obj2 is string)
+                object handler = this.ViewState["B"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -94,10 +94,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["H"];
-                if (obj2 is string)
+                object handler = this.ViewState["H"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -112,10 +112,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["D"];
-                if (obj2 is string)
+                object handler = this.ViewState["D"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -130,10 +130,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["E"];
-                if (obj2 is string)
+                object handler = this.ViewState["E"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -148,10 +148,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["G"];
-                if (obj2 is string)
+                object handler = this.ViewState["G"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -166,10 +166,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["L"];
-                if (obj2 is string)
+                object handler = this.ViewState["L"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -184,10 +184,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["M"];
-                if (obj2 is string)
+                object handler = this.ViewState["M"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -202,10 +202,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["N"];
-                if (obj2 is string)
+                object handler = this.ViewState["N"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -220,10 +220,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["K"];
-                if (obj2 is string)
+                object handler = this.ViewState["K"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -238,10 +238,10 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object obj2 = this.ViewState["C"];
-                if (obj2 is string)
+                object handler = this.ViewState["C"];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
