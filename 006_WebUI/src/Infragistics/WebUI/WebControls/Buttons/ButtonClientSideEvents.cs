@@ -36,7 +36,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["A"];
+                object handler = this.ViewState[InitializeID];
                 // Anything other than a string under this key is treated as unassigned. The getter
                 // never returns null.
                 if (handler is string)
@@ -49,7 +49,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             {
                 // Assigning null removes the key from the bag, and the key then reads back as an
                 // empty string.
-                this.ViewState["A"] = value;
+                this.ViewState[InitializeID] = value;
             }
         }
 
@@ -58,7 +58,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["F"];
+                object handler = this.ViewState[BlurID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -67,7 +67,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["F"] = value;
+                this.ViewState[BlurID] = value;
             }
         }
 
@@ -76,7 +76,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["B"];
+                object handler = this.ViewState[ClickID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -85,7 +85,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["B"] = value;
+                this.ViewState[ClickID] = value;
             }
         }
 
@@ -94,7 +94,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["H"];
+                object handler = this.ViewState[FocusID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -103,7 +103,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["H"] = value;
+                this.ViewState[FocusID] = value;
             }
         }
 
@@ -112,7 +112,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["D"];
+                object handler = this.ViewState[KeyDownID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -121,7 +121,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["D"] = value;
+                this.ViewState[KeyDownID] = value;
             }
         }
 
@@ -130,7 +130,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["E"];
+                object handler = this.ViewState[KeyUpID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -139,7 +139,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["E"] = value;
+                this.ViewState[KeyUpID] = value;
             }
         }
 
@@ -148,7 +148,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["G"];
+                object handler = this.ViewState[MouseDownID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -157,7 +157,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["G"] = value;
+                this.ViewState[MouseDownID] = value;
             }
         }
 
@@ -166,7 +166,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["L"];
+                object handler = this.ViewState[MouseMoveID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -175,7 +175,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["L"] = value;
+                this.ViewState[MouseMoveID] = value;
             }
         }
 
@@ -184,7 +184,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["M"];
+                object handler = this.ViewState[MouseOutID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -193,7 +193,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["M"] = value;
+                this.ViewState[MouseOutID] = value;
             }
         }
 
@@ -202,7 +202,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["N"];
+                object handler = this.ViewState[MouseOverID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -211,7 +211,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["N"] = value;
+                this.ViewState[MouseOverID] = value;
             }
         }
 
@@ -220,7 +220,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["K"];
+                object handler = this.ViewState[MouseUpID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -229,7 +229,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["K"] = value;
+                this.ViewState[MouseUpID] = value;
             }
         }
 
@@ -238,7 +238,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
         {
             get
             {
-                object handler = this.ViewState["C"];
+                object handler = this.ViewState[PaintID];
                 if (handler is string)
                 {
                     return (string)handler;
@@ -247,7 +247,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
             set
             {
-                this.ViewState["C"] = value;
+                this.ViewState[PaintID] = value;
             }
         }
 
