@@ -31,7 +31,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Initialize"), ClientSideEventArguments("oButton"), NotifyParentProperty(true)]
+        [Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Initialize"), ClientSideEventArguments("oButton"), NotifyParentProperty(true)]
         public string Initialize
         {
             get
@@ -53,7 +53,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Blur"), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
+        [Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Blur"), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
         public string Blur
         {
             get
@@ -71,7 +71,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [LocalizedDescription("LD_ClientSideEvents_Click"), ClientSideEventArguments("oButton, oEvent"), DefaultValue(""), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
+        [LocalizedDescription("LD_ClientSideEvents_Click"), ClientSideEventArguments("oButton, oEvent"), DefaultValue(""), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
         public string Click
         {
             get
@@ -89,7 +89,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [NotifyParentProperty(true), DefaultValue(""), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Focus")]
+        [NotifyParentProperty(true), DefaultValue(""), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Focus")]
         public string Focus
         {
             get
@@ -107,7 +107,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_KeyDown"), ClientSideEventArguments("oButton, oEvent")]
+        [NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_KeyDown"), ClientSideEventArguments("oButton, oEvent")]
         public string KeyDown
         {
             get
@@ -125,7 +125,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_KeyUp"), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
+        [DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_KeyUp"), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
         public string KeyUp
         {
             get
@@ -143,7 +143,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [LocalizedDescription("LD_ClientSideEvents_MouseDown"), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
+        [LocalizedDescription("LD_ClientSideEvents_MouseDown"), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
         public string MouseDown
         {
             get
@@ -161,7 +161,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_MouseMove")]
+        [Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_MouseMove")]
         public string MouseMove
         {
             get
@@ -179,7 +179,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [DefaultValue(""), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_MouseOut")]
+        [DefaultValue(""), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_MouseOut")]
         public string MouseOut
         {
             get
@@ -197,7 +197,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), LocalizedDescription("LD_ClientSideEvents_MouseOver"), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
+        [NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), LocalizedDescription("LD_ClientSideEvents_MouseOver"), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
         public string MouseOver
         {
             get
@@ -215,7 +215,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [LocalizedDescription("LD_ClientSideEvents_MouseUp"), NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
+        [LocalizedDescription("LD_ClientSideEvents_MouseUp"), NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
         public string MouseUp
         {
             get
@@ -233,7 +233,7 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Paint"), DefaultValue(""), NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Paint"), DefaultValue(""), NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor))]
         public string Paint
         {
             get
