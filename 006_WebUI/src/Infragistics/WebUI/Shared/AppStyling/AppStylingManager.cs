@@ -173,7 +173,7 @@ namespace Infragistics.WebUI.Shared.AppStyling
 				if (value != styleSetPath)
 				{
 					if (!value.EndsWith("/")) 
-						value = value = value + "/";
+						value = value + "/";
 					styleSetPath = value;
 				}
 			}
