@@ -51,14 +51,14 @@ namespace Infragistics.WebUI.Shared
 
 		public static string GetString(CultureInfo culture, string name)
 		{
-			return GetString(culture, name, (object[])null);
+			return GetString(culture, name, null);
 		}
 
 		public static string GetString(CultureInfo culture, string name, params object[] args)
 		{
 			SR sys = GetLoader();
 			if (sys == null)
-				return (string)null;
+				return null;
 
 			// The first table that holds the key wins.
 			string res = null;
