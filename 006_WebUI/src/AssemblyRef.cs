@@ -1,7 +1,7 @@
 using System;
 
 /// <summary>
-/// The design assembly is the classic design part (013), built as WebUI.Design.
+/// The design assembly holds the classic designers and is built as WebUI.Design.
 /// </summary>
 internal class AssemblyRef
 {

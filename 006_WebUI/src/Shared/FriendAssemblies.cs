@@ -1,10 +1,10 @@
 using System.Runtime.CompilerServices;
 
-// The framework assembly (part 012) builds on this assembly's app styling manager: it creates one
+// The framework assembly builds on this assembly's app styling manager: it creates one
 // and initializes it (StyleBot, CssBuilder), which the manager keeps internal.
 [assembly: InternalsVisibleTo("Web.UI")]
 
-// The combo (part 016) and the data-input controls (part 017) derive their renderers from
+// The combo and the data-input controls derive their renderers from
 // RendererBase and write through its internal helpers.
 [assembly: InternalsVisibleTo("WebUI.WebCombo")]
 [assembly: InternalsVisibleTo("WebUI.WebDataInput")]

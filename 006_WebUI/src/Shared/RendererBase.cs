@@ -1,5 +1,5 @@
-// The renderer base shared by the combo (part 016) and the data-input controls (part 017),
-// moved here from the combo's Renderers.cs so that both derive from one class.
+// The renderer base shared by the combo and the data-input controls, so that both derive from
+// one class.
 using System.Text;
 using System.Drawing;
 using System.Web.UI;
