@@ -24,7 +24,7 @@ Namespace DAL.MSSQL
             Try
                 l_Cnn.Open()
             Catch ex As Exception
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
             Return l_Cnn
         End Function
@@ -40,7 +40,7 @@ Namespace DAL.MSSQL
                 aCnn.Dispose()
             Catch ex As Exception
                 If Not aSuppressException Then
-                    Throw New DBException(32000, ex.Message, False)
+                    Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
                 End If
             End Try
         End Sub
@@ -54,7 +54,7 @@ Namespace DAL.MSSQL
             Try
                 Return New TransactionScope
             Catch ex As Exception
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -69,7 +69,7 @@ Namespace DAL.MSSQL
                 aTrs.Dispose()
             Catch ex As Exception
                 If Not aSuppressException Then
-                    Throw New DBException(32000, ex.Message, False)
+                    Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
                 End If
             End Try
         End Sub
@@ -162,7 +162,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
             ' Scope and connection are released before the outputs are read. Output parameters
             ' were filled when execution completed, so they stay readable after the close.
@@ -178,17 +178,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
@@ -210,7 +210,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Sub
 
@@ -254,7 +254,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Sub
 
@@ -312,7 +312,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -326,17 +326,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
@@ -354,7 +354,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -407,7 +407,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -421,17 +421,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
@@ -449,7 +449,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -503,7 +503,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
             If l_RetVal <= 0 Then 'Business Logic Error Handlings
                 DisposeTransaction(aTrs, True)
@@ -512,17 +512,17 @@ Namespace DAL.MSSQL
                 l_ErrorNumber = l_Cmd.Parameters("@ErrorNumber").Value
                 l_ErrorMessage = l_Cmd.Parameters("@ErrorMessage").Value
 
-                If l_ErrorNumber = 1 Then
+                If l_ErrorNumber = DBExceptionsEnum.LoadKeyDoesNotExist Then
                     Throw New LoadKeyDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 2 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.InsertKeyExists Then
                     Throw New InsertKeyExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 3 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityModified Then
                     Throw New UpdateEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 4 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.UpdateEntityDoesNotExist Then
                     Throw New UpdateEntityDoesNotExistException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 5 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityModified Then
                     Throw New DeleteEntityModifiedException(l_ErrorMessage, False)
-                ElseIf l_ErrorNumber = 6 Then
+                ElseIf l_ErrorNumber = DBExceptionsEnum.DeleteEntityDoesNotExist Then
                     Throw New DeleteEntityDoesNotExistException(l_ErrorMessage, False)
                 Else
                     Throw New DBException(l_ErrorNumber, l_ErrorMessage, False)
@@ -540,7 +540,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -586,7 +586,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -650,7 +650,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -700,7 +700,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             Finally
                 If l_Adp IsNot Nothing Then
                     l_Adp.Dispose()
@@ -749,7 +749,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 
@@ -803,7 +803,7 @@ Namespace DAL.MSSQL
             Catch ex As Exception
                 DisposeTransaction(aTrs, True)
                 CloseConnection(aCnn)
-                Throw New DBException(32000, ex.Message, False)
+                Throw New DBException(DBExceptionsEnum.GenericError, ex.Message, False)
             End Try
         End Function
 

@@ -31,17 +31,17 @@ namespace Infragistics.WebUI.WebControls.Buttons
             }
         }
 
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Initialize"), ClientSideEventArguments("oButton"), NotifyParentProperty(true)]
+        [Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Initialize"), ClientSideEventArguments("oButton"), NotifyParentProperty(true)]
         public string Initialize
         {
             get
             {
-                object obj2 = this.ViewState["A"];
+                object handler = this.ViewState[InitializeID];
                 // Anything other than a string under this key is treated as unassigned. The getter
                 // never returns null.
-                if (obj2 is string)
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
@@ -49,205 +49,205 @@ namespace Infragistics.WebUI.WebControls.Buttons
             {
                 // Assigning null removes the key from the bag, and the key then reads back as an
                 // empty string.
-                this.ViewState["A"] = value;
+                this.ViewState[InitializeID] = value;
             }
         }
 
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Blur"), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
+        [Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_Blur"), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
         public string Blur
         {
             get
             {
-                object obj2 = this.ViewState["F"];
-                if (obj2 is string)
+                object handler = this.ViewState[BlurID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["F"] = value;
+                this.ViewState[BlurID] = value;
             }
         }
 
-        [LocalizedDescription("LD_ClientSideEvents_Click"), ClientSideEventArguments("oButton, oEvent"), DefaultValue(""), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
+        [LocalizedDescription("LD_ClientSideEvents_Click"), ClientSideEventArguments("oButton, oEvent"), DefaultValue(""), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
         public string Click
         {
             get
             {
-                object obj2 = this.ViewState["B"];
-                if (obj2 is string)
+                object handler = this.ViewState[ClickID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["B"] = value;
+                this.ViewState[ClickID] = value;
             }
         }
 
-        [NotifyParentProperty(true), DefaultValue(""), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Focus")]
+        [NotifyParentProperty(true), DefaultValue(""), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Focus")]
         public string Focus
         {
             get
             {
-                object obj2 = this.ViewState["H"];
-                if (obj2 is string)
+                object handler = this.ViewState[FocusID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["H"] = value;
+                this.ViewState[FocusID] = value;
             }
         }
 
-        [NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_KeyDown"), ClientSideEventArguments("oButton, oEvent")]
+        [NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_KeyDown"), ClientSideEventArguments("oButton, oEvent")]
         public string KeyDown
         {
             get
             {
-                object obj2 = this.ViewState["D"];
-                if (obj2 is string)
+                object handler = this.ViewState[KeyDownID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["D"] = value;
+                this.ViewState[KeyDownID] = value;
             }
         }
 
-        [DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_KeyUp"), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
+        [DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_KeyUp"), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true)]
         public string KeyUp
         {
             get
             {
-                object obj2 = this.ViewState["E"];
-                if (obj2 is string)
+                object handler = this.ViewState[KeyUpID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["E"] = value;
+                this.ViewState[KeyUpID] = value;
             }
         }
 
-        [LocalizedDescription("LD_ClientSideEvents_MouseDown"), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
+        [LocalizedDescription("LD_ClientSideEvents_MouseDown"), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), DefaultValue(""), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true)]
         public string MouseDown
         {
             get
             {
-                object obj2 = this.ViewState["G"];
-                if (obj2 is string)
+                object handler = this.ViewState[MouseDownID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["G"] = value;
+                this.ViewState[MouseDownID] = value;
             }
         }
 
-        [Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_MouseMove")]
+        [Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), NotifyParentProperty(true), DefaultValue(""), LocalizedDescription("LD_ClientSideEvents_MouseMove")]
         public string MouseMove
         {
             get
             {
-                object obj2 = this.ViewState["L"];
-                if (obj2 is string)
+                object handler = this.ViewState[MouseMoveID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["L"] = value;
+                this.ViewState[MouseMoveID] = value;
             }
         }
 
-        [DefaultValue(""), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_MouseOut")]
+        [DefaultValue(""), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), NotifyParentProperty(true), ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_MouseOut")]
         public string MouseOut
         {
             get
             {
-                object obj2 = this.ViewState["M"];
-                if (obj2 is string)
+                object handler = this.ViewState[MouseOutID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["M"] = value;
+                this.ViewState[MouseOutID] = value;
             }
         }
 
-        [NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), LocalizedDescription("LD_ClientSideEvents_MouseOver"), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
+        [NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), LocalizedDescription("LD_ClientSideEvents_MouseOver"), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
         public string MouseOver
         {
             get
             {
-                object obj2 = this.ViewState["N"];
-                if (obj2 is string)
+                object handler = this.ViewState[MouseOverID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["N"] = value;
+                this.ViewState[MouseOverID] = value;
             }
         }
 
-        [LocalizedDescription("LD_ClientSideEvents_MouseUp"), NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
+        [LocalizedDescription("LD_ClientSideEvents_MouseUp"), NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor)), ClientSideEventArguments("oButton, oEvent"), DefaultValue("")]
         public string MouseUp
         {
             get
             {
-                object obj2 = this.ViewState["K"];
-                if (obj2 is string)
+                object handler = this.ViewState[MouseUpID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["K"] = value;
+                this.ViewState[MouseUpID] = value;
             }
         }
 
-        [ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Paint"), DefaultValue(""), NotifyParentProperty(true), Editor("Infragistics.WebUI.Design.ClientSideEventEditor, Pelvalio.WebUI.Design.v8.1, Version=8.1.20081.2013, Culture=neutral, PublicKeyToken=7dd5c3163f2cd0cb", typeof(System.Drawing.Design.UITypeEditor))]
+        [ClientSideEventArguments("oButton, oEvent"), LocalizedDescription("LD_ClientSideEvents_Paint"), DefaultValue(""), NotifyParentProperty(true), Editor(ClientSideEventEditor, typeof(System.Drawing.Design.UITypeEditor))]
         public string Paint
         {
             get
             {
-                object obj2 = this.ViewState["C"];
-                if (obj2 is string)
+                object handler = this.ViewState[PaintID];
+                if (handler is string)
                 {
-                    return (string)obj2;
+                    return (string)handler;
                 }
                 return string.Empty;
             }
             set
             {
-                this.ViewState["C"] = value;
+                this.ViewState[PaintID] = value;
             }
         }
 
