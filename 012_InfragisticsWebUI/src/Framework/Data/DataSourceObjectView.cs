@@ -38,7 +38,7 @@ namespace Infragistics.Web.UI.Framework.Data
         /// source is not picked up unless DataAdapter is set again.
         /// </summary>
         public DataSourceObjectView(DataSourceObject owner, string viewName, string dataKeyFields)
-            : base((IDataSource)owner, viewName)
+            : base(owner, viewName)
         {
             this.owner = owner;
             this._dataKeyFields = dataKeyFields;
@@ -142,17 +142,17 @@ namespace Infragistics.Web.UI.Framework.Data
             if (dataSource is IDataSource)
             {
                 if (dataSource is ObjectDataSource)
-                    return (DataSourceAdapter)new ObjectDataSourceAdapter(this, dataSource);
+                    return new ObjectDataSourceAdapter(this, dataSource);
                 
                 if (dataSource is SqlDataSource)
-                        return (DataSourceAdapter)new SqlDataSourceAdapter(this, dataSource);
+                        return new SqlDataSourceAdapter(this, dataSource);
 
                 // XmlDataSource is an IDataSource, so it must be rejected here. Otherwise it would
                 // fall through to the generic control adapter.
                 if (dataSource is XmlDataSource)
-                    throw new NotSupportedException(string.Format("Data source of type {0} is not supported.", ((object)dataSource).GetType().Name));
+                    throw new NotSupportedException(string.Format("Data source of type {0} is not supported.", dataSource.GetType().Name));
                                           
-                return (DataSourceAdapter)new DataSourceControlAdapter(this, dataSource);
+                return new DataSourceControlAdapter(this, dataSource);
             }
 
             // Prefers the table named like this view and falls back to the first table. A DataSet
@@ -160,31 +160,31 @@ namespace Infragistics.Web.UI.Framework.Data
             if (dataSource is DataSet)
             {
                 DataSet ds = (DataSet)dataSource;
-                dataSource = (object)ds.Tables[this.Name];
+                dataSource = ds.Tables[this.Name];
                 if (dataSource == null)
-                    dataSource = (object)ds.Tables[0];
+                    dataSource = ds.Tables[0];
             }
 
             if (dataSource is DataTable)
-                dataSource = (object)((DataTable)dataSource).DefaultView;
+                dataSource = ((DataTable)dataSource).DefaultView;
             
             // DataView also implements IBindingList, so it is tested first: its RowFilter and Sort
             // are then applied by the DataView adapter.
             if (dataSource is DataView)
-                return (DataSourceAdapter)new DataViewDataSourceAdapter(this, dataSource);
+                return new DataViewDataSourceAdapter(this, dataSource);
             
             if (dataSource is IBindingList)
-                return (DataSourceAdapter)new BindingListDataSourceAdapter(this, dataSource);
+                return new BindingListDataSourceAdapter(this, dataSource);
             
             if (dataSource is ICollection)
-                return (DataSourceAdapter)new CollectionDataSourceAdapter(this, dataSource);
+                return new CollectionDataSourceAdapter(this, dataSource);
             
             if (dataSource is IEnumerable)
-                return (DataSourceAdapter)new EnumerableDataSourceAdapter(this, dataSource);
+                return new EnumerableDataSourceAdapter(this, dataSource);
 
             // A null data source reaches this line and throws NullReferenceException from GetType
             // rather than NotSupportedException.
-            throw new NotSupportedException(string.Format("Data source of type {0} is not supported.", (object)dataSource.GetType().Name));
+            throw new NotSupportedException(string.Format("Data source of type {0} is not supported.", dataSource.GetType().Name));
         }
 
         protected override IEnumerable ExecuteSelect(DataSourceSelectArguments arguments)
