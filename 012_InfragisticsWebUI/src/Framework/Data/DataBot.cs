@@ -259,10 +259,10 @@ namespace Infragistics.Web.UI.Framework.Data
 			{
 				string viewName = DataMember;
 				_currentDataSourceValid = true;
-				DataSourceView tempVar = _currentDataSource.GetView(viewName);
-                if (tempVar == null)
+				DataSourceView view = _currentDataSource.GetView(viewName);
+                if (view == null)
 					throw new System.InvalidOperationException(SR.GetString("DataBot_ViewNotFound", Control.ID));
-				_currentView = tempVar;
+				_currentView = view;
 				_currentViewValid = true;
 			}
 
@@ -449,14 +449,14 @@ namespace Infragistics.Web.UI.Framework.Data
 				}
 
 				var childDataObject = (BindItem(collection, dataItem, (DataBinding)binding) as IHierarchicalDataObject);
-				var dataPath = hEnumerable.GetHierarchyData(dataItem);
+				var hierarchyData = hEnumerable.GetHierarchyData(dataItem);
 
-				if (dataPath.HasChildren)
+				if (hierarchyData.HasChildren)
 				{
-					childDataObject.DataPath = dataPath.Path;
-					if (binding.ShouldBindToNextLevel(childDataObject, dataPath))
+					childDataObject.DataPath = hierarchyData.Path;
+					if (binding.ShouldBindToNextLevel(childDataObject, hierarchyData))
 					{
-						IHierarchicalEnumerable hNextLevel = dataPath.GetChildren();
+						IHierarchicalEnumerable hNextLevel = hierarchyData.GetChildren();
 						BindChildren(childDataObject, hNextLevel, level + 1);
 					}
 				}
@@ -876,17 +876,17 @@ namespace Infragistics.Web.UI.Framework.Data
 			// The expected form is "Field=Value,Field=Value". A part that does not split into
 			// exactly two pieces ends parsing, and the parts after it are ignored.
 			var filters = rowFilter.Split(',');
-			foreach (string str in filters)
+			foreach (string filter in filters)
 			{
-				String[] strArray = str.Trim().Split('=');
-				if (strArray.Length == 2)
+				String[] parts = filter.Trim().Split('=');
+				if (parts.Length == 2)
 				{
 					// The schema lookup is case-sensitive. A name it does not know throws.
-					DataField field = OwnerAdapter.Schema[strArray[0]];
+					DataField field = OwnerAdapter.Schema[parts[0]];
 					if (field == null)
 						throw new Exception("RowFilter is incorrect.");
 
-					filterTriplets.Add(new Triplet(field, "=", field.Parse(strArray[1])));
+					filterTriplets.Add(new Triplet(field, "=", field.Parse(parts[1])));
 				}
 				else
 					return;
@@ -1106,13 +1106,13 @@ namespace Infragistics.Web.UI.Framework.Data
 			// The sorted list is built once a select and reused, so RecordsList.GetEnumerator must
 			// give back the same cursor on every call. If it returned a fresh enumerator, each
 			// call here would start again at the first row.
-			IEnumerator<DataRecord> enmeratorSorted = RecordsList.GetEnumerator();
+			IEnumerator<DataRecord> sortedEnumerator = RecordsList.GetEnumerator();
 
 			// A null record means a restart from the top. Any other record must be the one
 			// returned last, otherwise null is returned.
 			if (record == null)
 			{
-				enmeratorSorted.Reset();
+				sortedEnumerator.Reset();
 
 				currentIndex = SelectArguments.StartRowIndex;
 				if (SelectArguments.StartRowIndex > 0)
@@ -1121,9 +1121,9 @@ namespace Infragistics.Web.UI.Framework.Data
 					// Skips the first StartRowIndex rows that pass the filter, not the first
 					// StartRowIndex raw rows. With StartRowIndex 10 and every other row passing,
 					// about 20 sorted rows are walked.
-					while (beforeCount > 0 && enmeratorSorted.MoveNext())
+					while (beforeCount > 0 && sortedEnumerator.MoveNext())
 					{
-						Current = enmeratorSorted.Current;
+						Current = sortedEnumerator.Current;
 						if (OwnerAdapter.FilterRecord == null || OwnerAdapter.FilterRecord.CompareTo(Current) == 0)
 							beforeCount--;
 					}
@@ -1137,16 +1137,16 @@ namespace Infragistics.Web.UI.Framework.Data
             if (SelectArguments.MaximumRows > 0 && currentIndex - SelectArguments.StartRowIndex >= SelectArguments.MaximumRows)
 				return null;
 
-			if (enmeratorSorted.MoveNext())
+			if (sortedEnumerator.MoveNext())
 			{
 				bool bFound = true;
 				while (bFound)
 				{
-					Current = enmeratorSorted.Current;
+					Current = sortedEnumerator.Current;
 					if (OwnerAdapter.FilterRecord == null || OwnerAdapter.FilterRecord.CompareTo(Current) == 0)
 						break;
 					else
-						bFound = enmeratorSorted.MoveNext();
+						bFound = sortedEnumerator.MoveNext();
 				}
 
 				if (bFound)
