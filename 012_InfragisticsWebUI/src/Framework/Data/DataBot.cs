@@ -547,7 +547,7 @@ namespace Infragistics.Web.UI.Framework.Data
 			return null;
 		}
 
-		new public DataField this[string name]
+		public DataField this[string name]
 		{
 			get { return Find(name, false); }
 		}
