@@ -74,40 +74,40 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		    // element is used, or the configuration system rejects the file.
 		    updateConfigSections(xmlDoc);
             
-			XmlNode uwgNode = xmlDoc.SelectSingleNode("//infragistics.web");
+			XmlNode infragisticsNode = xmlDoc.SelectSingleNode("//infragistics.web");
 
-			if (uwgNode == null)
+			if (infragisticsNode == null)
 			{
 				// create new node
 				XmlNode rootNode = xmlDoc.SelectSingleNode("//configuration");
-				XmlNode appSettings = xmlDoc.SelectSingleNode("//configSections");
+				XmlNode configSections = xmlDoc.SelectSingleNode("//configSections");
 
 				// Placing the new element after configSections keeps configSections as the first
 				// child of configuration, which the configuration system requires. The element is
 				// created without a namespace.
-				uwgNode = rootNode.InsertAfter(xmlDoc.CreateElement("", "infragistics.web", ""), appSettings);
+				infragisticsNode = rootNode.InsertAfter(xmlDoc.CreateElement("", "infragistics.web", ""), configSections);
 			}
 
-            XmlAttribute uwgAttribute = uwgNode.Attributes["styleSetName"];
+            XmlAttribute attribute = infragisticsNode.Attributes["styleSetName"];
 
-            if(uwgAttribute == null)
-                uwgAttribute = uwgNode.Attributes.Append(xmlDoc.CreateAttribute("","styleSetName",""));
+            if(attribute == null)
+                attribute = infragisticsNode.Attributes.Append(xmlDoc.CreateAttribute("","styleSetName",""));
 
             // A null styleSetName leaves any existing value in place. A null styleSetPath is
             // written anyway.
-            if (uwgAttribute != null && styleSetName != null)
+            if (attribute != null && styleSetName != null)
             {
-                ((XmlAttribute)uwgAttribute).Value = styleSetName;
+                attribute.Value = styleSetName;
             }
 
-            uwgAttribute = uwgNode.Attributes["styleSetPath"];
+            attribute = infragisticsNode.Attributes["styleSetPath"];
 
-			if (uwgAttribute == null)
-				uwgAttribute = uwgNode.Attributes.Append(xmlDoc.CreateAttribute("","styleSetPath",""));
+			if (attribute == null)
+				attribute = infragisticsNode.Attributes.Append(xmlDoc.CreateAttribute("","styleSetPath",""));
 
-			if ( uwgAttribute != null )
+			if ( attribute != null )
 			{
-                ((XmlAttribute)uwgAttribute).Value = styleSetPath;
+                attribute.Value = styleSetPath;
 			}
 
 			XmlTextWriter tw = null;
@@ -122,7 +122,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 				// effect.
 				tw.Close();
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
 				throw;
 			}
@@ -157,7 +157,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 				xmlDoc.Load(tr);
 				tr.Close();
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{
 				returnValue = false;
 			}
@@ -172,9 +172,9 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 			try
 			{
-				XmlNode uwg = xmlDoc.SelectSingleNode("//infragistics.web");
+				XmlNode infragisticsNode = xmlDoc.SelectSingleNode("//infragistics.web");
 			}
-			catch (Exception ex)
+			catch (Exception)
 			{				
 			}
 
@@ -241,10 +241,8 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		private void getConfigFilePaths(string activeDocument)
 		{
 			ProjectItem item = null;
-			EnvDTE.Project proj;
-			EnvDTE.ProjectItem projItem;
 
-			string projectName;
+			string itemName;
 			string projectPath;
 			int position;
 
@@ -252,25 +250,23 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 
 			foreach (EnvDTE.Project project in applicationObject.Solution.Projects)
 			{
-				proj = project;
 				// Each project gets its own holder, so its Active flag stays with it.
 				item = new ProjectItem(null, null, null);
 				// A document in a sub-folder is no top-level item: the project that contains it is marked.
-				if (applicationObject.ActiveDocument.ProjectItem != null && applicationObject.ActiveDocument.ProjectItem.ContainingProject == proj)
+				if (applicationObject.ActiveDocument.ProjectItem != null && applicationObject.ActiveDocument.ProjectItem.ContainingProject == project)
 				{
 					item.Active = true;
 				}
-				foreach (EnvDTE.ProjectItem projectItem in proj.ProjectItems)
+				foreach (EnvDTE.ProjectItem projectItem in project.ProjectItems)
 				{
-					projItem = projectItem;
 					// Items whose file names cannot be read are skipped for the Active test, but
 					// still reach the web.config test.
 					try
 					{
-						projectName = projItem.Name;
-						if (projectName != null)
+						itemName = projectItem.Name;
+						if (itemName != null)
 						{
-							if (projItem.get_FileNames(0).ToLower() == activeDocument.ToLower())
+							if (projectItem.get_FileNames(0).ToLower() == activeDocument.ToLower())
 							{
 								item.Active = true;
 							}
@@ -280,11 +276,11 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 					{
 					}
 
-					if (projItem.Name.ToLower() == "web.config")
+					if (projectItem.Name.ToLower() == "web.config")
 					{
-						item.ConfigPath = projItem.get_FileNames(0);
+						item.ConfigPath = projectItem.get_FileNames(0);
 
-						projectPath = proj.FileName;
+						projectPath = project.FileName;
 						position = -1;
 						// Keeps the folder of the project file. The "> 0" test leaves a path with
 						// no backslash, or one that starts with a backslash, unchanged.
@@ -293,7 +289,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 							projectPath = projectPath.Substring(0, position);
 						}
 
-						item.ProjectName = proj.Name;
+						item.ProjectName = project.Name;
 						item.ProjectPath = projectPath;
 
 
