@@ -373,20 +373,20 @@ namespace Infragistics.Web.UI.Framework
 			Pair stateContainer = savedState as Pair;
 			if (stateContainer == null) return;
 			
-			object journal = (object)stateContainer.First;
-			ArrayList tmpList = (ArrayList)stateContainer.Second;
+			object journal = stateContainer.First;
+			ArrayList itemStates = (ArrayList)stateContainer.Second;
 			if (journal != null)
 			{
 				ViewStateJournal.LoadJournalState(this, journal as string);
 			}
 
-			int count = tmpList.Count;
+			int count = itemStates.Count;
 			if (count == 0)
 				return;
 
 			for (int i = 0; i < count; i++)
 			{
-                stateContainer = tmpList[i] as Pair;
+                stateContainer = itemStates[i] as Pair;
                 if (null != stateContainer &&
                     null != stateContainer.Second &&
                     stateContainer.First is int)
@@ -421,10 +421,10 @@ namespace Infragistics.Web.UI.Framework
 				// in theory we could avoid setting the object dirty, but eh, for simplicity.
 				ICollectionObject item = InnerList[i] as ICollectionObject;
 				item.SetDirty();
-				object cv = ((IStateManager)item).SaveViewState();
-				if (cv != null)
+				object itemState = ((IStateManager)item).SaveViewState();
+				if (itemState != null)
 				{
-					list.Add(new Pair(i, cv));
+					list.Add(new Pair(i, itemState));
 				}
 			}
 			if (journalState != null || list.Count > 0)
