@@ -75,7 +75,7 @@ namespace Infragistics.Web.UI.Framework
 		protected override void PerformDataBinding()
 		{
 			base.PerformDataBinding();
-			object source = (object)GetDataSource() ?? DataSource;
+			object source = GetDataSource() ?? DataSource;
 			if (DataBindingManager == null || source == null)
 				return;
 

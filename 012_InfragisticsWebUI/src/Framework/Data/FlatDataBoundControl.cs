@@ -206,7 +206,7 @@ namespace Infragistics.Web.UI.Framework.Data
 		
 		public virtual DataSourceObjectView GetDataView()
 		{
-			IDataSource source = GetDataSource() as IDataSource;
+			IDataSource source = GetDataSource();
 			DataSourceObject dsObject = source as DataSourceObject;
 			// Only support our DataSourceObject where the DataMember is the name of our DataSourceObjectView
 			if (dsObject != null)
@@ -251,7 +251,7 @@ namespace Infragistics.Web.UI.Framework.Data
 			MarkAsDataBound();
 			ClearDataItems();
 
-			object source = (object)GetDataSource() ?? DataSource;
+			object source = GetDataSource() ?? DataSource;
 			if (source is DataSourceObject)
 				new DSDataBot(this, source, manager).DataBind();
 			else if (source is IDataSource)
@@ -402,7 +402,7 @@ namespace Infragistics.Web.UI.Framework.Data
 			{
 				// The control is registered so LoadPostData runs on every postback, even when no
 				// form field carries its name.
-				Page.RegisterRequiresPostBack((Control)this);
+				Page.RegisterRequiresPostBack(this);
 			}
 			EnsureTemplates();
 		}
