@@ -45,9 +45,7 @@ namespace Infragistics.Web.UI.Framework
 		{
 			// Requires ControlMain to be a HierarchicalDataBoundControlMain. Otherwise that
 			// property is null.
-			HierarchicalUIObject item = this.HierarchicalDataBoundControlMain.CreateItem();
-
-			return item;
+			return this.HierarchicalDataBoundControlMain.CreateItem();
 		}
 
 		#endregion

@@ -737,8 +737,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			// under the image directory.
 			if (imageUrl.StartsWith("~") || imageUrl.StartsWith("/") || imageUrl.StartsWith("\\") || imageUrl.StartsWith(".") || imageUrl.IndexOf(":") != -1)
 			{
-				string retVal = this.AppStylingManager.ResolveUrlPath(imageUrl, this.control);
-				return retVal;
+				return this.AppStylingManager.ResolveUrlPath(imageUrl, this.control);
 			}
 
 			// Special Knowledge that since images are in images subdirectory, 
