@@ -9,11 +9,8 @@ using System.Web.UI.WebControls;
 using System.Web.UI.WebControls.WebParts;
 using System.Xml.Linq;
 using System.Collections;
-using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
-using System.Web.UI.WebControls;
-using System.Web.UI;
 using System.Data.SqlClient;
 using System.Reflection;
 
