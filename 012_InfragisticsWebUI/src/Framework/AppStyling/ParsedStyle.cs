@@ -18,12 +18,12 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <summary>
 		/// Constructor 
 		/// </summary>
-		/// <param name="nam"></param>
-		/// <param name="val"></param>
-		public ParsedStyle( string nam, string val )
+		/// <param name="name"></param>
+		/// <param name="value"></param>
+		public ParsedStyle( string name, string value )
 		{
-			this._Name	= nam;
-			this._Value = val;
+			this._Name	= name;
+			this._Value = value;
 		}
 
 		/// <summary>
@@ -136,7 +136,7 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 		/// <returns></returns>
 		public int Add( ParsedStyle value )
 		{
-			return List.Add( (object)value );
+			return List.Add( value );
 		}
 
 		/// <summary>
