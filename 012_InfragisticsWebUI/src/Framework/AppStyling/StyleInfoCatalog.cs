@@ -184,15 +184,15 @@ namespace Infragistics.Web.UI.Framework.AppStyling
 			// builder, so every other index stays null.
 			switch (styleInfoIndex)
 			{
-				case 0: // Shared
+				case (int)StyleInfoNames.Shared:
 					return catalog[styleInfoIndex] = StyleInfoCatalog.CreateSharedStyleInfo();
-				case 1: // WebSpellChecker (the spell checker dialog's sheet; its classes take the "igspell_" prefix)
+				case (int)StyleInfoNames.WebSpellChecker: // the spell checker dialog's sheet; its classes take the "igspell_" prefix
 					return catalog[styleInfoIndex] = new AppStyleInfo("WebSpellChecker", "ig_spell.css", "igspell_", new RoleInfo[0]);
-				case 2:
+				case (int)StyleInfoNames.WebDataGrid:
 					return catalog[styleInfoIndex] = CreateStyleInfo("WebDataGrid", "ig_dataGrid.css", "igg_", typeof(DataGridRoles), DataGridBaseRoles);
-				case 3:
+				case (int)StyleInfoNames.WebDataTree:
 					return catalog[styleInfoIndex] = CreateStyleInfo("WebDataTree", "ig_dataTree.css", "igdt_", typeof(DataTreeRoles), DataTreeBaseRoles);
-				case 4:
+				case (int)StyleInfoNames.WebSlider:
 					return catalog[styleInfoIndex] = CreateStyleInfo("WebSlider", "ig_slider.css", "igsli_", typeof(SliderRoles), SliderBaseRoles);
 			}
 
