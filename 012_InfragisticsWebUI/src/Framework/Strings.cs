@@ -52,7 +52,7 @@ namespace Infragistics.Web.UI
 		{
 			SR sys = GetLoader();
 			if (sys == null)
-				return (string)null;
+				return null;
 
 			string res = sys.resources.GetString(name, culture);
 
